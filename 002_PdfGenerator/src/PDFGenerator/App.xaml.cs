@@ -1,0 +1,8 @@
+using System.Windows;
+
+namespace PDFGenerator
+{
+    public partial class App : Application
+    {
+    }
+}

@@ -1,0 +1,11 @@
+using SwimMeetManager.Views.Wpf.ViewModels.Export;
+
+namespace SwimMeetManager.Views.Wpf.Services.Export {
+    /// <summary>
+    /// Saves a club's competition results to a file, using data already prepared in the export view
+    /// model.
+    /// </summary>
+    public interface IClubResultsExportService {
+        void ExportToFile( ExportClubResultsViewModel viewModel );
+    }
+}

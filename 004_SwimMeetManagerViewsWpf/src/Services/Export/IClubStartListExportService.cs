@@ -1,0 +1,10 @@
+using SwimMeetManager.Views.Wpf.ViewModels.Export;
+
+namespace SwimMeetManager.Views.Wpf.Services.Export {
+    /// <summary>
+    /// Saves a club's start list to a file, using data already prepared in the export view model.
+    /// </summary>
+    public interface IClubStartListExportService {
+        void ExportToFile(ExportClubStartListViewModel viewModel );
+    }
+}

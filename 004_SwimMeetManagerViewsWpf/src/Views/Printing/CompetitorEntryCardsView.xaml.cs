@@ -1,0 +1,20 @@
+using System.Windows;
+
+using SwimMeetManager.Views.Wpf.Extensions;
+using SwimMeetManager.Views.Wpf.ViewModels.Printing;
+
+namespace SwimMeetManager.Views.Wpf.Views.Printing
+{
+    public partial class CompetitorEntryCardsView : Window
+    {
+        /// <summary>
+        /// Evaluated on every access. This window registers no close request or shortcuts.
+        /// </summary>
+        public CompetitorEntryCardsViewModel ViewModel => this.GetViewModel<CompetitorEntryCardsViewModel>();
+
+        public CompetitorEntryCardsView()
+        {
+            InitializeComponent();
+        }
+    }
+}

@@ -1,0 +1,16 @@
+using SwimMeetManager.Views.Wpf.Extensions;
+using SwimMeetManager.Views.Wpf.ViewModels.Printing;
+
+namespace SwimMeetManager.Views.Wpf.Views.Printing;
+
+public partial class ScheduleView : System.Windows.Window
+{
+    /// <summary>
+    /// Resolved through GetViewModel on each access.
+    /// </summary>
+    public ScheduleViewModel ViewModel => this.GetViewModel<ScheduleViewModel>();
+    /// <summary>
+    /// Only loads the XAML; no view model events are wired.
+    /// </summary>
+    public ScheduleView() => InitializeComponent();
+}
