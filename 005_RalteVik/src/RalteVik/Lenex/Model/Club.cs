@@ -128,3 +128,94 @@ public class TimeStandardRef : IValidatable, IXmlSerializable
         );
     }
 }
+
+/// <summary>
+/// A club of a meet with its athletes, officials and relays, or the club named in a record.
+/// </summary>
+public class Club : IValidatable, IXmlSerializable
+{
+    public Contact? Contact { get; set; }
+
+    public string? Code { get; set; }
+
+    [Required]
+    public string? Name { get; set; }
+
+    public string? NameEn { get; set; }
+
+    [Required]
+    public string? Nation { get; set; }
+
+    public int? Number { get; set; }
+
+    public string? Region { get; set; }
+
+    public string? ShortName { get; set; }
+
+    public string? ShortNameEn { get; set; }
+
+    public string? SwrId { get; set; }
+
+    [AcceptedValues(Values = new[] { "CLUB", "NATIONALTEAM", "REGIONALTEAM", "UNATTACHED" })]
+    public ClubType? Type { get; set; }
+
+    public List<Athlete> Athletes { get; } = new List<Athlete>();
+
+    public List<Official> Officials { get; } = new List<Official>();
+
+    public List<Relay> Relays { get; } = new List<Relay>();
+
+    public static Club? FromXml(XElement el)
+    {
+        if (el == null)
+        {
+            return null;
+        }
+
+        var c = new Club
+        {
+            Contact = Model.Contact.FromXml(el.Element("CONTACT")),
+            Code = el.GetAttrValue("code"),
+            Name = el.GetAttrValue("name"),
+            NameEn = el.GetAttrValue("name.en"),
+            Nation = el.GetAttrValue("nation"),
+            Number = el.GetAttrValueInt("number"),
+            Region = el.GetAttrValue("region"),
+            ShortName = el.GetAttrValue("shortname"),
+            ShortNameEn = el.GetAttrValue("shortname.en"),
+            SwrId = el.GetAttrValue("swrid"),
+            Type = el.GetAttrValueFromDescription<ClubType>("type")
+        };
+
+        c.Athletes.FillListItems(el, "ATHLETES", "ATHLETE", Athlete.FromXml);
+        c.Officials.FillListItems(el, "OFFICIALS", "OFFICIAL", Official.FromXml);
+        c.Relays.FillListItems(el, "RELAYS", "RELAY", Relay.FromXml);
+
+        return c;
+    }
+
+    public XElement Serialize()
+    {
+        return new XElement("CLUB",
+            Code.ToXAttribute("code"),
+            Name.ToXAttribute("name"),
+            NameEn.ToXAttribute("name.en"),
+            Nation.ToXAttribute("nation"),
+            Number.ToXAttribute("number"),
+            Region.ToXAttribute("region"),
+            ShortName.ToXAttribute("shortname"),
+            ShortNameEn.ToXAttribute("shortname.en"),
+            SwrId.ToXAttribute("swrid"),
+            Type.ToXAttribute("type"),
+            Contact?.Serialize(),
+            Athletes.ToXElement("ATHLETES"),
+            Officials.ToXElement("OFFICIALS"),
+            Relays.ToXElement("RELAYS")
+        );
+    }
+
+    public override string? ToString()
+    {
+        return Name;
+    }
+}
