@@ -69,10 +69,7 @@ namespace RalteVik.Lenex.Model
 
             obj.AgeGroups.FillListItems(el, "AGEGROUPS", "AGEGROUP", AgeGroup.FromXml);
             obj.Heats.FillListItems(el, "HEATS", "HEAT", Heat.FromXml);
-            // Time standard references are read from a wrapper named TIMESTANDARDLISTS, the same
-            // name the document root uses for full lists; Serialize writes them back under that
-            // name, so reading and writing stay symmetric.
-            obj.TimeStandardRefs.FillListItems(el, "TIMESTANDARDLISTS", "TIMESTANDARDREF", TimeStandardRef.FromXml);
+            obj.TimeStandardRefs.FillListItems(el, "TIMESTANDARDREFS", "TIMESTANDARDREF", TimeStandardRef.FromXml);
             return obj;
         }
 
@@ -99,7 +96,7 @@ namespace RalteVik.Lenex.Model
                 SwimStyle?.Serialize(),
                 AgeGroups.ToXElement("AGEGROUPS"),
                 Heats.ToXElement("HEATS"),
-                TimeStandardRefs.ToXElement("TIMESTANDARDLISTS")
+                TimeStandardRefs.ToXElement("TIMESTANDARDREFS")
             );
             return el;
         }
