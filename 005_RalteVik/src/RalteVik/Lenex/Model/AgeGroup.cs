@@ -65,10 +65,5 @@ namespace RalteVik.Lenex.Model
             );
             return el;
         }
-
-        public override string ToString()
-        {
-            return Name;
-        }
     }
 }

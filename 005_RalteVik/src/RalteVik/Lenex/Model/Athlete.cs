@@ -88,6 +88,9 @@ namespace RalteVik.Lenex.Model
             return el;
         }
 
+        /// <summary>
+        /// RelayPosition.ToString shows the athlete through this text.
+        /// </summary>
         public override string ToString()
         {
             return FirstName + " " + LastName;

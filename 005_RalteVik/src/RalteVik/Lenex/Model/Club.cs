@@ -213,9 +213,4 @@ public class Club : IValidatable, IXmlSerializable
             Relays.ToXElement("RELAYS")
         );
     }
-
-    public override string? ToString()
-    {
-        return Name;
-    }
 }

@@ -41,10 +41,5 @@ namespace RalteVik.Lenex.Model
             );
             return el;
         }
-
-        public override string ToString()
-        {
-            return Name;
-        }
     }
 }
