@@ -1,0 +1,14 @@
+namespace SwimMeetManager.Core.Data;
+
+/// <summary>
+/// Event data carrying one item.
+/// </summary>
+public class EventArgs<T> : EventArgs
+{
+    public EventArgs(T item)
+    {
+        Item = item;
+    }
+
+    public T Item { get; }
+}
