@@ -230,7 +230,11 @@ public sealed class SerialPortListener : IDisposable
                     break;
                 }
 
-                var swimTimeMessage = new SwimTimeMessage(this.bytes.Take(15).ToList());
+                var record = this.bytes.Take(15).ToList();
+                // Removed before decoding, so a record that fails to decode does not block the ones
+                // after it.
+                this.bytes.RemoveRange(0, 15);
+                var swimTimeMessage = new SwimTimeMessage(record);
 
                 if (swimTimeMessage.MessageType == SwimTimeMessageType.HeatStarted)
                 {
@@ -242,8 +246,6 @@ public sealed class SerialPortListener : IDisposable
                 var args = new OVM6EventArgs(GetOvm6Information(swimTimeMessage));
 
                 this.InformationReceived.Invoke(this, args);
-
-                this.bytes.RemoveRange(0, 15);
             }
         }
     }
