@@ -1,6 +1,6 @@
 using BusinessEntities.FormDataEntities;
 using PdfSharp.Drawing;
-using PdfGenerator.PdfHelper;
+using static PdfGenerator.PdfHelper;
 
 namespace PdfGenerator
 {

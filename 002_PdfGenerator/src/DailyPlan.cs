@@ -4,7 +4,7 @@ using System.Linq;
 using BusinessEntities.FormDataEntities;
 using PdfSharp.Drawing;
 using PdfSharp.Pdf;
-using PdfGenerator.PdfHelper;
+using static PdfGenerator.PdfHelper;
 
 namespace PdfGenerator
 {
@@ -598,6 +598,7 @@ namespace PdfGenerator
                 // Graphics is switched to the new page; otherwise drawing would continue on the
                 // old one.
                 Graphics = XGraphics.FromPdfPage(Page);
+                Pages.Add(Page, Graphics);
                 cursor = Margin;
                 PrintTableHeader(cursor);
                 cursor += TableSizes.HeaderHeight + 10;

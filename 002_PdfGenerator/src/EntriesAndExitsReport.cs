@@ -1,7 +1,7 @@
 using System.Linq;
 using BusinessEntities.FormDataEntities;
 using PdfSharp.Drawing;
-using PdfGenerator.PdfHelper;
+using static PdfGenerator.PdfHelper;
 
 namespace PdfGenerator
 {

@@ -7,15 +7,15 @@ namespace PdfGenerator
     /// </summary>
     public static class PdfConstants
     {
-        public static readonly XFont Header1Font = new("Helvetica", 28, XFontStyle.Bold);
-        public static readonly XFont Header2Font = new("Helvetica", 18, XFontStyle.Bold);
-        public static readonly XFont Header3Font = new("Helvetica", 14, XFontStyle.BoldItalic);
+        public static readonly XFont Header1Font = new("Helvetica", 28, XFontStyleEx.Bold);
+        public static readonly XFont Header2Font = new("Helvetica", 18, XFontStyleEx.Bold);
+        public static readonly XFont Header3Font = new("Helvetica", 14, XFontStyleEx.BoldItalic);
 
         public static readonly XFont TextFont = new("Helvetica", 12);
-        public static readonly XFont BoldTextFont = new("Helvetica", 12, XFontStyle.Bold);
+        public static readonly XFont BoldTextFont = new("Helvetica", 12, XFontStyleEx.Bold);
         public static readonly XFont SmallTextFont = new("Helvetica", 10);
         public static readonly XFont ExtraSmallTextFont = new("Helvetica", 8);
-        public static readonly XFont SmallBoldTextFont = new("Helvetica", 10, XFontStyle.Bold);
+        public static readonly XFont SmallBoldTextFont = new("Helvetica", 10, XFontStyleEx.Bold);
         public static readonly XFont UserInputSmallFont = new("Helvetica", 12);
         public static readonly XFont UserInputBigFont = new("Helvetica", 14);
 
