@@ -9,10 +9,9 @@ namespace DataModel.Extensions
         private static DataContext Context => LazyContext.Value;
 
         /// <summary>
-        /// Lazy creates its own DataContext with the default constructor, separate from any context
-        /// passed to the exporters.
+        /// Resolves the program's DataContext from the Repository on first use.
         /// </summary>
-        private static Lazy<DataContext> LazyContext { get; } = new Lazy<DataContext>();
+        private static SwimMeetManager.Core.Data.Lazy<DataContext> LazyContext { get; } = new SwimMeetManager.Core.Data.Lazy<DataContext>();
 
         public static List<EntryRelay> GetRelays(this Club club)
         {

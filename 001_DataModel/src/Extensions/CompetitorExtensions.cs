@@ -8,10 +8,9 @@ namespace DataModel.Extensions
     public static class CompetitorExtensions
     {
         /// <summary>
-        /// This Lazy context is separate from the one in ClubExtensions; each creates its own
-        /// DataContext instance.
+        /// Resolves the program's DataContext from the Repository on first use, like ClubExtensions.
         /// </summary>
-        private static Lazy<DataContext> LazyContext { get; } = new Lazy<DataContext>();
+        private static SwimMeetManager.Core.Data.Lazy<DataContext> LazyContext { get; } = new SwimMeetManager.Core.Data.Lazy<DataContext>();
 
         public static bool IsAccepted(this Competitor competitor)
         {

@@ -1,4 +1,5 @@
 using System.Globalization;
+using DataModel.Serialization.Competition.Data;
 using System.Runtime.Serialization;
 
 namespace DataModel.Serialization.Competition.Old
