@@ -57,3 +57,25 @@ namespace DataModel.Extensions
         }
     }
 }
+
+namespace DataModel.Extensions
+{
+    public static class LocalizedEnumExtensions
+    {
+        public static string GetName(this EventType eventType, Localizations.Localization localization)
+        {
+            return eventType switch
+            {
+                EventType.Heat => localization.EventTypeHeat,
+                EventType.Semifinal => localization.EventTypeSemifinal,
+                EventType.Final => localization.EventTypeFinal,
+                _ => localization.EventTypeQualify
+            };
+        }
+
+        public static string GetName(this Seeding seeding, Localizations.Localization localization)
+        {
+            return seeding == Seeding.Circle ? localization.SeedingCircle : localization.SeedingNormal;
+        }
+    }
+}

@@ -32,6 +32,13 @@ public class Club : IIdentity
     public int EntryFee { get; set; }
     public bool PriorityEntries { get; set; }
 
+    /// <summary>
+    /// Position in lists; equal values go by short name.
+    /// </summary>
+    public int Order { get; set; }
+
+    public string FullName => string.IsNullOrEmpty(Name) ? ShortName : Name;
+
     public override string ToString() => ShortName;
 }
 
@@ -62,6 +69,7 @@ public class Competitor : IIdentity
     public string RegistrationId { get; set; }
     public Club Club { get; set; } = null!;
     public bool Withdrawn { get; set; }
+    public int Order { get; set; }
 
     public string FullName => $"{LastName} {FirstName}".Trim();
 
@@ -75,6 +83,11 @@ public class Competitor : IIdentity
 
 public class Heat : IIdentity
 {
+    public Heat(string name, int heatNumber, string baseName)
+        : this(IdentityGenerator.NextId(), name, heatNumber, baseName)
+    {
+    }
+
     public Heat(long id, string name, int heatNumber, string heatNumberText)
     {
         Id = id;
@@ -88,6 +101,7 @@ public class Heat : IIdentity
     public int HeatNumber { get; set; }
     public string HeatNumberText { get; set; }
     public Event Event { get; set; } = null!;
+    public int Order { get; set; }
 
     /// <summary>
     /// Entries placed in this heat, by lane.

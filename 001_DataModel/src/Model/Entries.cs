@@ -112,6 +112,18 @@ public abstract class EntryBase : IIdentity
     {
         Withdrawn = true;
     }
+
+    /// <summary>
+    /// Name shown for the entry: the competitor's name, or the club and the team's name.
+    /// </summary>
+    public abstract string EntryName { get; }
+
+    public string MastersPointsValue => MastersPoints > 0 ? MastersPoints.ToString("0.00") : string.Empty;
+
+    /// <summary>
+    /// Short names of the event's categories the entry fits.
+    /// </summary>
+    public string GetCategoriesShortText() => string.Join(", ", Event.Categories.Where(c => MatchCategory([c])).Select(c => c.ShortName));
 }
 
 public class EntryIndividual : EntryBase
@@ -146,6 +158,8 @@ public class EntryIndividual : EntryBase
     }
 
     public override bool MatchCategory(Category[]? categories) => Competitor.CanEntry(categories!);
+
+    public override string EntryName => Competitor.FullName;
 
     public override string ToString() => Competitor.FullName;
 }
@@ -202,5 +216,7 @@ public class EntryRelay : EntryBase
                     : Competitors.All(c => c.BirthYear >= category.BornSince && c.BirthYear <= category.BornTo))));
     }
 
-    public override string ToString() => $"{Club.ShortName} {Name}".Trim();
+    public override string EntryName => $"{Club.ShortName} {Name}".Trim();
+
+    public override string ToString() => EntryName;
 }

@@ -135,5 +135,14 @@ public class Event : IIdentity
 
     public string GetCategoriesShortText() => string.Join(", ", Categories.Select(c => c.ShortName));
 
+    public string CategoriesShortText => GetCategoriesShortText();
+
+    public string CategoriesNames => string.Join(", ", Categories.Select(c => c.Name));
+
+    /// <summary>
+    /// The split length set on the event itself (zero when it takes the default).
+    /// </summary>
+    public int OriginalSplitLength => SplitLength;
+
     public override string ToString() => Name;
 }

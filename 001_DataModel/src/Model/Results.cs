@@ -231,4 +231,13 @@ public class EntryResult
 
     public EntryBase Entry { get; }
     public int Position { get; }
+
+    public string PositionText => Position > 0 ? $"{Position}." : string.Empty;
+
+    /// <summary>
+    /// Seconds the final time is below the entry time (negative when slower); empty without both times.
+    /// </summary>
+    public string Improvement => Entry.EntryTime.Time > 0 && Entry.FinalTime.Time > 0 && !Entry.IsDisqualified
+        ? (Entry.EntryTime.Time - Entry.FinalTime.Time).ToString("+0.00;-0.00;0.00", System.Globalization.CultureInfo.GetCultureInfo("cs-CZ"))
+        : string.Empty;
 }

@@ -13,6 +13,13 @@ public class Split
         Time = time;
     }
 
+    /// <summary>
+    /// Empty text gives a zero time.
+    /// </summary>
+    public Split(int distance, string time) : this(distance, new TimePeriod(time))
+    {
+    }
+
     public int Distance { get; set; }
     public TimePeriod Time { get; set; }
 }

@@ -21,7 +21,7 @@ public class DeregistrationService
 
         if (!string.Equals(deregistrationsList.OnlineId, this.context.Competition.OnlineId))
         {
-            log.Add(new LoadEntryLineResult(LogType.Warning, null, $"ID závodu {deregistrationsList.OnlineId} z odhlášek nesedí s ID závodu v programu"));            
+            log.Add(new LoadEntryLineResult(LoadResultType.Warning, null, $"ID závodu {deregistrationsList.OnlineId} z odhlášek nesedí s ID závodu v programu"));            
         }
 
         var registrationGroups = deregistrations.GroupBy(x => x.CompetitorRegistrationId);
@@ -37,7 +37,7 @@ public class DeregistrationService
 
                 if (competitor == null)
                 {
-                    log.Add(new LoadEntryLineResult(LogType.Error, first.OriginalLine, $"Závodník {first.FirstName} {first.LastName} ({first.ClubShortName}) s ID {first.CompetitorRegistrationId} nenalezen"));
+                    log.Add(new LoadEntryLineResult(LoadResultType.Error, first.OriginalLine, $"Závodník {first.FirstName} {first.LastName} ({first.ClubShortName}) s ID {first.CompetitorRegistrationId} nenalezen"));
                     continue;
                 }
 
@@ -45,7 +45,7 @@ public class DeregistrationService
             }
             catch (Exception ex)
             {
-                log.Add(new LoadEntryLineResult(LogType.Error, null, ex.Message));
+                log.Add(new LoadEntryLineResult(LoadResultType.Error, null, ex.Message));
             }
         }
     }
@@ -60,7 +60,7 @@ public class DeregistrationService
 
                 if (events.Count == 0)
                 {
-                    log.Add(new LoadEntryLineResult(LogType.Error, item.OriginalLine, $"Disciplína s číslem {item.EventNumber} ({item.EventName}) nenalezena"));
+                    log.Add(new LoadEntryLineResult(LoadResultType.Error, item.OriginalLine, $"Disciplína s číslem {item.EventNumber} ({item.EventName}) nenalezena"));
                     continue;
                 }
 
@@ -74,7 +74,7 @@ public class DeregistrationService
             }
             catch (Exception)
             {
-                log.Add(new LoadEntryLineResult(LogType.Error, item.OriginalLine, $"Chyba při odhlašování závodníka {item.FirstName} {item.LastName} ({item.ClubShortName}) s ID {item.CompetitorRegistrationId} z disciplíny {item.EventNumber} ({item.EventName})"));
+                log.Add(new LoadEntryLineResult(LoadResultType.Error, item.OriginalLine, $"Chyba při odhlašování závodníka {item.FirstName} {item.LastName} ({item.ClubShortName}) s ID {item.CompetitorRegistrationId} z disciplíny {item.EventNumber} ({item.EventName})"));
             }
         }
     }
@@ -83,18 +83,18 @@ public class DeregistrationService
     {
         if (!this.CheckEventName(evt, deregistration.EventName, out var error))
         {
-            log.Add(new LoadEntryLineResult(LogType.Warning, deregistration.OriginalLine, error));
+            log.Add(new LoadEntryLineResult(LoadResultType.Warning, deregistration.OriginalLine, error));
         }
 
         var entry = competitor.GetEntries().FirstOrDefault(x => x.Event == evt);
         if (entry == null)
         {
-            log.Add(new LoadEntryLineResult(LogType.Error, deregistration.OriginalLine, $"Závodník {deregistration.FirstName} {deregistration.LastName} ({deregistration.ClubShortName}) s ID {deregistration.CompetitorRegistrationId} nemá přihlášenou disciplínu {evt.EventNumber}"));
+            log.Add(new LoadEntryLineResult(LoadResultType.Error, deregistration.OriginalLine, $"Závodník {deregistration.FirstName} {deregistration.LastName} ({deregistration.ClubShortName}) s ID {deregistration.CompetitorRegistrationId} nemá přihlášenou disciplínu {evt.EventNumber}"));
             return;
         }
 
         entry.Withdraw();
-        log.Add(new LoadEntryLineResult(LogType.Update, deregistration.OriginalLine, $"Závodník {deregistration.FirstName} {deregistration.LastName} ({deregistration.ClubShortName}) s ID {deregistration.CompetitorRegistrationId} byl odhlášen z disciplíny {evt.EventNumber} ({deregistration.EventName})"));
+        log.Add(new LoadEntryLineResult(LoadResultType.Update, deregistration.OriginalLine, $"Závodník {deregistration.FirstName} {deregistration.LastName} ({deregistration.ClubShortName}) s ID {deregistration.CompetitorRegistrationId} byl odhlášen z disciplíny {evt.EventNumber} ({deregistration.EventName})"));
     }
 
     private Competitor? FindCompetitor(Stream.DeregistrationItem item)
