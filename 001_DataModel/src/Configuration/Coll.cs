@@ -820,4 +820,17 @@ namespace DataModel.Configuration
 			};
 		}
 	}
+
+	internal class RefereeCollection : ConfigurationElementCollection
+	{
+		protected override ConfigurationElement CreateNewElement()
+		{
+			return new Referee();
+		}
+
+		protected override object GetElementKey(ConfigurationElement element)
+		{
+			return ((Referee)element).Id;
+		}
+	}
 }

@@ -138,7 +138,7 @@ public class OmegaStream(string folderPath, Settings settings) : StreamBase(sett
 
         public int LineNumber { get; set; }
 
-        public TimePeriod? FinalTime { get; set; }
+        public TimePeriod FinalTime { get; set; }
 
         public List<Split> Splits { get; }
     }

@@ -4,6 +4,7 @@ using SwimMeetManager.Core;
 using SwimMeetManager.Core.Services;
 using RalteVik.RestApi;
 using DataModel.Services;
+using SwimMeetManager.Services;
 
 namespace DataModel.Stream.Export
 {

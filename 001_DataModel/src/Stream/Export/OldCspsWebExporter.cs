@@ -2,6 +2,7 @@ using System.Globalization;
 using System.Text;
 using System.Text.RegularExpressions;
 using DataModel.Extensions;
+using SwimMeetManager.Services;
 
 namespace DataModel.Stream.Export
 {

@@ -1,5 +1,6 @@
 using DataModel.Comparers;
 using DataModel.Extensions;
+using SwimMeetManager.Services;
 using System;
 using System.Collections.Generic;
 using System.IO;

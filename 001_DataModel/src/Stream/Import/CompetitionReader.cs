@@ -154,17 +154,18 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
         if (evt is null)
         {
             EventType eventType = isRelay ? EventType.QualifyRelay : EventType.QualifyIndividual;
-            evt = new(name: $"{distance.Name} {stroke.Name} {gender.GetName(gendered: true)}",
+            evt = new(id: IdentityGenerator.NextId(),
+                      name: $"{distance.Name} {stroke.Name} {gender.GetName(gendered: true)}",
                       eventNumber: eventNumber,
                       categories: Array.Empty<Category>(),
                       seeding: Seeding.Normal,
                       eventType: eventType,
+                      eventParent: null,
                       distance: distance,
                       stroke: stroke,
                       gender: gender,
                       limitType: LimitType.NoLimit,
-                      maxTime: 0,
-                      ageMax: 0)
+                      limitValue: 0)
             {
                 Session = session
             };
@@ -178,7 +179,7 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
         Club? club = context.Clubs.FirstOrDefault(c => c.ShortName.Equals(clubShortName, StringComparison.OrdinalIgnoreCase));
         if (club is null)
         {
-            club = new(fullName: clubShortName, shortName: clubShortName, cnCode: string.Empty, regCode: string.Empty, cstvCode: string.Empty, orisCode: string.Empty);
+            club = new(shortName: clubShortName, name: clubShortName, address: string.Empty, phone: string.Empty, email: string.Empty, webUrl: string.Empty);
             context.Clubs.Add(club);
         }
 
@@ -235,12 +236,12 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
                                                 string.Empty);
             }
 
-            EntryRelay entry = new(id: default!,
-                                   event1: evt,
-                                   isOfficial: false,
+            EntryRelay entry = new(entryTime: new TimePeriod(),
+                                   evt: evt,
+                                   outOfCompetition: false,
                                    name: lastName,
                                    club: club,
-                                   participants: participants);
+                                   competitors: participants);
 
             if (finalTime.Time == new TimePeriod("99:99,99").Time)
             {
@@ -283,10 +284,10 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
         {
             swimmer = new(firstName: firstName,
                           lastName: lastName,
-                          registrationId: string.Empty,
+                          title: string.Empty,
                           gender: gender,
                           birthYear: birthYear,
-                          onlineId: registrationId)
+                          registrationId: registrationId)
             {
                 Club = club
             };
@@ -301,7 +302,7 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
     {
         bool exits = competitor.GetEntries().Any(e => e.Event.Id == evt.Id);
 
-        return exits ? null : new EntryIndividual(id: default!, evt: evt, isOfficial: false, competitor);
+        return exits ? null : new EntryIndividual(entryTime: new TimePeriod(), evt: evt, outOfCompetition: false, competitor);
     }
 
     private Heat GetHeat(Event evt, int heatNumber)

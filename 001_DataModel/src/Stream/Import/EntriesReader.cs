@@ -1,3 +1,4 @@
+using SwimMeetManager.Core;
 using SwimMeetManager.Core.Extensions;
 using RalteVik.Lenex;
 using System.Text.RegularExpressions;

@@ -2,7 +2,7 @@ using DocumentFormat.OpenXml.Spreadsheet;
 
 namespace RalteVik.OpenXml;
 
-public class CellStyle(Font? font, HorizontalAlignmentValues? horizontalAlignment, VerticalAlignmentValues? verticalAlignment)
+public class CellStyle(Font? font = null, HorizontalAlignmentValues? horizontalAlignment = null, VerticalAlignmentValues? verticalAlignment = null)
 {
     public Font? Font { get; } = font;
     public HorizontalAlignmentValues? HorizontalAlignment { get; } = horizontalAlignment;

@@ -1,9 +1,9 @@
 namespace RalteVik.OpenXml;
 
-public class Font(bool? bold, int? fontSize, string? color)
+public class Font(bool? bold = null, int? size = null, string? color = null)
 {
     public bool? Bold { get; } = bold;
-    public int? FontSize { get; } = fontSize;
+    public int? FontSize { get; } = size;
     public string? Color { get; } = color;
     public int FontIndex { get; set; }
     
