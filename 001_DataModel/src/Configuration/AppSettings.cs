@@ -41,6 +41,11 @@ public class AppSettings : IConfiguration
     public bool ShowWebNews { get; set; }
     public OnlineResultsSettings OnlineResultsSettings { get; set; } = new();
 
+    /// <summary>
+    /// Base address of the national results system (the results export uploads there).
+    /// </summary>
+    public string ResultsSystemUrl { get; set; } = string.Empty;
+
     public void Initialize()
     {
         OnlineResultsSettings ??= new OnlineResultsSettings();
