@@ -11,7 +11,7 @@ public class DataContext
     private static readonly object Sync = new();
     private static CompetitionInfo competition = new();
     private static readonly IdentityList<Session> SessionList = [];
-    private static readonly EventList EventList = [];
+    private static readonly EventCollection EventList = [];
     private static readonly IdentityList<Heat> HeatList = [];
     private static readonly IdentityList<Category> CategoryList = [];
     private static readonly IdentityList<Club> ClubList = [];
@@ -33,7 +33,7 @@ public class DataContext
 
     public IdentityList<Session> Sessions => SessionList;
 
-    public EventList Events => EventList;
+    public EventCollection Events => EventList;
 
     public IdentityList<Heat> Heats => HeatList;
 

@@ -36,7 +36,7 @@ public class IdentityList<T> : List<T> where T : class, IIdentity
 /// <summary>
 /// The events of a competition.
 /// </summary>
-public class EventList : IdentityList<Event>
+public class EventCollection : IdentityList<Event>
 {
     /// <summary>
     /// Events in session order, then in their order within the session.
