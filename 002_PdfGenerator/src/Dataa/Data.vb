@@ -17,7 +17,7 @@ Namespace PdfGenerator.Dataa
             __values.Add(listOfStringLine)
         End Sub
 
-        Public Function Count()
+        Public Function Count() As Integer
             Return __values.Count
         End Function
 

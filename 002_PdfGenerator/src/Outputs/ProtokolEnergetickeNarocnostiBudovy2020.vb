@@ -519,9 +519,9 @@ Public Class ProtokolEnergetickeNarocnostiBudovy2020
         QP.drawParagraphPx(New Contents.Paragraph("<b>Vyhotoveno dne:</b>", New Properties.TextSize(9), New Properties.AlignHorizontal("left")), 525, 1003, 370)
         QP.drawParagraphPx(New Contents.Paragraph("<b>Podpis:</b>", New Properties.TextSize(9), New Properties.AlignHorizontal("left")), 525, 1027, 370)
 
-        QP.drawTextBox(New Contents.TextBox(D.Value(1, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5), QP.px2pt(1003 - 27), 230, 14)
-        QP.drawTextBox(New Contents.TextBox(D.Value(2, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5), QP.px2pt(1003 - 3), 230, 14)
-        QP.drawTextBox(New Contents.TextBox(D.Value(3, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5), QP.px2pt(1003 + 21), 230, 14)
+        QP.drawTextBox(New Contents.TextBox(D.Value(1, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5F), QP.px2pt(1003 - 27), 230, 14)
+        QP.drawTextBox(New Contents.TextBox(D.Value(2, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5F), QP.px2pt(1003 - 3), 230, 14)
+        QP.drawTextBox(New Contents.TextBox(D.Value(3, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(197 - 0.5F), QP.px2pt(1003 + 21), 230, 14)
         QP.drawTextBox(New Contents.TextBox(D.Value(4, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(580 + 38), QP.px2pt(1003 - 27), 80, 14)
         QP.drawTextBox(New Contents.TextBox(D.Value(5, 1), New Properties.TextSize(9), New Properties.AlignHorizontal("left"), New Properties.ColorFore("#000000")), QP.px2pt(580 + 38), QP.px2pt(1003 - 3), 80, 14)
 

@@ -27,7 +27,7 @@ Public Class Strana02PripravaTeplejVodyVlevo : Inherits Block
   End Sub
 
   Private Sub addTable(ByVal D As Dataa.Data)
-    Table = New Tables.Table()
+    __Table = New Tables.Table()
 
     Dim C As Contents.Tables.THeader = New Contents.Tables.THeader()
     ' The header widths 71 + 55 + 52 = 178 equal the body widths 71 + 25 + 5 + 25 + 52 = 178. The

@@ -19,7 +19,7 @@ Public Class Strana02VykurovanieVpravo : Inherits Block
   End Sub
 
   Private Sub addTable(ByVal D As Dataa.Data)
-    Table = New Tables.Table()
+    __Table = New Tables.Table()
 
     Dim C As Contents.Tables.THeader = New Contents.Tables.THeader()
     ' 295 equals the body widths 235 + 60, so this one cell spans both body columns.

@@ -17,7 +17,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtocolForTheEnergyPerformanceCertificate
             Paragraphs.Add(New Paragraph("<b>a) list of considered zones and partial delivered energies in the building</b>", New TextSize(12), New AlignHorizontal("left")))
         End Sub
         Private Sub addTable(ByVal D As Dataa.Data)
-            Table = New Table
+            __Table = New Table
             Dim T As THeader
 
             '=======================================================

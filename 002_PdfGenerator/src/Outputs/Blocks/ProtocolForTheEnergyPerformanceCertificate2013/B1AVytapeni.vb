@@ -17,7 +17,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtocolForTheEnergyPerformanceCertificate
         End Sub
         Private Sub addTable(ByVal D As Dataa.Data)
             Dim T As THeader
-            Table = New Table
+            __Table = New Table
             Table.rowsMin = 3
 
 

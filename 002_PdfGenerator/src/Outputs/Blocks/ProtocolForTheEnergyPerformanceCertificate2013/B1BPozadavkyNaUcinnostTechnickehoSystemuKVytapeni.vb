@@ -21,7 +21,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtocolForTheEnergyPerformanceCertificate
         End Sub
         Private Sub addTable(ByVal D As Dataa.Data)
             Dim T As THeader
-            Table = New Table
+            __Table = New Table
             T = New THeader
             ' The widths add up to 481 pt, like the other tables of this protocol. The body
             ' repeats this list, and the two must stay equal.

@@ -35,7 +35,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2013
 
         Private Sub addTable(D As Data)
 
-            Table = New Table()
+            __Table = New Table()
 
             'HEADER
             Dim h As New THeader()
@@ -251,7 +251,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2013
 
         Private Sub addTable(D As Data)
 
-            Table = New Table()
+            __Table = New Table()
 
             'HEADER
             Dim h As New THeader()

@@ -11,7 +11,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2013
 ''' can use its own column layout.
 ''' </summary>
 Public Class DoporucenaOpatreni
-    Inherits BlockSource.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
     ''' <summary>
     ''' init can run more than once on the same block. The heading list is cleared first so it is

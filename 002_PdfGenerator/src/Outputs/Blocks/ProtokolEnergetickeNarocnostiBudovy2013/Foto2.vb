@@ -18,7 +18,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2013
         End Sub
 
         Private Sub addTable(ByVal D As Data)
-            Table = New Contents.Tables.Table
+            __Table = New Contents.Tables.Table
 
             Dim H As New Contents.Tables.THeader
 
@@ -226,7 +226,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2013
         End Sub
 
         Private Sub addTable(ByVal D As Data)
-            Table = New Contents.Tables.Table
+            __Table = New Contents.Tables.Table
 
             Dim H As New Contents.Tables.THeader
 

@@ -10,7 +10,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
     ''' heading.
     ''' </summary>
     Public Class A_IdentifikacniUdaje_0_Nadpis
-        Inherits PdfGenerator.Block
+        Inherits PdfGenerator.Outputs.Blocks.Block
 
 #Region "Block"
 

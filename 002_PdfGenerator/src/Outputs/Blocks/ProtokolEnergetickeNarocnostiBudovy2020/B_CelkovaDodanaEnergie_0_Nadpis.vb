@@ -10,7 +10,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
     ''' rows are not added here.
     ''' </summary>
     Public Class B_CelkovaDodanaEnergie_0_Nadpis
-        Inherits PdfGenerator.Block
+        Inherits PdfGenerator.Outputs.Blocks.Block
 
 #Region "Block"
 

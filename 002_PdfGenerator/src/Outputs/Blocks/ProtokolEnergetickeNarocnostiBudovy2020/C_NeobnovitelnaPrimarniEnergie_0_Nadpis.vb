@@ -9,7 +9,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
     ''' table. Data rows are not added here.
     ''' </summary>
     Public Class C_NeobnovitelnaPrimarniEnergie_0_Nadpis
-        Inherits PdfGenerator.Block
+        Inherits PdfGenerator.Outputs.Blocks.Block
 
 #Region "Block"
 

@@ -10,7 +10,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
     ''' heading.
     ''' </summary>
     Public Class D_RocniPrubehDodaneEnergie_0_Nadpis
-        Inherits PdfGenerator.Block
+        Inherits PdfGenerator.Outputs.Blocks.Block
 
 #Region "Block"
 

@@ -1,7 +1,7 @@
 Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
 
 Partial Public Class F_ObalkaBudovy_1_StenyVnejsi
-    Inherits PdfGenerator.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
 
     ''' <summary>
@@ -92,7 +92,7 @@ End Class
 
 
 Partial Public Class D_RocniPrubehDodaneEnergie_1a_BilanceDleEnergonositelu
-    Inherits PdfGenerator.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
 
     Public Overrides Sub init(ByVal D As PdfGenerator.Dataa.Data)
@@ -238,7 +238,7 @@ Partial Public Class D_RocniPrubehDodaneEnergie_1a_BilanceDleEnergonositelu
 End Class
 
 Partial Public Class G_TechnickeSystemyBudovy_1a_VytapeniNadpis
-    Inherits PdfGenerator.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
 
     ''' <summary>
@@ -280,7 +280,7 @@ Partial Public Class G_TechnickeSystemyBudovy_1a_VytapeniNadpis
 End Class
 
 Partial Public Class G_TechnickeSystemyBudovy_2a_ChlazeniNadpis
-    Inherits PdfGenerator.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
 
     Public Overrides Sub init(ByVal D As PdfGenerator.Dataa.Data)
@@ -309,7 +309,7 @@ Partial Public Class G_TechnickeSystemyBudovy_2a_ChlazeniNadpis
 End Class
 
 Partial Public Class G_TechnickeSystemyBudovy_5a_PripravaTepleVodyNadpis
-    Inherits PdfGenerator.Block
+    Inherits PdfGenerator.Outputs.Blocks.Block
 
 
     ''' <summary>

@@ -13,14 +13,14 @@ Public Class G_TechnickeSystemyBudovy_4_UpravaVlhkosti
 
   '* [Methods] ______________________________________________________________
   Public Overrides Sub init(D As Data)
-    Me._Paragraphs.Clear()
+    Me.__Paragraphs.Clear()
 
     addHeading()
     addTable(D)
   End Sub
 
   Private Sub addHeading()
-    Me._Heading = New Table()
+    Me.__Heading = New Table()
 
     '* Header
     Dim th As New THeader()
@@ -34,11 +34,11 @@ Public Class G_TechnickeSystemyBudovy_4_UpravaVlhkosti
     ' Outer border only, at 1.3, thicker than the 0.3 lines used in the table.
     th.addTGrid("TYPE_OUTER", 1.3F, New ColorGrid("#5B5C5C"))
 
-    Me._Heading.addTHeader(th)
+    Me.__Heading.addTHeader(th)
   End Sub
 
   Private Sub addTable(D As Data)
-    Me._Table = New Table()
+    Me.__Table = New Table()
 
     '----------------------------------------------------------------------------------------------
     '* Header
@@ -90,7 +90,7 @@ Public Class G_TechnickeSystemyBudovy_4_UpravaVlhkosti
     th.addTGrid("TYPE_INNER", 0.3F, New ColorGrid("#5B5C5C"))
     th.addTGrid("TYPE_OUTER", 0.3F, New ColorGrid("#5B5C5C"))
 
-    Me._Table.addTHeader(th)
+    Me.__Table.addTHeader(th)
 
     '----------------------------------------------------------------------------------------------
     '* Data
@@ -144,7 +144,7 @@ Public Class G_TechnickeSystemyBudovy_4_UpravaVlhkosti
 
     End With
 
-    Me._Table.addTBody(tb)
+    Me.__Table.addTBody(tb)
 
   End Sub
 End Class

@@ -17,12 +17,12 @@ Public Class G_TechnickeSystemyBudovy_5b_PripravaTepleVodyUvnitr
 
   '* [Methods] ______________________________________________________________
   Public Overrides Sub init(D As Data)
-    Me._Paragraphs.Clear()
+    Me.__Paragraphs.Clear()
     addTable(D)
   End Sub
 
   Private Sub addTable(D As Data)
-    Me._Table = New Table()
+    Me.__Table = New Table()
 
     '----------------------------------------------------------------------------------------------
     '* Header
@@ -75,7 +75,7 @@ Public Class G_TechnickeSystemyBudovy_5b_PripravaTepleVodyUvnitr
     th.addTGrid("TYPE_INNER", 0.3F, New ColorGrid("#5B5C5C"))
     th.addTGrid("TYPE_OUTER", 0.3F, New ColorGrid("#5B5C5C"))
 
-    Me._Table.addTHeader(th)
+    Me.__Table.addTHeader(th)
 
     '----------------------------------------------------------------------------------------------
     '* Data
@@ -133,7 +133,7 @@ Public Class G_TechnickeSystemyBudovy_5b_PripravaTepleVodyUvnitr
 
     End With
 
-    Me._Table.addTBody(tb)
+    Me.__Table.addTBody(tb)
 
   End Sub
 End Class

@@ -119,7 +119,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
                 ' Each unit takes two rows. Cells with MergeRows(2) fill both rows. Each of the
                 ' other cells holds the first value of a pair, and its second value goes in the
                 ' row below.
-                Call b.addTRow(New TextSize(8), New AlignHorizontal("center"), 20.0)
+                Call b.addTRow(New TextSize(8), New AlignHorizontal("center"), 20.0F)
                 Call b.addTCell(New Paragraph(D.Value(i, 1), New AlignHorizontal("center")), New AlignVertical("middle"), New MergeRows(2))
                 Call b.addTCell(New TextBox(D.Value(i, 2), New AlignHorizontal("left")), New AlignVertical("middle"), New MergeRows(2))
                 ' A fuel text of 30 characters or more drops to size 6 and top alignment, so it

@@ -63,7 +63,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
                     .addTCell(New PdfGenerator.Contents.Paragraph(D.Value(i, 5)), New PdfGenerator.Properties.AlignVertical("middle"))
                     .addTCell(New PdfGenerator.Contents.Paragraph(D.Value(i, 6)), New PdfGenerator.Properties.AlignVertical("middle"))
                     ' Value 8 is not printed. It only sets the text colour of the bold value 7.
-                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 7) + "</b>"), New PdfGenerator.Properties.ColorFore(D.Value(i, 8)))
+                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 7) + "</b>", New PdfGenerator.Properties.ColorFore(D.Value(i, 8))))
                 Next
                 .addTGrid("TYPE_INNER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))
                 .addTGrid("TYPE_OUTER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))

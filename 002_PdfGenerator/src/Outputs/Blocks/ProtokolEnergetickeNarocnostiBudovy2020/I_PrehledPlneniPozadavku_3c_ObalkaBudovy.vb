@@ -66,7 +66,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
                     .addTCell(New PdfGenerator.Contents.Paragraph(D.Value(i, 3)), New PdfGenerator.Properties.AlignVertical("middle"))
                     ' Value 5 is not shown. It sets the text colour of the bold value 4, so every
                     ' row of D needs at least five values.
-                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 4) + "</b>"), New PdfGenerator.Properties.ColorFore(D.Value(i, 5)))
+                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 4) + "</b>", New PdfGenerator.Properties.ColorFore(D.Value(i, 5))))
                 Next
                 .addTGrid("TYPE_INNER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))
                 .addTGrid("TYPE_OUTER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))

@@ -69,7 +69,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolEnergetickeNarocnostiBudovy2020
                     .addTCell(New PdfGenerator.Contents.Paragraph(D.Value(i, 3)), New PdfGenerator.Properties.AlignVertical("middle"))
                     ' Value 5 is used only as the foreground colour of the bold value 4. Each row
                     ' therefore needs five values even though four are shown.
-                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 4) + "</b>"), New PdfGenerator.Properties.ColorFore(D.Value(i, 5)))
+                    .addTCell(New PdfGenerator.Contents.Paragraph("<b>" + D.Value(i, 4) + "</b>", New PdfGenerator.Properties.ColorFore(D.Value(i, 5))))
                 Next
                 .addTGrid("TYPE_INNER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))
                 .addTGrid("TYPE_OUTER", 0.3, New PdfGenerator.Properties.ColorGrid("#5B5C5C"))
