@@ -32,8 +32,6 @@ Public Class Host
         Dim QP As New QPInterface
         Dim library As New DebenuPDFLibraryDLL0914.PDFLibrary("DebenuPDFLibraryDLL0914.dll")
         GetType(QPInterface).GetField("QP", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(QP, library)
-        library.SetInformation(1, "Drasavio software")
-        library.SetInformation(2, "Průkaz energetické náročnosti budovy")
         library.SetPageSize("A4")
         library.SetOrigin(1)
         Dim loader As String = If(font = "CALIBRI", "loadFontsCalibri", "loadFontsArial")
