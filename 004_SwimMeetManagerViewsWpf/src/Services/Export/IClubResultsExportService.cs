@@ -5,7 +5,6 @@ namespace SwimMeetManager.Views.Wpf.Services.Export {
     /// Saves a club's competition results to a file, using data already prepared in the export view
     /// model.
     /// </summary>
-    public interface IClubResultsExportService {
-        void ExportToFile( ExportClubResultsViewModel viewModel );
+    public interface IClubResultsExportService : IExportService<ExportClubResultsViewModel> {
     }
 }

@@ -4,7 +4,6 @@ namespace SwimMeetManager.Views.Wpf.Services.Export {
     /// <summary>
     /// Saves a club's start list to a file, using data already prepared in the export view model.
     /// </summary>
-    public interface IClubStartListExportService {
-        void ExportToFile(ExportClubStartListViewModel viewModel );
+    public interface IClubStartListExportService : IExportService<ExportClubStartListViewModel> {
     }
 }

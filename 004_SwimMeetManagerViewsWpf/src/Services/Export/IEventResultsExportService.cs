@@ -5,7 +5,6 @@ namespace SwimMeetManager.Views.Wpf.Services.Export {
     /// Saves results for competition events to a file, using data already prepared in the export
     /// view model.
     /// </summary>
-    public interface IEventResultsExportService {
-        void ExportToFile( ExportEventResultsViewModel viewModel );
+    public interface IEventResultsExportService : IExportService<ExportEventResultsViewModel> {
     }
 }

@@ -14,7 +14,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Export
         /// The service is reached through .Value only when the export command runs, not when the
         /// dialog is built.
         /// </summary>
-        private Lazy<IExportService<ExportClubPointsViewModel>> ExportService { get; } = new Lazy<IExportService<ExportClubPointsViewModel>>();
+        private Core.Data.Lazy<IExportService<ExportClubPointsViewModel>> ExportService { get; } = new Core.Data.Lazy<IExportService<ExportClubPointsViewModel>>();
 
         public ObservableCollection<ClubPointsItemViewModel> ClubPoints { get; } = new();
 

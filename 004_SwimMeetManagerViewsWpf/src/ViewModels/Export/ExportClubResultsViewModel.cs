@@ -11,7 +11,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Export
 {
     public class ExportClubResultsViewModel: ViewModelBase
     {
-        private Lazy<IExportService<ExportClubResultsViewModel>> ExportService { get; } = new Lazy<IExportService<ExportClubResultsViewModel>>();
+        private Core.Data.Lazy<IExportService<ExportClubResultsViewModel>> ExportService { get; } = new Core.Data.Lazy<IExportService<ExportClubResultsViewModel>>();
 
         public ObservableCollection<string> Regions { get; } = new();
         public ObservableCollection<ClubItemViewModel> Clubs { get; } = new();

@@ -10,7 +10,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Export
 {
     public class ExportClubStartListViewModel: ViewModelBase
     {
-        private Lazy<IExportService<ExportClubStartListViewModel>> ExportService { get; } = new Lazy<IExportService<ExportClubStartListViewModel>>();
+        private Core.Data.Lazy<IExportService<ExportClubStartListViewModel>> ExportService { get; } = new Core.Data.Lazy<IExportService<ExportClubStartListViewModel>>();
 
         public ObservableCollection<string> Regions { get; } = new();
         public ObservableCollection<ClubItemViewModel> Clubs { get; } = new();

@@ -6,6 +6,7 @@ using Microsoft.Web.WebView2.Wpf;
 using SwimMeetManager.Core.Data;
 using SwimMeetManager.Views.Wpf.Services;
 using SwimMeetManager.Views.Wpf.Views;
+using JsonSerializer = System.Text.Json.JsonSerializer;
 using MessageBox = System.Windows.MessageBox;
 using Timer = System.Timers.Timer;
 
@@ -31,9 +32,9 @@ public class OnlineResultsViewModel : ViewModelBase
     public event EventHandler<EventArgs>? Connected;
     public event EventHandler<EventArgs>? Disconnected;
 
-    private Lazy<IHeatService> HeatService { get; } = new();
-    private Lazy<IOnlineResultsService> ResultsService { get; } = new();
-    private Lazy<IDialogService> DialogService { get; } = new();
+    private Core.Data.Lazy<IHeatService> HeatService { get; } = new();
+    private Core.Data.Lazy<IOnlineResultsService> ResultsService { get; } = new();
+    private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
 
     public ObservableCollection<Result> Lanes { get; } = [];
     public ObservableCollection<string> Ports { get; } = [];

@@ -6,7 +6,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Other;
 /// </summary>
 public class ClubsCounterViewModel : ViewModelBase
 {
-    private Lazy<IDialogService> DialogService { get; } = new();
+    private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
 
     public ObservableCollection<ClubCounterViewModel> Clubs { get; } = [];
     public ObservableCollection<string> Countries { get; } = [];

@@ -2,7 +2,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Other;
 
 public class DistancesViewModel : ViewModelBase
 {
-    private Lazy<IDialogService> DialogService { get; } = new();
+    private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
 
     public ObservableCollection<DistanceViewModel> Distances { get; } = [];
 

@@ -1,9 +1,5 @@
-using SwimMeetManager.Views.Wpf.Database;
-using SwimMeetManager.Views.Wpf.Database.Converters;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
-using SwimMeetManager.Views.Wpf.Managers;
-using SwimMeetManager.Views.Wpf.Models;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
 using System.Collections.ObjectModel;
 using System.Windows.Data;

@@ -1,0 +1,8 @@
+namespace SwimMeetManager.Views.Wpf.Enums;
+
+public enum Alignment
+{
+    Left,
+    Center,
+    Right
+}

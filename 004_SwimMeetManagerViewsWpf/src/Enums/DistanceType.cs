@@ -1,0 +1,7 @@
+namespace SwimMeetManager.Views.Wpf.Enums;
+
+public enum DistanceType
+{
+    Individual,
+    Relay
+}

@@ -1,0 +1,8 @@
+namespace SwimMeetManager.Views.Wpf.Enums;
+
+public enum EventType
+{
+    Heat,
+    Semifinal,
+    Final
+}

@@ -1,0 +1,8 @@
+namespace SwimMeetManager.Views.Wpf.Enums;
+
+public enum Gender
+{
+    Male,
+    Female,
+    Mix
+}

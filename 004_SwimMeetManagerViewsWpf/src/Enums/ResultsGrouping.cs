@@ -1,0 +1,9 @@
+namespace SwimMeetManager.Views.Wpf.Enums;
+
+public enum ResultsGrouping
+{
+    All,
+    ByCategory,
+    ByHeat,
+    ByYear
+}
