@@ -1,7 +1,0 @@
-namespace SwimMeetManager.Views.Wpf.Enums;
-
-public enum DistanceType
-{
-    Individual,
-    Relay
-}

@@ -1,8 +1,0 @@
-namespace SwimMeetManager.Views.Wpf.Enums;
-
-public enum Gender
-{
-    Male,
-    Female,
-    Mix
-}

@@ -1,9 +1,0 @@
-namespace SwimMeetManager.Views.Wpf.Enums;
-
-public enum ResultsGrouping
-{
-    All,
-    ByCategory,
-    ByHeat,
-    ByYear
-}
