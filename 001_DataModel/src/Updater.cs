@@ -10,7 +10,7 @@ public class Updater
     public event DownloadProgressChangedEventHandler DownloadProgressChanged;
     public event AsyncCompletedEventHandler DownloadFileCompleted;
 
-    public async Task<string> DownloadUpdatorAsync(RalteVik.Models.VersionUpdateData data, CancellationToken token)
+    public async Task<string> DownloadUpdatorAsync(global::RalteVik.RestApi.Models.VersionUpdateData data, CancellationToken token)
     {
         if (data == null || data.FileName == null || data.UpdateFileUrl == null)
         {

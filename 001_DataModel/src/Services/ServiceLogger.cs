@@ -1,5 +1,7 @@
 using RalteVik.RestApi;
-using RalteVik.RestApi.Models;
+using DataModel.RalteVik.Models;
+using SwimMeetManager.Core;
+using SwimMeetManager.Core.Services;
 using System;
 using System.Threading;
 using System.Threading.Tasks;
@@ -10,7 +12,7 @@ namespace DataModel.Services
 	/// Sends log messages to the remote service only for licensed release builds; logging never
 	/// throws to the caller.
 	/// </summary>
-	public class ServiceLogger
+	public class ServiceLogger : IServiceLogger
 	{
 		private readonly LicenseManager licenseManager;
 
@@ -58,7 +60,7 @@ namespace DataModel.Services
 				// send.
 				if (CanLog())
 				{
-					var log = new LogEntry(message, ProductVersion, DateTime.Now, SystemVersion, licenseManager.LicenseName, licenseManager.LicenseId);
+					var log = new LogEntry { Message = message, ProductVersion = ProductVersion, SystemDate = DateTime.Now, SystemVersion = SystemVersion, UserName = licenseManager.LicenseName, LicenseId = licenseManager.LicenseId };
 					// A fresh token is never cancelled, so the send runs until the client returns
 					// or fails.
 					await logAction.Invoke(log, new CancellationToken());
