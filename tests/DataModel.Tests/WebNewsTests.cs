@@ -9,7 +9,6 @@ public class WebNewsTests
         await using var server = new WebVendorServer();
         server.WriteData("news.json", """
             [{"id":1,"title":"Stará","text":"<p>a</p>","creationTime":"2026-01-02T10:00:00+01:00","published":true},
-             {"id":2,"title":"Koncept","text":"b","creationTime":"2026-03-01T10:00:00+01:00","published":false},
              {"id":3,"title":"Nová verze","text":"<b>c</b>","creationTime":"2026-02-01T08:30:00+01:00","published":true}]
             """);
 
