@@ -1,6 +1,9 @@
 using DataModel.Extensions;
 using DataModel.Services;
+using DataModel.Localizations;
 using DataModel.Stream;
+using DataModel.Stream.Import;
+using SwimMeetManager.Core;
 
 namespace DataModel.Tests;
 
@@ -44,13 +47,17 @@ public class EntriesTests
     public void Withdrawals_withdraw_entries_and_lower_the_fee()
     {
         var context = CompetitionFile.Open();
-        var list = Deregistrations("Z-42", ("400", 1, "100 V"));
+        var path = Path.Combine(Directory.CreateTempSubdirectory("datamodel-tests").FullName, "odhlasky.csv");
+        File.WriteAllLines(path, ["Z-42", "Velká cena", "Plzeň", "04.05.2024", "400;ČERNÁ;Jana;2010;SKB;Z;1;100 V;01.05.2024"], context.DefaultEncoding);
+        var list = new DeregistrationsReader(Repository.Resolve<Settings>(), new LocalizationManager(), context).LoadDeregistrations(path);
 
         new DeregistrationService(context).Deregistrate(list);
 
         Assert.True(context.IndividualEntries.Find(104)!.Withdrawn);
         Assert.True(context.Competitors.Find(4)!.Withdrawn);
-        Assert.Equal(LoadResultType.Update, Assert.Single(list.Messages).Code);
+        var message = Assert.Single(list.Messages);
+        Assert.Equal(LoadResultType.Update, message.Code);
+        Assert.Contains("Jana Černá (SKB)", message.Description);
         // Jana is no longer counted: 100 + 50 + 2 * 80 + 200.
         Assert.Equal(510, context.Clubs.Find(2)!.CalcFee());
     }
