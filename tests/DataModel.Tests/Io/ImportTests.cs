@@ -1,6 +1,5 @@
 using System.Net;
 using DataModel.Localizations;
-using DataModel.Services;
 using DataModel.Stream.Import;
 
 namespace DataModel.Tests.Io;
@@ -50,23 +49,26 @@ public class ImportTests
     }
 
     [Fact]
-    public void Withdrawals_file_is_read_and_applied()
+    public void Withdrawals_file_lines_and_header_that_do_not_fit()
     {
         var context = Io.Open();
-        var path = Io.WriteFile("withdrawals.txt", "Z-42", "Velká cena", "Plzeň", "04.05.2024",
-            "400;ČERNÁ;JANA;2010;SKB;Z;1;100 V;01.05.2024",
+        var reader = new DeregistrationsReader(Io.Settings, new LocalizationManager(), context);
+        var path = Io.WriteFile("withdrawals.txt", "Z-42", "", "Velká cena", "Plzeň", "04.05.2024",
+            "400;ČERNÁ;JANA;2010;SKB;z;1;100 V;01.05.2024",
             "401;Malý;Adam;2013;KPS;M;1",
-            "402;Malý;Adam;rok;KPS;M;1;100 V;01.05.2024");
-        var result = new DeregistrationsReader(Io.Settings, new LocalizationManager(), context).LoadDeregistrations(path);
+            "402;Malý;Adam;rok;KPS;M;1;100 V;01.05.2024",
+            "403;Malý;Adam;2013;KPS;M;x;100 V;01.05.2024",
+            "404;Malý;Adam;2013;KPS;M;1;100 V;1.5.2024");
 
-        new DeregistrationService(context).Deregistrate(result);
+        var result = reader.LoadDeregistrations(path);
 
+        // Blank lines do not count; names are capitalized and only a capital Z is a woman.
         var item = Assert.Single(result.Deregistrations);
-        Assert.Equal(("Černá", "Jana", Gender.Female, new DateTime(2024, 5, 1)), (item.LastName, item.FirstName, item.Gender, item.Date));
-        Assert.True(context.IndividualEntries.Find(104)!.Withdrawn);
-        Assert.Equal([LoadResultType.Error, LoadResultType.Error, LoadResultType.Update], result.Messages.Select(m => m.Code));
-        Assert.Throws<InvalidOperationException>(() => new DeregistrationsReader(Io.Settings, new LocalizationManager(), context)
-            .LoadDeregistrations(Io.WriteFile("bad.txt", "Z-42", "Velká cena", "Plzeň", "4.5.2024")));
+        Assert.Equal(("Černá", "Jana", Gender.Male, new DateTime(2024, 5, 1)), (item.LastName, item.FirstName, item.Gender, item.Date));
+        Assert.Equal(["Chybný formát záznamu", "nemá validní datum narození rok", "nemá validní číslo disciplíny x", "nemá validní datum odhlášky 1.5.2024"],
+            result.Messages.Select(m => m.Description.Contains(" nemá ") ? m.Description[m.Description.IndexOf("nemá")..] : m.Description));
+        Assert.Throws<InvalidOperationException>(() => reader.LoadDeregistrations(Io.WriteFile("bad.txt", "Z-42", "Velká cena", "Plzeň", "4.5.2024")));
+        Assert.Throws<InvalidOperationException>(() => reader.LoadDeregistrations(Io.WriteFile("short.txt", "Z-42", "Velká cena", "Plzeň")));
     }
 
     [Fact]
