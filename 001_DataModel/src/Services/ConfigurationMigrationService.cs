@@ -78,7 +78,7 @@ public class ConfigurationMigrationService
             ResultClass2Name = GetAttributeValue(GetNode("ResultClass2Name"), "value"),
             ResultClass3Limit = GetAttributeAsInt(GetNode("ResultClass3Limit"), "value"),
             ResultClass3Name = GetAttributeValue(GetNode("ResultClass3Name"), "value"),
-            SelectAllCategories = GetAttributeAsBool(GetNode("MoveCursorToNextHeat"), "value"),
+            SelectAllCategories = GetAttributeAsBool(GetNode("SelectAllCategories"), "value"),
             TimeStamp = GetAttributeAsDateTime(GetNode("TimeStamp"), "value"),
             UpdateOption = this.GetAttributeAsEnum<UpdateOption>(GetNode("UpdateOption"), "value"),
             LastNewsDate = new DateTime(1970, 1, 1),
@@ -98,7 +98,7 @@ public class ConfigurationMigrationService
             Name = GetAttributeValue(item, "Name"),
             Length = GetAttributeAsInt(item, "Length"),
             SectionCount = GetAttributeAsInt(item, "SectionCount"),
-            UseDefaultSplitLength = GetAttributeAsBool(item, "UseDefaultSplitLength"),
+            UseDefaultSplitLength = GetAttributeAsBool(item, "UseDefault"),
             DistanceType = this.GetAttributeAsEnum<DistanceType>(item, "DistanceType"),
             SplitLength = GetAttributeAsInt(item, "SplitLength")
         });

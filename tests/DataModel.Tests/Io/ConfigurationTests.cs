@@ -1,0 +1,111 @@
+using DataModel.Configuration;
+using DataModel.Services;
+using SwimMeetManager.Core.Data;
+
+namespace DataModel.Tests.Io;
+
+public class ConfigurationTests
+{
+    [Fact]
+    public void Settings_and_lists_are_saved_and_read_as_json_in_the_app_data_folder()
+    {
+        var folder = Path.Combine(Io.TempFolder(), "SwimMeetManager");
+        var service = new ConfigurationService(new AppDataPath(folder));
+        Assert.False(service.ConfigurationExists);
+        // Nothing saved yet: defaults.
+        Assert.Empty(service.GetClubs());
+        Assert.NotNull(service.GetAppSettings().OnlineResultsSettings);
+
+        var settings = new AppSettings { BackupCount = 5, OmegaFolderPath = "/omega", ResultsSystemUrl = "http://127.0.0.1:5070", TimeStamp = new DateTime(2024, 5, 4), LastNewsDate = new DateTime(2024, 1, 1), UpdateOption = UpdateOption.Never };
+        service.SaveAppSettings(settings);
+        service.SaveDistances([new DistanceItem { Name = "100", Length = 100, SplitLength = 50, SectionCount = 1, UseDefaultSplitLength = true, DistanceType = DistanceType.Fina }]);
+        service.SaveStrokes([new StrokeItem { Name = "Volný způsob", ShortName = "VZ", CstvShortName = "V", StrokeType = StrokeType.Fina }]);
+        service.SaveDisqualifications([new DisqualificationItem { Id = 1, Rule = "SW 5.1", Reason = "Nedohmátnutí" }]);
+        service.SaveClubs([new ClubItem { ShortName = "KPS", Name = "Klub plaveckých sportů", WebId = 7 }]);
+        service.SaveRecords([new RecordsTableItem { Name = "junioři", PoolLength = 25, MenRecords = [new RecordItem { LastName = "Novák", Time = "00:55,10" }] }]);
+
+        Assert.True(service.ConfigurationExists);
+        Assert.Equal(["AppSettings.json", "Clubs.json", "Disqualifications.json", "Distances.json", "Records.json", "Strokes.json"], Directory.GetFiles(folder).Select(Path.GetFileName).Order());
+        var read = new ConfigurationService(new AppDataPath(folder));
+        var app = read.GetAppSettings();
+        Assert.Equal((5, "/omega", "http://127.0.0.1:5070", UpdateOption.Never), (app.BackupCount, app.OmegaFolderPath, app.ResultsSystemUrl, app.UpdateOption));
+        Assert.Equal((100, true), (read.GetDistances().Single().Length, read.GetDistances().Single().UseDefaultSplitLength));
+        Assert.Equal("V", read.GetStrokes().Single().CstvShortName);
+        Assert.Equal("SW 5.1", read.GetDisqualifications().Single().Rule);
+        Assert.Equal(7, read.GetClubs().Single().WebId);
+        Assert.Equal("00:55,10", read.GetRecords().Single().MenRecords.Single().Time);
+    }
+
+    [Fact]
+    public void Old_configuration_file_moves_into_the_json_files()
+    {
+        var folder = Io.TempFolder();
+        File.WriteAllText(Path.Combine(folder, "SweetManager.exe.config"), """
+            <?xml version="1.0" encoding="utf-8"?>
+            <configuration>
+              <configSections>
+                <section name="ApplicationSettings" type="DataModel.Configuration.ApplicationSection, DataModel" />
+              </configSections>
+              <appSettings>
+                <add key="BackupCount" value="3" />
+                <add key="LastCompatitionPath" value="C:\zavody\posledni.swm" />
+                <add key="MoveCursorToNextHeat" value="True" />
+                <add key="SelectAllCategories" value="False" />
+                <add key="UpdateOption" value="Notify" />
+                <add key="TimeStamp" value="2020-03-01" />
+              </appSettings>
+              <ApplicationSettings>
+                <Distances>
+                  <add Name="1500" Length="1500" SplitLength="100" SectionCount="1" UseDefault="true" DistanceType="Fina, Masters" />
+                </Distances>
+                <Strokes>
+                  <add Name="Motýlek" ShortName="M" CstvShortName="D" StrokeType="Fina" />
+                </Strokes>
+                <Disqualifications>
+                  <add Id="12" Rule="SW 8.2" Reason="Nesoulad" />
+                </Disqualifications>
+                <Clubs>
+                  <add WebId="7" ShortName="KPS" Name="Klub plaveckých sportů" WebUrl="kps.cz" Country="CZE" Region="P" />
+                </Clubs>
+                <Records>
+                  <add Id="1" Name="junioři" ShortName="JR" PoolLength="25" Print="true">
+                    <MenRecords>
+                      <add Id="2" FirstName="Jan" LastName="Novák" BirthYear="2007" Club="KPS" Place="Plzeň" Distance="100" Stroke="VZ" Time="55.1" Year="2023" />
+                    </MenRecords>
+                  </add>
+                </Records>
+              </ApplicationSettings>
+              <system.diagnostics />
+            </configuration>
+            """);
+        var appData = Path.Combine(folder, "AppData");
+        var service = new ConfigurationService(new AppDataPath(appData));
+        var current = Environment.CurrentDirectory;
+        try
+        {
+            Environment.CurrentDirectory = folder;
+            new ConfigurationMigrationService(service).MigrateConfiguration();
+        }
+        finally
+        {
+            Environment.CurrentDirectory = current;
+        }
+
+        var app = service.GetAppSettings();
+        Assert.Equal((3, @"C:\zavody\posledni.swm", true, false, UpdateOption.Notify, new DateTime(2020, 3, 1)),
+            (app.BackupCount, app.LastCompetitionPath, app.MoveCursorToNextHeat, app.SelectAllCategories, app.UpdateOption, app.TimeStamp));
+        var distance = service.GetDistances().Single();
+        Assert.Equal((1500, 100, true, DistanceType.Fina | DistanceType.Masters), (distance.Length, distance.SplitLength, distance.UseDefaultSplitLength, distance.DistanceType));
+        Assert.Equal(("M", "D"), (service.GetStrokes().Single().ShortName, service.GetStrokes().Single().CstvShortName));
+        Assert.Equal((12L, "Nesoulad"), (service.GetDisqualifications().Single().Id, service.GetDisqualifications().Single().Reason));
+        Assert.Equal(("kps.cz", 7, "P"), (service.GetClubs().Single().WebUrl, service.GetClubs().Single().WebId, service.GetClubs().Single().Region));
+        var records = service.GetRecords().Single();
+        Assert.Equal(("JR", 25, true), (records.ShortName, records.PoolLength, records.Print));
+        Assert.Equal(("Novák", "00:55,10", 2023), (records.MenRecords.Single().LastName, records.MenRecords.Single().Time, records.MenRecords.Single().Year));
+        // The moved sections leave the old file.
+        var old = File.ReadAllText(Path.Combine(folder, "SweetManager.exe.config"));
+        Assert.DoesNotContain("appSettings", old);
+        Assert.DoesNotContain("ApplicationSettings", old);
+        Assert.Contains("system.diagnostics", old);
+    }
+}
