@@ -1,0 +1,109 @@
+using DataModel;
+using LicenseManager = DataModel.LicenseManager;
+using DataModel.RalteVik;
+using DataModel.Services;
+using Microsoft.Kiota.Abstractions.Authentication;
+using Microsoft.Kiota.Http.HttpClientLibrary;
+using RalteVik.RestApi;
+using SwimMeetManager.Core;
+using SwimMeetManager.Views.Wpf.Services;
+using SwimMeetManager.Views.Wpf.ViewModels;
+using SwimMeetManager.Views.Wpf.Views;
+
+namespace SwimMeetManager.Views.Wpf;
+
+/// <summary>
+/// The program's start: registers the shared objects the screens resolve, loads the configuration
+/// (migrating an old one once), checks the licence and shows the main window.
+/// Command line: [competition file] [--web url of the vendor's web API].
+/// </summary>
+public partial class App : Application
+{
+    private const string DefaultWebUrl = "http://127.0.0.1:5090";
+
+    protected override async void OnStartup(StartupEventArgs e)
+    {
+        base.OnStartup(e);
+
+        try
+        {
+            var (competitionPath, webUrl) = ParseArguments(e.Args);
+            var licenseManager = Register(webUrl);
+            await licenseManager.InitAsync();
+
+            var window = new MainWindow();
+            MainWindow = window;
+            window.Show();
+
+            if (competitionPath != null)
+            {
+                window.ViewModel.OpenCompetition(competitionPath);
+            }
+        }
+        catch (Exception ex)
+        {
+            MessageBox.Show(ex.ToString(), "SwimMeetManager", MessageBoxButton.OK, MessageBoxImage.Error);
+            Shutdown(1);
+        }
+    }
+
+    private static (string? CompetitionPath, string WebUrl) ParseArguments(string[] args)
+    {
+        string? competitionPath = null;
+        var webUrl = DefaultWebUrl;
+        for (var i = 0; i < args.Length; i++)
+        {
+            if (args[i] == "--web" && i + 1 < args.Length)
+            {
+                webUrl = args[++i];
+            }
+            else
+            {
+                competitionPath = args[i];
+            }
+        }
+
+        return (competitionPath, webUrl.TrimEnd('/'));
+    }
+
+    private static LicenseManager Register(string webUrl)
+    {
+        var appDataPath = new AppDataPath(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SwimMeetManager"));
+        var configurationService = new ConfigurationService(appDataPath);
+        var settings = LoadSettings(configurationService);
+        settings.Web = webUrl;
+        settings.AssemblyVersion = ThisAssembly.AssemblyVersion;
+
+        Repository.Register(appDataPath);
+        Repository.Register(configurationService);
+        Repository.Register(settings);
+        Repository.Register(new DataContext());
+        Repository.Register<IDialogService>(new DialogService());
+        Repository.Register(new TempFileService(settings));
+
+        var client = new RalteVikClient(new HttpClientRequestAdapter(new AnonymousAuthenticationProvider()) { BaseUrl = webUrl });
+        IRestApiClient restApiClient = new RestApiClient(new Uri(webUrl + "/"));
+        var licenseManager = new LicenseManager(client);
+        Repository.Register(client);
+        Repository.Register(restApiClient);
+        Repository.Register(licenseManager);
+        Repository.Register(new Updater());
+        Repository.Register<IServiceLogger>(new ServiceLogger(settings, new SystemVersionInfo(), licenseManager, restApiClient));
+
+        return licenseManager;
+    }
+
+    /// <summary>
+    /// The first start after an older version moves its configuration file into the JSON files
+    /// (the configuration folder does not exist yet); later starts read the JSON files.
+    /// </summary>
+    private static Settings LoadSettings(ConfigurationService configurationService)
+    {
+        if (!configurationService.ConfigurationExists)
+        {
+            new ConfigurationMigrationService(configurationService).MigrateConfiguration();
+        }
+
+        return new Settings { App = configurationService.GetAppSettings() };
+    }
+}
