@@ -1,5 +1,6 @@
 using DataModel;
 using LicenseManager = DataModel.LicenseManager;
+using DataModel.Localizations;
 using DataModel.RalteVik;
 using DataModel.Services;
 using Microsoft.Kiota.Abstractions.Authentication;
@@ -80,6 +81,7 @@ public partial class App : Application
         Repository.Register(new DataContext());
         Repository.Register<IDialogService>(new DialogService());
         Repository.Register(new TempFileService(settings));
+        Repository.Register<ILocalizationManager>(new LocalizationManager());
 
         var client = new RalteVikClient(new HttpClientRequestAdapter(new AnonymousAuthenticationProvider()) { BaseUrl = webUrl });
         IRestApiClient restApiClient = new RestApiClient(new Uri(webUrl + "/"));
@@ -104,6 +106,26 @@ public partial class App : Application
             new ConfigurationMigrationService(configurationService).MigrateConfiguration();
         }
 
-        return new Settings { App = configurationService.GetAppSettings() };
+        var settings = new Settings { App = configurationService.GetAppSettings() };
+        settings.Distances.AddRange(configurationService.GetDistances()
+            .Select(x => new Distance(x.Name, x.Length, x.SplitLength, x.UseDefaultSplitLength, x.DistanceType, x.SectionCount)));
+        settings.Strokes.AddRange(configurationService.GetStrokes()
+            .Select(x => new Stroke(x.Name, x.ShortName, x.CstvShortName, x.StrokeType)));
+        settings.Disqualifications.AddRange(configurationService.GetDisqualifications()
+            .Select(x => new Disqualification(x.Rule, x.Reason)));
+        settings.Clubs.AddRange(configurationService.GetClubs().Select(x => new ClubCounter
+        {
+            ShortName = x.ShortName,
+            WebId = x.WebId,
+            Name = x.Name,
+            Person = x.Person,
+            Address = x.Address,
+            Phone = x.Phone,
+            Email = x.Email,
+            Web = x.WebUrl,
+            Country = x.Country,
+            Region = x.Region
+        }));
+        return settings;
     }
 }
