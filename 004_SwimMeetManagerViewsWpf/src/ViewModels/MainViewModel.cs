@@ -39,6 +39,7 @@ public partial class MainViewModel : ViewModelBase
             IsCompetitionOpen = true;
             Title = $"SwimMeetManager - {Context.Value.Competition.Title}";
             Settings.Value.App.LastCompetitionPath = path;
+            RefreshEvents();
         }
         catch (Exception ex)
         {

@@ -262,7 +262,7 @@ public class EventTabViewModel : PropertyChangedNotification
         var eventItem = (EventParentItemViewModel)item;
         // Mix shows parent races of every gender; the relay count must always match the chosen
         // distance's.
-        return (Gender == Gender.Mix || eventItem.Gender == Gender) && eventItem.RelayCount == Distance!.RelayCount;
+        return (Gender == Gender.Mix || eventItem.Gender == Gender) && eventItem.RelayCount == Distance?.RelayCount;
     }
 
     private bool FilterCategories(object item)
