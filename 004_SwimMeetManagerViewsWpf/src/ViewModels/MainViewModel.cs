@@ -18,6 +18,7 @@ public partial class MainViewModel : ViewModelBase
     {
         OpenCompetitionCommand = new RelayCommand(_ => OpenCompetition());
         ExitCommand = new RelayCommand(_ => Application.Current.Shutdown());
+        StartEditors();
     }
 
     public RelayCommand OpenCompetitionCommand { get; }
