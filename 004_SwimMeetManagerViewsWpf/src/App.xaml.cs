@@ -35,11 +35,18 @@ public partial class App : Application
             var window = new MainWindow();
             MainWindow = window;
             window.Show();
+            DispatcherUnhandledException += (_, args) =>
+            {
+                args.Handled = true;
+                window.ViewModel.ReportError(args.Exception);
+            };
 
             if (competitionPath != null)
             {
                 window.ViewModel.OpenCompetition(competitionPath);
             }
+
+            await window.ViewModel.OpenWebNewsAsync(true);
         }
         catch (Exception ex)
         {
