@@ -48,6 +48,7 @@ public class ConfigurationMigrationService
         {
             return new AppSettings
             {
+                TimeStamp = DateTime.Today,
                 LastNewsDate = new DateTime(1970, 1, 1),
                 ShowWebNews = true,
                 OnlineResultsSettings = new OnlineResultsSettings()

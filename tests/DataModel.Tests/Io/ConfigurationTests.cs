@@ -80,16 +80,7 @@ public class ConfigurationTests
             """);
         var appData = Path.Combine(folder, "AppData");
         var service = new ConfigurationService(new AppDataPath(appData));
-        var current = Environment.CurrentDirectory;
-        try
-        {
-            Environment.CurrentDirectory = folder;
-            new ConfigurationMigrationService(service).MigrateConfiguration();
-        }
-        finally
-        {
-            Environment.CurrentDirectory = current;
-        }
+        Migrate(folder, service);
 
         var app = service.GetAppSettings();
         Assert.Equal((3, @"C:\zavody\posledni.swm", true, false, UpdateOption.Notify, new DateTime(2020, 3, 1)),
@@ -107,5 +98,27 @@ public class ConfigurationTests
         Assert.DoesNotContain("appSettings", old);
         Assert.DoesNotContain("ApplicationSettings", old);
         Assert.Contains("system.diagnostics", old);
+
+        // Without an old file the settings start from today (a date JSON can write in any time zone).
+        var fresh = new ConfigurationService(new AppDataPath(Path.Combine(Io.TempFolder(), "AppData")));
+        Migrate(Io.TempFolder(), fresh);
+        Assert.Equal((DateTime.Today, new DateTime(1970, 1, 1), true), (fresh.GetAppSettings().TimeStamp, fresh.GetAppSettings().LastNewsDate, fresh.GetAppSettings().ShowWebNews));
+    }
+
+    /// <summary>
+    /// Runs the migration with the folder as the current directory, where it looks for the old file.
+    /// </summary>
+    private static void Migrate(string folder, ConfigurationService service)
+    {
+        var current = Environment.CurrentDirectory;
+        try
+        {
+            Environment.CurrentDirectory = folder;
+            new ConfigurationMigrationService(service).MigrateConfiguration();
+        }
+        finally
+        {
+            Environment.CurrentDirectory = current;
+        }
     }
 }
