@@ -94,7 +94,7 @@ public class ImportTests
         Assert.Equal("Černá", Assert.Single(table.WomenRecords).LastName);
 
         using var listener = new HttpListener();
-        var url = $"http://127.0.0.1:{FreePort()}/records/";
+        var url = $"http://127.0.0.1:{Io.FreePort()}/records/";
         listener.Prefixes.Add(url);
         listener.Start();
         var serving = Task.Run(async () =>
@@ -139,14 +139,5 @@ public class ImportTests
         Assert.Equal(["Novák", "MALÝ", "KOS", "PÁV"], relay.Competitors.Select(c => c.LastName));
         Assert.Same(novak.Competitor, relay.Competitors[0]);
         Assert.Equal(5, context.Competitors.Count);
-    }
-
-    private static int FreePort()
-    {
-        var socket = new System.Net.Sockets.TcpListener(IPAddress.Loopback, 0);
-        socket.Start();
-        var port = ((IPEndPoint)socket.LocalEndpoint).Port;
-        socket.Stop();
-        return port;
     }
 }

@@ -34,6 +34,15 @@ public static class Io
         return path;
     }
 
+    public static int FreePort()
+    {
+        var socket = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+        socket.Start();
+        var port = ((System.Net.IPEndPoint)socket.LocalEndpoint).Port;
+        socket.Stop();
+        return port;
+    }
+
     public static string[] ReadLines(string path) => File.ReadAllLines(path, new DataContext().DefaultEncoding);
 }
 

@@ -47,12 +47,12 @@ public class ResultsSystemTests
     }
 
     [Fact]
-    public void Results_file_ranks_ties_and_keeps_ranks_when_clubs_are_left_out()
+    public async Task Results_file_ranks_ties_and_keeps_ranks_when_clubs_are_left_out()
     {
         var context = Io.Open();
-        context.Events.Find(1)!.EventStatus = EventStatus.Finished;
-        Repository.Register<IExportResultsClient>(new ExportResultsClient("http://127.0.0.1:9"));
-        Repository.Register<IDialogService>(new RecordingDialogs());
+        var dialogs = new RecordingDialogs();
+        Repository.Register<IExportResultsClient>(new ExportResultsClient($"http://127.0.0.1:{Io.FreePort()}"));
+        Repository.Register<IDialogService>(dialogs);
         Repository.Register<IServiceLogger>(new RecordingLogger());
         var path = Path.Combine(Io.TempFolder(), "results.txt");
 
@@ -65,5 +65,8 @@ public class ResultsSystemTests
         // A relay row has 29 split columns and four legs of four columns, the first leg named.
         Assert.Equal(15 + 29 + 16 + 1, rows[2].Length);
         Assert.Equal(["\"Dvořák\"", "\"Petr\"", "\"2011\"", "\"M\""], rows[2][44..48]);
+        // No results system listening: the user is told, nothing is logged as unexpected.
+        Assert.False(await new ISExporter("Z-42", "tajne").ExportToIS(null!, Encoding.UTF8));
+        Assert.StartsWith("error: Nepodařilo se spojit se systémem výsledků", Assert.Single(dialogs.Messages));
     }
 }
