@@ -17,8 +17,11 @@ public class ExportResultsClient : IExportResultsClient
 
     private readonly HttpClient httpClient;
 
+    /// <summary>
+    /// An empty or malformed address is reported when the client is used, not here.
+    /// </summary>
     public ExportResultsClient(string baseAddress)
-        : this(new HttpClient { BaseAddress = new Uri(baseAddress.TrimEnd('/') + "/") })
+        : this(new HttpClient { BaseAddress = Uri.TryCreate(baseAddress?.TrimEnd('/') + "/", UriKind.Absolute, out var uri) ? uri : null })
     {
     }
 
@@ -48,6 +51,11 @@ public class ExportResultsClient : IExportResultsClient
 
     private async Task<HttpResponseMessage> SendAsync(HttpRequestMessage request, string token)
     {
+        if (httpClient.BaseAddress is null)
+        {
+            throw new ExportResultsException("Adresa systému výsledků není v nastavení vyplněna.");
+        }
+
         request.Headers.Add(TokenHeader, token);
 
         HttpResponseMessage response;
