@@ -1,3 +1,5 @@
+using DataModel;
+
 namespace SwimMeetManager.Views.Wpf.ViewModels.Base;
 
 /// <summary>
@@ -5,4 +7,8 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Base;
 /// </summary>
 public abstract class PrintViewModel : ViewModelBase
 {
+    /// <summary>
+    /// The open competition.
+    /// </summary>
+    protected DataContext Context { get; } = new();
 }

@@ -1,0 +1,29 @@
+using DataModel;
+
+namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
+
+/// <summary>
+/// Print options for the individual points diplomas: one page for each of the first DiplomaCount
+/// competitors of the ranking.
+/// </summary>
+public class IndividualPointsDiplomaViewModel : PrintViewModel
+{
+    #region Bindings
+
+    public int DiplomaCount
+    {
+        get => GetValue(() => DiplomaCount);
+        set => SetValue(() => DiplomaCount, value);
+    }
+
+    /// <summary>
+    /// The scoring the points are counted by; the opener hands on the one chosen in the program.
+    /// </summary>
+    public PointsIndividualSettings Settings
+    {
+        get => GetValue(() => Settings);
+        set => SetValue(() => Settings, value);
+    }
+
+    #endregion
+}

@@ -1,0 +1,74 @@
+using System.Collections.ObjectModel;
+using DataModel;
+using DataModel.Serialization;
+using SwimMeetManager.Views.Wpf.ViewModels.Base;
+
+namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
+
+/// <summary>
+/// Print options for the list of referees. The list is edited on the screen and can be loaded
+/// from, and saved to, a referees file.
+/// </summary>
+public class RefereesViewModel : PrintViewModel
+{
+    public ObservableCollection<Referee> Referees { get; } = [];
+
+    private static readonly FileFilter RefereesFilter = new("Rozhodčí (*.csv)", "*.csv");
+
+    private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
+
+    public RefereesViewModel()
+    {
+        LoadCommand = new RelayCommand(_ => Load());
+        SaveCommand = new RelayCommand(_ => Save());
+    }
+
+    #region Bindings
+
+    public RelayCommand LoadCommand { get; }
+
+    public RelayCommand SaveCommand { get; }
+
+    public string Title
+    {
+        get => GetValue(() => Title);
+        set => SetValue(() => Title, value);
+    }
+
+    public bool PrintClub
+    {
+        get => GetValue(() => PrintClub);
+        set => SetValue(() => PrintClub, value);
+    }
+
+    public bool PrintQualification
+    {
+        get => GetValue(() => PrintQualification);
+        set => SetValue(() => PrintQualification, value);
+    }
+
+    #endregion
+
+    #region Private methods
+
+    private void Load()
+    {
+        var path = DialogService.Value.ShowOpenFile(RefereesFilter);
+
+        if (path is null)
+            return;
+
+        Referees.Clear();
+        new RefereeSerializer(Context).LoadFromFile(path).ForEach(Referees.Add);
+    }
+
+    private void Save()
+    {
+        var path = DialogService.Value.ShowSaveFile(RefereesFilter);
+
+        if (path is not null)
+            new RefereeSerializer(Context).SaveToFile(path, [.. Referees]);
+    }
+
+    #endregion
+}
