@@ -131,13 +131,6 @@ public enum UpdateOption
     Never = 2
 }
 
-public enum Align
-{
-    Left = 0,
-    Center = 1,
-    Right = 2
-}
-
 /// <summary>
 /// Codes of <see cref="LoadEntryLineResult"/>; the callers pass them as integers.
 /// </summary>

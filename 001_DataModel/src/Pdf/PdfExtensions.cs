@@ -18,7 +18,7 @@ namespace DataModel.Pdf
 
       cells.Add(cell);
 
-      var result = new PdfPRow(cells.ToArray(), row);
+      var result = new PdfPRow(cells.ToArray());
 
       return result;
     }

@@ -111,8 +111,9 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
             .SetColspan(table.ColumnsCount);
 
         table.AddCell(headerTitleCell);
-        // Each header row is kept whole rather than split across a page break.
-        table.Rows.Last().mayNotBreak = true;
+        // Each header row is kept whole rather than split across a page break (the port sets this
+        // per table: a row that fits on a page is moved whole to the next page).
+        table.SplitLate = true;
 
         var startTimeCellText = $"{Localization.ScheduleSessionStart}{session.SessionBegin}";
         var warmupCellText = $"{Localization.ScheduleWarmUp}{session.WarmUpBegin} - {session.WarmUpEnd}";
@@ -126,7 +127,7 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
 
         table.AddCell(startTimeCell);
         table.AddCell(warmupCell);
-        table.Rows.Last().mayNotBreak = true;
+        table.SplitLate = true;
 
         if (!string.IsNullOrEmpty(session.Note))
         {
@@ -134,13 +135,13 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
                 .SetColspan(table.ColumnsCount);
 
             table.AddCell(noteCell);
-            table.Rows.Last().mayNotBreak = true;
+            table.SplitLate = true;
 
             rowsCount = rowsCount + 1;
         }
 
         table.SetHeader(false);
-        table.Rows.Last().mayNotBreak = true;
+        table.SplitLate = true;
 
         table.SetHeaderRows(rowsCount);
     }

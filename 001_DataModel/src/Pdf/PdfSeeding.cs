@@ -78,8 +78,9 @@ public class PdfSeeding : PdfPrintBase
 
                 var heatTable = GetHeatTable(heat, title.ToString(), settings);
 
-                // Keeps each row of a heat from splitting across pages.
-                heatTable.Rows.ForEach(r => r.MayNotBreak = true);
+                // Keeps each row of a heat from splitting across pages (the port sets this per
+                // table: a row that fits on a page is moved whole to the next page).
+                heatTable.SplitLate = true;
 
                 eventTable.AddCell(heatTable);
             }
@@ -103,10 +104,10 @@ public class PdfSeeding : PdfPrintBase
             // so the start of the event stays together.
             if (eventTable.Rows.Count >= 2)
             {
-                eventTable.Rows[1].MayNotBreak = true;
+                eventTable.SplitLate = true;
 
                 if (recordsPrinted & eventTable.Rows.Count >= 3)
-                    eventTable.Rows[2].MayNotBreak = true;
+                    eventTable.SplitLate = true;
             }
 
             document.Add(eventTable);

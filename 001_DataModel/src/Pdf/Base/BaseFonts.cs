@@ -48,7 +48,7 @@ namespace DataModel.Pdf.Base
 
         private static Font CreateDefaultFont(float fontSize, int fontStyle)
         {
-            return CreateDefaultFont(fontSize, fontStyle, BaseColor.BLACK);
+            return CreateDefaultFont(fontSize, fontStyle, BaseColor.Black);
         }
 
         private static Font CreateDefaultFont(float fontSize, int fontStyle, BaseColor color)

@@ -7,6 +7,7 @@ using System.IO;
 using System.Linq;
 using DataModel;
 using DataModel.Extensions;
+using DataModel.PrintDocuments.Utils;
 using FontStyle = System.Drawing.FontStyle;
 
 namespace DataModel.Pdf.Base
