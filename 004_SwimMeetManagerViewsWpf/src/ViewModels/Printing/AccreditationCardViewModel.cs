@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -41,4 +43,7 @@ public class AccreditationCardViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfAccreditationCards(GetCheckedClubs(Clubs), PageSetting, PrintBounds);
 }

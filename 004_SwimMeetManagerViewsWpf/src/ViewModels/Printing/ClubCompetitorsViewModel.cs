@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
@@ -91,5 +93,8 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
             }
         }
         #endregion
+
+        protected override PdfPrintBase CreatePrint() =>
+            new PdfClubCompetitors(GetCheckedClubs(Clubs), PageSetting, Gender, OffsetTop);
     }
 }

@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
 using System.Collections.Generic;
@@ -124,5 +127,19 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
         /// </summary>
         public enum EntriesSortType { ByGender = 1, ByName = 2, ByBirthYear = 3 }
         #endregion
+
+        protected override PdfPrintBase CreatePrint()
+        {
+            // Sorting by gender or birth year keeps the names in order within each group; 0 sorts by name.
+            IComparer<Competitor> order = EntriesSort switch
+            {
+                EntriesSortType.ByGender => Comparer<Competitor>.Create((x, y) => x.Gender != y.Gender ? x.Gender.CompareTo(y.Gender) : string.Compare(x.FullName, y.FullName)),
+                EntriesSortType.ByBirthYear => Comparer<Competitor>.Create((x, y) => x.BirthYear != y.BirthYear ? x.BirthYear.CompareTo(y.BirthYear) : string.Compare(x.FullName, y.FullName)),
+                _ => Comparer<Competitor>.Create((x, y) => string.Compare(x.FullName, y.FullName)),
+            };
+
+            return new PdfClubEntries(GetCheckedClubs(Clubs), PageSetting, order, SeparatePages, PrintBirthYear, PrintEntries,
+                PrintEntryTime, PrintHeat, PrintReservePosition, PrintWithdrawnCompetitors, PrintOnlyAcceptedEntries, PrintRelays);
+        }
     }
 }

@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
@@ -154,5 +157,18 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
             #endregion
         }
         #endregion
+
+        /// <summary>
+        /// Each ticked row is a ranking of its gender, named after the row.
+        /// </summary>
+        protected override PdfPrintBase CreatePrint()
+        {
+            var rankings = ClubPoints.Where(x => x.IsChecked)
+                .Select(x => new PointsClubSettings { Name = x.Name, Gender = x.Gender })
+                .ToList();
+
+            return new PdfClubPoints(rankings, PageTitle, PageSetting, SeparatePages, PrintClubName, PrintFinaPoints,
+                PrintPositionPoints, PrintEntryCount, PrintCompetitorsCount, PrintAverageAge);
+        }
     }
 }

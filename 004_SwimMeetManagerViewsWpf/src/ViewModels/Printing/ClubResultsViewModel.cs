@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
@@ -162,5 +165,15 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
             }
         }
         #endregion
+
+        protected override PdfPrintBase CreatePrint()
+        {
+            // The placings printed are those of the chosen kind.
+            if (PrintPosition)
+                new ClubResultsManager(Context).SetPositions(PositionType);
+
+            return new PdfClubResults(GetCheckedClubs(Clubs), PageSetting, SeparatePages, PrintRelays, PrintBirthYear,
+                PrintEntryTime, PrintFinaPoints, PrintMastersPoints, PrintPercentage, PrintPosition, PrintSplits, SplitsDistance);
+        }
     }
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
@@ -99,5 +101,9 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
         {
         }
         #endregion
+
+        protected override PdfPrintBase CreatePrint() =>
+            new PdfClubs(Title, PageSetting, OneColumn, PrintShortName, PrintName, PrintCountry, PrintAddress, PrintContact,
+                PrintEmail, PrintPhone, PrintWebUrl, PrintRegion);
     }
 }

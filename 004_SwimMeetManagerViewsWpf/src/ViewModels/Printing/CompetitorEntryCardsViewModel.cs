@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -109,4 +112,24 @@ public class CompetitorEntryCardsViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint()
+    {
+        var entries = Entries.Where(x => x.IsChecked).OrderBy(x => x.Order)
+            .Select(x => IsRelay ? (EntryBase)Context.RelayEntries.Find(x.EntryId)! : Context.IndividualEntries.Find(x.EntryId)!)
+            .ToList();
+
+        return GetEntryCards(entries, PageSetting, Columns, PrintBounds);
+    }
+
+    /// <summary>
+    /// One-column cards stand two in a row, eight on a page; two-column cards four on a page.
+    /// </summary>
+    public static PdfEntryCards GetEntryCards(List<EntryBase> entries, PageSetting pageSetting, ColumnsType columns, bool printBounds)
+    {
+        var oneColumnCard = columns == ColumnsType.One;
+        var pages = entries.Chunk(oneColumnCard ? 8 : 4).Select(x => x.ToList()).ToList();
+
+        return new PdfEntryCards(pageSetting, pages, oneColumnCard, printBounds);
+    }
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using System.Windows.Input;
@@ -96,4 +98,11 @@ public class CountsViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint()
+    {
+        var categories = Context.Categories.Where(c => Categories.Any(x => x.IsChecked && x.Id == c.Id)).ToList();
+
+        return new PdfCounts(categories, Title, PageSetting, SeparatePages, PrintClubFee);
+    }
 }

@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf;
+using DataModel.Pdf.Base;
 using System.Collections.ObjectModel;
 using SwimMeetManager.Views.Wpf.Enums;
 
@@ -63,6 +66,19 @@ public class DiplomaViewModel : PrintViewModel
     }
 
     #endregion
+
+    /// <summary>
+    /// Diplomas for the events of the chosen gender (Mix: every event), by the ticked categories
+    /// while they are shown, else by the ticked birth years.
+    /// </summary>
+    protected override PdfPrintBase CreatePrint()
+    {
+        var events = Context.Events.Where(e => Gender == Gender.Mix || e.Gender == Gender).OrderBy(e => e.Order).ToList();
+        var categoryIds = CategoriesVisible ? Categories.Where(x => x.IsChecked).Select(x => x.Id).ToList() : [];
+        var birthYears = BirthYears.Where(x => x.IsChecked).Select(x => x.Id).ToList();
+
+        return new PdfDiploma(PageSetting, events, categoryIds, birthYears, DiplomaCount);
+    }
 
     #region Embedded classes
 

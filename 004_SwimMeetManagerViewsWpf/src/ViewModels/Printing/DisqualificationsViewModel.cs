@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -93,4 +95,7 @@ public class DisqualificationsViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfDisqualifications(GetCheckedEvents(Events), PageSetting, SeparatePages, PrintBirthYear);
 }

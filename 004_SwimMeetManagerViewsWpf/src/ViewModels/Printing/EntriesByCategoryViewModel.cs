@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using System.Windows.Input;
@@ -178,4 +180,8 @@ public class EntriesByCategoryViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfEntriesByCategory(GetCheckedEvents(Events), PageSetting, SeparatePages, PrintBirthYear, PrintCategory,
+            PrintEntryTime, PrintHeat, PrintAccepted, Categories.Where(x => x.IsChecked).Select(x => x.Id).ToList());
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -94,4 +96,8 @@ public class EventEntriesViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfEventEntries(GetCheckedEvents(Events), PageSetting, SeparatePages, PrintBirthYear, PrintCategory,
+            PrintEntryTime, PrintHeat, PrintAccepted);
 }

@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -71,4 +74,16 @@ public class EventEntryCardsViewModel : PrintViewModel
     }
 
     #endregion
+
+    /// <summary>
+    /// The cards of the accepted entries of the chosen events, heat by heat and lane by lane.
+    /// </summary>
+    protected override PdfPrintBase CreatePrint()
+    {
+        var entries = GetCheckedEvents(Events)
+            .SelectMany(e => e.GetEntries().Where(x => x.IsAccepted).OrderBy(x => x.Heat?.HeatNumber ?? int.MaxValue).ThenBy(x => x.LineNumber))
+            .ToList();
+
+        return CompetitorEntryCardsViewModel.GetEntryCards(entries, PageSetting, Columns, PrintBounds);
+    }
 }

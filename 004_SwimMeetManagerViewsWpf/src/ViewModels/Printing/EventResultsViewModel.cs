@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -78,4 +80,7 @@ public class EventResultsViewModel : PrintViewModel
     public EventPrintResultsSettings CustomSettings { get; } = new();
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfEventResults(GetCheckedEvents(Events), PageSetting, CustomSettings, Title, SettingsType == PrintSettingsType.Custom);
 }

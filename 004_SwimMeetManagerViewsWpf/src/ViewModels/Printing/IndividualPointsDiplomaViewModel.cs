@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using DataModel;
 
 namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
@@ -26,4 +28,14 @@ public class IndividualPointsDiplomaViewModel : PrintViewModel
     }
 
     #endregion
+
+    /// <summary>
+    /// A count of 0 prints a diploma for everyone in the ranking.
+    /// </summary>
+    protected override PdfPrintBase CreatePrint()
+    {
+        var results = new IndividualPointsManager(Context).GetResults(Settings);
+
+        return new PdfIndividualPointsDiploma(PageSetting, DiplomaCount > 0 ? results.Take(DiplomaCount).ToList() : results);
+    }
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using DataModel;
 
 namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
@@ -31,4 +33,7 @@ public class IndividualPointsViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfIndividualPoints(new IndividualPointsManager(Context).GetResults(Settings), Title, PageSetting, PrintClubName);
 }

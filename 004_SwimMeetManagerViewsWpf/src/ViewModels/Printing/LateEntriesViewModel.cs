@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
 
 /// <summary>
@@ -26,4 +28,7 @@ public class LateEntriesViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfLateEntries(Title, PageSetting, PrintBirthYear, PrintEntryTime);
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using System.Windows.Data;
 using SwimMeetManager.Core.Extensions;
@@ -48,4 +50,7 @@ public class ParticipantLettersViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfParticipantLetters(GetCheckedClubs(Clubs), Text, PageSetting, PrintHeat);
 }

@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
 
 /// <summary>
@@ -21,4 +23,7 @@ public class PlacedSummaryViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfPlacedSummary(Title, PageSetting, PlacesCount);
 }

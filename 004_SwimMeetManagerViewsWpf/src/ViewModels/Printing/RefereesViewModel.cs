@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using DataModel;
 using DataModel.Serialization;
@@ -71,4 +73,7 @@ public class RefereesViewModel : PrintViewModel
     }
 
     #endregion
+
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfReferees([.. Referees], Title, PageSetting, PrintClub, PrintQualification);
 }

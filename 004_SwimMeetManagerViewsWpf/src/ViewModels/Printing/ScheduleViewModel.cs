@@ -1,3 +1,5 @@
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using System.Collections.ObjectModel;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
 
@@ -56,4 +58,11 @@ public class ScheduleViewModel : PrintViewModel
     }
 
     #endregion
+
+    /// <summary>
+    /// Without a chosen session every session is printed.
+    /// </summary>
+    protected override PdfPrintBase CreatePrint() =>
+        new PdfSchedule(SelectedSession is null ? null : Context.Sessions.Find(SelectedSession.Id), Title, PageSetting,
+            PrintEventType, PrintEventBegin, PrintHeatsCount, PrintSeedingType, PrintReservesCount);
 }
