@@ -193,9 +193,9 @@ namespace DataModel.Pdf.Base
         {
             const float DefaultDpi = 96f;
             // Native pixel sizes are normalised to 96 DPI; a 192 DPI image of 200 px counts as 100
-            // px.
-            float xDpi = DefaultDpi / original.HorizontalResolution;
-            float yDpi = DefaultDpi / original.VerticalResolution;
+            // px. libgdiplus (Linux) reports no resolution (0) where Windows reports 96.
+            float xDpi = DefaultDpi / (original.HorizontalResolution > 0 ? original.HorizontalResolution : DefaultDpi);
+            float yDpi = DefaultDpi / (original.VerticalResolution > 0 ? original.VerticalResolution : DefaultDpi);
 
             // NaN means no size was given, so that side comes from the image's own size.
             float scaledWidth = (float)(printImage.Width.IsNaN() ? original.Width * xDpi : printImage.Width);

@@ -32,6 +32,11 @@ namespace DataModel.Pdf.Base
         protected static CompetitionInfo Competition => Context.Competition;
         protected Localization Localization { get; }
 
+        /// <summary>
+        /// A text or image of the layout that failed to draw; the page is printed without it.
+        /// </summary>
+        public event EventHandler<Exception>? PrintLayoutException;
+
         protected PdfPrintBase(PaperSizeType paperSize, PageSetting pageSetting)
         {
             PaperSize = paperSize;
@@ -59,6 +64,7 @@ namespace DataModel.Pdf.Base
             PdfWriter writer = PdfWriter.GetInstance(document, stream);
             PdfPageEvent pageEvent = new(PageSetting, notLicensed) { IsOnlyMain = IsOnlyMain };
             pageEvent.StartPageBegin += (_, e) => StartPage(e.Writer);
+            pageEvent.PrintLayoutException += (_, ex) => PrintLayoutException?.Invoke(this, ex);
             writer.PageEvent = pageEvent;
 
             // The body runs between the header zone and the footer zone with its separator band,
@@ -122,7 +128,7 @@ namespace DataModel.Pdf.Base
         }
 
         /// <summary>
-        /// The watermark of an unlicensed copy: the text in grey on a transparent background.
+        /// The watermark of an unlicensed copy: the text in grey on white.
         /// </summary>
         private static System.Drawing.Image CreateNotLicensedImage()
         {
@@ -130,7 +136,7 @@ namespace DataModel.Pdf.Base
             using Graphics graphics = Graphics.FromImage(bitmap);
             using System.Drawing.Font font = new("Arial", 40, FontStyle.Bold, GraphicsUnit.Pixel);
             using StringFormat format = new() { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
-            graphics.Clear(Color.Transparent);
+            graphics.Clear(Color.White);
             graphics.DrawString("NEREGISTROVANÁ VERZE", font, Brushes.Gray, new RectangleF(0, 0, bitmap.Width, bitmap.Height), format);
             return bitmap;
         }
