@@ -9,7 +9,7 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
 
 /// <summary>
 /// Print options for the list of referees. The list is edited on the screen and can be loaded
-/// from, and saved to, a referees file.
+/// from a referees file.
 /// </summary>
 public class RefereesViewModel : PrintViewModel
 {
@@ -22,14 +22,11 @@ public class RefereesViewModel : PrintViewModel
     public RefereesViewModel()
     {
         LoadCommand = new RelayCommand(_ => Load());
-        SaveCommand = new RelayCommand(_ => Save());
     }
 
     #region Bindings
 
     public RelayCommand LoadCommand { get; }
-
-    public RelayCommand SaveCommand { get; }
 
     public string Title
     {
@@ -62,14 +59,6 @@ public class RefereesViewModel : PrintViewModel
 
         Referees.Clear();
         new RefereeSerializer(Context).LoadFromFile(path).ForEach(Referees.Add);
-    }
-
-    private void Save()
-    {
-        var path = DialogService.Value.ShowSaveFile(RefereesFilter);
-
-        if (path is not null)
-            new RefereeSerializer(Context).SaveToFile(path, [.. Referees]);
     }
 
     #endregion
