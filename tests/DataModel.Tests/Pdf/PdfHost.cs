@@ -48,19 +48,19 @@ public static class PdfHost
     }
 
     /// <summary>
-    /// Prints into a temp folder and returns the words of each page, joined by spaces.
+    /// Prints into a temp folder and reads each page back: its words joined by spaces and its images count. A text or
+    /// image of the layout that fails to draw fails the test.
     /// </summary>
-    public static string[] Print(PdfPrintBase printout)
+    public static Page[] Print(PdfPrintBase printout)
     {
         var path = Path.Combine(Directory.CreateTempSubdirectory("datamodel-pdf").FullName, "printout.pdf");
+        var errors = new List<Exception>();
+        printout.PrintLayoutException += (_, ex) => errors.Add(ex);
         printout.Print(path);
+        Assert.Empty(errors);
         using var pdf = PdfDocument.Open(path);
-        return pdf.GetPages().Select(p => string.Join(" ", p.GetWords().Select(w => w.Text))).ToArray();
+        return pdf.GetPages().Select(p => new Page(string.Join(" ", p.GetWords().Select(w => w.Text)), p.GetImages().Count())).ToArray();
     }
 
-    public static int ImagesCount(string path)
-    {
-        using var pdf = PdfDocument.Open(path);
-        return pdf.GetPages().Sum(p => p.GetImages().Count());
-    }
+    public record Page(string Text, int Images);
 }
