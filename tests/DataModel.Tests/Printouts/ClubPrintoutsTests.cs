@@ -1,5 +1,6 @@
 using DataModel.Data;
 using DataModel.Pdf;
+using DataModel.Pdf.Base;
 using DataModel.Services;
 using DataModel.Tests.Pdf;
 
@@ -11,13 +12,15 @@ namespace DataModel.Tests.Printouts;
 /// </summary>
 public class ClubPrintoutsTests
 {
+    private static string[] Print(PdfPrintBase printout) => PdfHost.Print(printout).Select(p => p.Text).ToArray();
+
     [Fact]
     public async Task Club_results_list_each_competitor_with_times_placings_splits_and_the_relays()
     {
         var context = await PdfHost.OpenAsync();
         new ClubResultsManager(context).SetPositions(FinalPosition.Total);
 
-        var text = Assert.Single(PdfHost.Print(new PdfClubResults([context.Clubs.Find(1)!], PdfHost.Layout(), false, true,
+        var text = Assert.Single(Print(new PdfClubResults([context.Clubs.Find(1)!], PdfHost.Layout(), false, true,
             true, true, false, false, false, true, true, 50)));
 
         // The splits, in a smaller font, are read before the row's other words.
@@ -34,7 +37,7 @@ public class ClubPrintoutsTests
         var ranking = new PointsClubSettings { Name = "Družstva" };
         var results = new ClubPointsManager(context, new ResultsManager(context)).GetResults(ranking);
 
-        var text = Assert.Single(PdfHost.Print(new PdfClubPoints([ranking], "Body družstev", PdfHost.Layout(), false, false,
+        var text = Assert.Single(Print(new PdfClubPoints([ranking], "Body družstev", PdfHost.Layout(), false, false,
             true, false, true, false, false)));
 
         Assert.Contains("Body družstev", text);
@@ -50,7 +53,7 @@ public class ClubPrintoutsTests
         context.Competitors.Find(3)!.Withdrawn = true;
         var byName = Comparer<Competitor>.Create((x, y) => string.Compare(x.FullName, y.FullName));
 
-        var text = Assert.Single(PdfHost.Print(new PdfClubEntries([context.Clubs.Find(1)!], PdfHost.Layout(), byName, false,
+        var text = Assert.Single(Print(new PdfClubEntries([context.Clubs.Find(1)!], PdfHost.Layout(), byName, false,
             true, true, true, true, true, false, false, true)));
 
         Assert.Contains("Malý Adam (2013) 100 m VZ 01:20,00 2/5 Novák Jan (2010) 100 m VZ 01:05,00 1/3 100 m PRS 01:30,00 N1", text);
@@ -63,7 +66,7 @@ public class ClubPrintoutsTests
     {
         var context = await PdfHost.OpenAsync();
 
-        var text = Assert.Single(PdfHost.Print(new PdfClubCompetitors([.. context.Clubs], PdfHost.Layout(), Gender.Female, 10)));
+        var text = Assert.Single(Print(new PdfClubCompetitors([.. context.Clubs], PdfHost.Layout(), Gender.Female, 10)));
 
         Assert.Contains("KPS Příjmení a jméno Ročník Registrace Svobodová Eva 2012 300 SKB", text);
         Assert.Contains("Černá Jana 2010 400", text);
@@ -76,7 +79,7 @@ public class ClubPrintoutsTests
         var context = await PdfHost.OpenAsync();
         context.Clubs.Find(2)!.Name = "Sportovní klub Brno";
 
-        var text = Assert.Single(PdfHost.Print(new PdfClubs("Seznam klubů", PdfHost.Layout(), true, true, true, true, false,
+        var text = Assert.Single(Print(new PdfClubs("Seznam klubů", PdfHost.Layout(), true, true, true, true, false,
             false, false, false, false, true)));
 
         Assert.Contains("Seznam klubů KPS CZE P SKB - Sportovní klub Brno CZE B", text);
@@ -89,7 +92,7 @@ public class ClubPrintoutsTests
         var category = context.Categories.Find(1)!;
         var total = new SummaryCalculator(context).Calculate([category])[1].TotalSummary;
 
-        var text = Assert.Single(PdfHost.Print(new PdfCounts([category], "Počty", PdfHost.Layout(), false, true)));
+        var text = Assert.Single(Print(new PdfCounts([category], "Počty", PdfHost.Layout(), false, true)));
 
         Assert.Contains("Všechny kategorie", text);
         Assert.Contains($"Žactvo 2010-11", text);
@@ -102,7 +105,7 @@ public class ClubPrintoutsTests
     {
         var context = await PdfHost.OpenAsync();
 
-        var pages = PdfHost.Print(new PdfParticipantLetters([.. context.Clubs], "Vážení trenéři, posíláme rozpis startů.",
+        var pages = Print(new PdfParticipantLetters([.. context.Clubs], "Vážení trenéři, posíláme rozpis startů.",
             PdfHost.Layout(), true));
 
         Assert.Equal(2, pages.Length);
@@ -117,7 +120,7 @@ public class ClubPrintoutsTests
     {
         var context = await PdfHost.OpenAsync();
 
-        var text = Assert.Single(PdfHost.Print(new PdfAccreditationCards([context.Clubs.Find(2)!], PdfHost.Layout(), true)));
+        var text = Assert.Single(Print(new PdfAccreditationCards([context.Clubs.Find(2)!], PdfHost.Layout(), true)));
 
         // Two cards in a row: their lines are read across both.
         Assert.Contains("Velká cena Velká cena Černá Jana Dvořák Petr 2010 2011 SKB SKB", text);

@@ -1,4 +1,5 @@
 using DataModel.Pdf;
+using DataModel.Pdf.Base;
 using DataModel.Serialization;
 using DataModel.Tests.Pdf;
 using RalteVik.PrintPageLayout.Enums;
@@ -13,13 +14,15 @@ namespace DataModel.Tests.Printouts;
 /// </summary>
 public class EventPrintoutsTests
 {
+    private static string[] Print(PdfPrintBase printout) => PdfHost.Print(printout).Select(p => p.Text).ToArray();
+
     [Fact]
     public async Task Event_results_with_custom_settings_skip_events_not_swum()
     {
         var context = await PdfHost.OpenAsync();
         var settings = new EventPrintResultsSettings { PrintBirthYear = true, PrintHeat = true, PrintDisqualification = true };
 
-        var text = Assert.Single(PdfHost.Print(new PdfEventResults([.. context.Events], PdfHost.Layout(), settings, "Výsledky", true)));
+        var text = Assert.Single(Print(new PdfEventResults([.. context.Events], PdfHost.Layout(), settings, "Výsledky", true)));
 
         Assert.Contains("1. Novák Jan 2010 KPS 1/3 01:02,00 1. Dvořák Petr 2011 SKB 1/4 01:02,00 3. Svobodová Eva 2012 KPS 2/3 01:10,00", text);
         Assert.Contains("Černá Jana 2010 SKB 2/4 DSQ SW 5.1", text);
@@ -35,7 +38,7 @@ public class EventPrintoutsTests
         context.Events.Find(1)!.PrintSettings.PrintResultsSettings.PrintFinaPoints = true;
         var points = context.IndividualEntries.Find(101)!.Points;
 
-        var text = Assert.Single(PdfHost.Print(new PdfEventResults([context.Events.Find(1)!], PdfHost.Layout(), new(), string.Empty, false)));
+        var text = Assert.Single(Print(new PdfEventResults([context.Events.Find(1)!], PdfHost.Layout(), new(), string.Empty, false)));
 
         Assert.Contains($"1. Novák Jan KPS 01:02,00 {points}", text);
         Assert.DoesNotContain("2010", text);
@@ -48,7 +51,7 @@ public class EventPrintoutsTests
         var settings = new PointsIndividualSettings { Name = "Jednotlivci" };
         var results = new IndividualPointsManager(context).GetResults(settings);
 
-        var text = Assert.Single(PdfHost.Print(new PdfIndividualPoints(results, "Body jednotlivců", PdfHost.Layout(), false)));
+        var text = Assert.Single(Print(new PdfIndividualPoints(results, "Body jednotlivců", PdfHost.Layout(), false)));
 
         Assert.Contains("Body jednotlivců", text);
         Assert.Contains(string.Join(" ", results.Select(r => $"{r.Position}. {r.Competitor.FullName} {r.Competitor.BirthYear} "
@@ -60,7 +63,7 @@ public class EventPrintoutsTests
     {
         var context = await PdfHost.OpenAsync();
 
-        var text = Assert.Single(PdfHost.Print(new PdfDisqualifications([.. context.Events], PdfHost.Layout(), false, true)));
+        var text = Assert.Single(Print(new PdfDisqualifications([.. context.Events], PdfHost.Layout(), false, true)));
 
         Assert.Contains("100 m VZ", text);
         Assert.Contains("2/4 Černá Jana 2010 SKB SW 5.1", text);
@@ -75,7 +78,7 @@ public class EventPrintoutsTests
         context.IndividualEntries.Find(202)!.LateEntry = true;
         context.RelayEntries.Find(302)!.LateEntry = true;
 
-        var text = Assert.Single(PdfHost.Print(new PdfLateEntries("Pozdní přihlášky", PdfHost.Layout(), true, true)));
+        var text = Assert.Single(Print(new PdfLateEntries("Pozdní přihlášky", PdfHost.Layout(), true, true)));
 
         Assert.Contains("100 m PRS Dvořák Petr 2011 SKB 01:31,00 4x50 m VZ SKB A SKB 02:10,00", text);
         Assert.DoesNotContain("Novák", text);
@@ -86,7 +89,7 @@ public class EventPrintoutsTests
     {
         await PdfHost.OpenAsync();
 
-        var text = Assert.Single(PdfHost.Print(new PdfPlacedSummary("Umístění", PdfHost.Layout(), 3)));
+        var text = Assert.Single(Print(new PdfPlacedSummary("Umístění", PdfHost.Layout(), 3)));
 
         // KPS: Novák 1st (tie), Svobodová 3rd, relay 1st; SKB: Dvořák 1st (tie), relay 2nd. Malý swam out of competition.
         Assert.Contains("Oddíl 1. 2. 3. KPS 2 0 1 SKB 1 1 0", text);
@@ -101,7 +104,7 @@ public class EventPrintoutsTests
         layout.MainTexts.Add(new PrintText("{0}", string.Empty, PrintCategory.CompetitorName, "Arial", 20, string.Empty, 0) { Left = 40, Top = 100 });
         layout.MainTexts.Add(new PrintText("{0}. místo", string.Empty, PrintCategory.Position, "Arial", 14, string.Empty, 0) { Left = 40, Top = 200 });
 
-        var pages = PdfHost.Print(new PdfDiploma(layout, [.. context.Events], [1], [], 1));
+        var pages = Print(new PdfDiploma(layout, [.. context.Events], [1], [], 1));
 
         // Category Ž10 (born 2010-11): Novák and Dvořák tie for first place.
         Assert.Equal(2, pages.Length);
@@ -118,7 +121,7 @@ public class EventPrintoutsTests
         File.WriteAllLines(path, ["Novotný Karel;KPS;Vrchní rozhodčí", "Malá Věra;SKB;Startér"], context.DefaultEncoding);
 
         var referees = new RefereeSerializer(context).LoadFromFile(path);
-        var text = Assert.Single(PdfHost.Print(new PdfReferees(referees, "Rozhodčí", PdfHost.Layout(), false, false)));
+        var text = Assert.Single(Print(new PdfReferees(referees, "Rozhodčí", PdfHost.Layout(), false, false)));
 
         Assert.Contains("Rozhodčí Funkce Jméno Vrchní rozhodčí Novotný Karel Startér Malá Věra", text);
         Assert.DoesNotContain("KPS", text.Replace("Velká cena Plzně", string.Empty));
