@@ -8,6 +8,8 @@ using Microsoft.Kiota.Http.HttpClientLibrary;
 using RalteVik.RestApi;
 using SwimMeetManager.Core;
 using SwimMeetManager.Views.Wpf.Services;
+using SwimMeetManager.Views.Wpf.Services.Export;
+using SwimMeetManager.Views.Wpf.ViewModels.Export;
 using SwimMeetManager.Views.Wpf.ViewModels;
 using SwimMeetManager.Views.Wpf.Views;
 
@@ -21,6 +23,7 @@ namespace SwimMeetManager.Views.Wpf;
 public partial class App : Application
 {
     private const string DefaultWebUrl = "http://127.0.0.1:5090";
+    private const string DefaultResultsSystemUrl = "http://127.0.0.1:5070";
 
     protected override async void OnStartup(StartupEventArgs e)
     {
@@ -97,6 +100,12 @@ public partial class App : Application
         Repository.Register(restApiClient);
         Repository.Register(licenseManager);
         Repository.Register(new Updater());
+        Repository.Register<IExportResultsClient>(new ExportResultsClient(string.IsNullOrEmpty(settings.App.ResultsSystemUrl) ? DefaultResultsSystemUrl : settings.App.ResultsSystemUrl));
+        Repository.Register<IExportService<ExportClubResultsViewModel>>(new ClubResultsExportService());
+        Repository.Register<IExportService<ExportClubStartListViewModel>>(new ClubStartListExportService());
+        Repository.Register<IExportService<ExportEventStartListViewModel>>(new EventStartListExportService());
+        Repository.Register<IExportService<ExportClubPointsViewModel>>(new ClubPointsExportService());
+        Repository.Register<ITextResultsExportService>(new TextResultsExportService());
         Repository.Register<IServiceLogger>(new ServiceLogger(settings, new SystemVersionInfo(), licenseManager, restApiClient));
 
         return licenseManager;

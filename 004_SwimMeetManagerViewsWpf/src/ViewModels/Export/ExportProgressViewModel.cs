@@ -40,14 +40,17 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Export {
             if (Exporter is null) {
                 return;
             }
-            // If ExportAsync throws, Close is not reached.
+            // If ExportAsync throws, Close is not reached. An exporter that returned has ended,
+            // whether or not it reported its end.
             await Exporter.ExportAsync(cancellationToken, progress);
+            finished = true;
             Close();
         }
 
         public void OnClosing(CancelEventArgs e) {
-            // The close stays vetoed until a ProgressFinished report has arrived. Cancel only
-            // requests a stop, and the window remains open until then.
+            // The close stays vetoed until the export has ended (a ProgressFinished report or the
+            // exporter's return). Cancel only requests a stop, and the window remains open until
+            // then.
             e.Cancel = !finished;
             if (!finished) {
                 tokenSource.Cancel();

@@ -104,7 +104,6 @@ public class ExportResultsViewModel : ViewModelBase
         set
         {
             SetValue<string?>(() => CompetitionId, value);
-            CheckRegion(true, CompetitionId);
         }
     }
 
@@ -114,7 +113,6 @@ public class ExportResultsViewModel : ViewModelBase
         set
         {
             SetValue<string?>(() => CompetitionToken, value);
-            CheckRegion(true, CompetitionToken);
         }
     }
 
@@ -124,7 +122,6 @@ public class ExportResultsViewModel : ViewModelBase
         set
         {
             SetValue<string?>(() => SelectedEncoding, value);
-            CheckRegion(true, SelectedEncoding);
         }
     }
 

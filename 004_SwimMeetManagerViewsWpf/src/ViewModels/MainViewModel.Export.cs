@@ -1,0 +1,145 @@
+using DataModel;
+using DataModel.Stream.Export;
+using SwimMeetManager.Core.Extensions;
+using SwimMeetManager.Views.Wpf.Services.Export;
+using SwimMeetManager.Views.Wpf.ViewModels.Export;
+using SwimMeetManager.Views.Wpf.Views.Export;
+
+namespace SwimMeetManager.Views.Wpf.ViewModels;
+
+/// <summary>
+/// The export menu: each screen gets the competition's clubs or events to choose from; its export
+/// runs through the service registered for it (App) or the action set here.
+/// </summary>
+public partial class MainViewModel
+{
+    public RelayCommand ExportClubResultsCommand => new(_ => OpenExportClubResults(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportClubStartListCommand => new(_ => OpenExportClubStartList(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportEventStartListCommand => new(_ => OpenExportEventStartList(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportClubPointsCommand => new(_ => OpenExportClubPoints(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportEventResultsCommand => new(_ => OpenExportEventResults(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportCsvEventResultsCommand => new(_ => OpenExportCsvEventResults(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportResultsCommand => new(_ => OpenExportResults(), _ => IsCompetitionOpen);
+
+    private IEnumerable<ClubItemViewModel> GetClubItems()
+    {
+        return Context.Value.Clubs.Select(x => new ClubItemViewModel(x.Id, x.ShortName, x.Name, x.Country, x.Region));
+    }
+
+    private IEnumerable<string> GetRegions()
+    {
+        return Context.Value.Clubs.Select(x => x.Region).Where(x => !string.IsNullOrEmpty(x)).Distinct().Order();
+    }
+
+    private void FillEvents(ICollection<SessionsItemViewModel> sessions, ICollection<EventItemViewModel> events)
+    {
+        foreach (var session in Context.Value.Sessions)
+        {
+            sessions.Add(new SessionsItemViewModel(session.Id, session.Order, session.Name));
+        }
+
+        foreach (var evt in Context.Value.Events.GetEventsSorted())
+        {
+            events.Add(new EventItemViewModel(evt.Id, evt.Session?.Id ?? 0, evt.Session?.Name ?? string.Empty, evt.Order, $"{evt.EventNumber}. {evt.Name}"));
+        }
+    }
+
+    private void OpenExportClubResults()
+    {
+        var view = new ExportClubResultsView();
+        GetRegions().ForEach(view.ViewModel.Regions.Add);
+        GetClubItems().ForEach(view.ViewModel.Clubs.Add);
+        view.ViewModel.PositionType = FinalPosition.Total;
+        ShowDialog(view);
+    }
+
+    private void OpenExportClubStartList()
+    {
+        var view = new ExportClubStartListView();
+        GetRegions().ForEach(view.ViewModel.Regions.Add);
+        GetClubItems().ForEach(view.ViewModel.Clubs.Add);
+        ShowDialog(view);
+    }
+
+    private void OpenExportEventStartList()
+    {
+        var view = new ExportEventStartListView();
+        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        ShowDialog(view);
+    }
+
+    private void OpenExportClubPoints()
+    {
+        // The competition keeps no club points definitions: the tables offered are all clubs'
+        // points over all events, for both genders and for each.
+        var view = new ExportClubPointsView();
+        var items = view.ViewModel.ClubPoints;
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Mix, Gender.Mix, "Celkem"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Male, Gender.Male, "Muži"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Female, Gender.Female, "Ženy"));
+        view.ViewModel.ExportClubName = true;
+        view.ViewModel.ExportFinaPoints = true;
+        view.ViewModel.ExportPositionPoints = true;
+        ShowDialog(view);
+    }
+
+    private void OpenExportEventResults()
+    {
+        var view = new ExportEventResultsView();
+        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        view.ViewModel.PrintSettingsType = PrintSettingsType.Default;
+        ShowDialog(view);
+    }
+
+    private void OpenExportCsvEventResults()
+    {
+        var view = new ExportCsvEventResultsView();
+        var viewModel = view.ViewModel;
+        FillEvents(viewModel.Sessions, viewModel.Events);
+        viewModel.ExportAction = async vm =>
+        {
+            var events = Context.Value.Events.GetEventsSorted().Where(e => vm.Events.Any(x => x.IsChecked && x.Id == e.Id)).ToList();
+            if (events.Count == 0)
+            {
+                DialogService.Value.ShowWarning($"Není vybrána žádná disciplína.");
+                return;
+            }
+
+            var path = DialogService.Value.ShowSaveFile("Výsledky.csv", new FileFilter("CSV (*.csv)", "*.csv"));
+            if (path == null)
+            {
+                return;
+            }
+
+            try
+            {
+                var manager = new ResultsManager(Context.Value);
+                await new EventResultsExporter().ExportAsync(events.Select(manager.GetResults).ToList(), path);
+                DialogService.Value.ShowInfo($"Výsledky byly uloženy do souboru {path}.");
+            }
+            catch (Exception ex)
+            {
+                DialogService.Value.ShowError(ex, "Výsledky se nepodařilo uložit.");
+            }
+        };
+        ShowDialog(view);
+    }
+
+    private void OpenExportResults()
+    {
+        var view = new ExportResultsView();
+        var viewModel = view.ViewModel;
+        viewModel.ExportService = Core.Repository.Resolve<ITextResultsExportService>();
+        viewModel.CompetitionId = Context.Value.Competition.OnlineId;
+        Context.Value.Clubs.Select(x => x.Country).Where(x => !string.IsNullOrEmpty(x)).Distinct().Order().ForEach(viewModel.Nations.Add);
+        GetRegions().ForEach(viewModel.Regions.Add);
+        GetClubItems().ForEach(viewModel.Clubs.Add);
+        ShowDialog(view);
+    }
+}
