@@ -1,6 +1,12 @@
 using DataModel;
+using DataModel.Localizations;
+using DataModel.Stream;
+using DataModel.Stream.Import;
+using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.ViewModels.Event;
+using SwimMeetManager.Views.Wpf.ViewModels.Other;
 using SwimMeetManager.Views.Wpf.Views;
+using SwimMeetManager.Views.Wpf.Views.Other;
 
 namespace SwimMeetManager.Views.Wpf.ViewModels;
 
@@ -17,6 +23,14 @@ public partial class MainViewModel
     public RelayCommand NewEventCommand => new(_ => OpenEvent(null), _ => IsCompetitionOpen);
 
     public RelayCommand EditEventCommand => new(_ => OpenEvent(SelectedEvent), _ => SelectedEvent != null);
+
+    public RelayCommand RemoveReservesCommand => new(_ => OpenRemoveReserves(), _ => IsCompetitionOpen);
+
+    public AsyncCommand<object> ImportEntriesCommand => new(_ => ImportEntriesAsync());
+
+    public RelayCommand OmegaSourceCommand => new(_ => OpenOmegaSource(), _ => IsCompetitionOpen);
+
+    public RelayCommand LoadResultsCommand => new(_ => LoadResults(), _ => IsCompetitionOpen);
 
     private void RefreshEvents()
     {
@@ -120,5 +134,154 @@ public partial class MainViewModel
         evt.ResultsGrouping = tab.ResultsGrouping?.Grouping ?? ResultsGrouping.All;
         RefreshEvents();
         SelectedEvent = evt;
+    }
+
+    private void OpenRemoveReserves()
+    {
+        var view = new RemoveReservesView();
+        view.ViewModel.RemoveEntries = true;
+        view.ViewModel.RemoveReservesAction = (entriesLimit, removeCompetitors, removeEntries) =>
+        {
+            if (DialogService.Value.ShowQuestion($"Opravdu chcete odstranit náhradníky nad limit {entriesLimit}?") != true)
+            {
+                return;
+            }
+
+            var removed = new ReservesRemover(Context.Value).Remove(entriesLimit, removeCompetitors, removeEntries);
+            DialogService.Value.ShowInfo($"Odstraněno přihlášek: {removed}.");
+        };
+        ShowDialog(view);
+    }
+
+    /// <summary>
+    /// Entries from the semicolon file: lines with warnings are imported only when checked in the
+    /// warnings screen; the lines that failed are shown at the end.
+    /// </summary>
+    private async Task ImportEntriesAsync()
+    {
+        if (!IsCompetitionOpen)
+        {
+            return;
+        }
+
+        var path = DialogService.Value.ShowOpenFile(new FileFilter("Přihlášky (*.csv; *.txt)", "*.csv;*.txt"), new FileFilter("Všechny soubory (*.*)", "*.*"));
+        if (path == null)
+        {
+            return;
+        }
+
+        try
+        {
+            var reader = new EntriesReader(Settings.Value, Core.Repository.Resolve<ILocalizationManager>(), Context.Value);
+            var entries = await reader.ParseEntriesAsync(path);
+            var warnings = entries.Where(x => x.State == EntriesReader.EntryState.Warn).ToList();
+            if (warnings.Count > 0)
+            {
+                var view = new ImportEntriesWarningsView();
+                foreach (var entry in warnings)
+                {
+                    view.ViewModel.Items.Add(new ListItem(entry, $"{entry.Competitor}: {entry.ErrorMessage}", entry.Line, false));
+                }
+
+                if (!ShowDialog(view, view.ViewModel))
+                {
+                    return;
+                }
+
+                view.ViewModel.Items.Where(x => x.IsChecked).ForEach(x => ((EntriesReader.LoadedEntry)x.Item).Import = true);
+            }
+
+            var log = reader.LoadEntries(entries);
+            RefreshEvents();
+            if (log.Count > 0)
+            {
+                ShowErrors($"Import přihlášek ze souboru {path}", log.Select(x => $"{x.Description} ({x.Line})"));
+            }
+            else
+            {
+                DialogService.Value.ShowInfo($"Přihlášky byly načteny.");
+            }
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, "Přihlášky se nepodařilo načíst.");
+        }
+    }
+
+    /// <summary>
+    /// Where and how the timing device's results are read (the competition's load type and the
+    /// settings' folders and file name pattern).
+    /// </summary>
+    private void OpenOmegaSource()
+    {
+        var app = Settings.Value.App;
+        var view = new OmegaSourceView();
+        var viewModel = view.ViewModel;
+        viewModel.OmegaType = Context.Value.Competition.ResultLoadType;
+        viewModel.FolderPath = app.OmegaFolderPath;
+        viewModel.BackupFolderPath = app.OmegaBackupFolderPath;
+        viewModel.FileNamePattern = app.OmegaFileNamePattern;
+        if (!ShowDialog(view, viewModel))
+        {
+            return;
+        }
+
+        Context.Value.Competition.ResultLoadType = viewModel.OmegaType;
+        app.OmegaFolderPath = viewModel.FolderPath ?? string.Empty;
+        app.OmegaBackupFolderPath = viewModel.BackupFolderPath ?? string.Empty;
+        app.OmegaFileNamePattern = viewModel.FileNamePattern ?? string.Empty;
+        SaveAppSettings();
+    }
+
+    /// <summary>
+    /// Reads the timing device's results of the events not finished yet from the folder the
+    /// settings name: Omega's files per heat or Quantum's results list.
+    /// </summary>
+    private void LoadResults()
+    {
+        var context = Context.Value;
+        var folder = Settings.Value.App.OmegaFolderPath;
+        var errors = new List<string>();
+        switch (context.Competition.ResultLoadType)
+        {
+            case OmegaType.Omega:
+                var stream = new OmegaStream(folder, Settings.Value);
+                foreach (var evt in context.Events.GetEventsSorted().Where(x => x.EventStatus != EventStatus.Finished))
+                {
+                    try
+                    {
+                        stream.LoadResults(evt);
+                    }
+                    catch (Exception ex)
+                    {
+                        errors.Add($"{evt.EventNumber}. {evt.Name}: {ex.Message}");
+                    }
+                }
+
+                break;
+            case OmegaType.Quantum:
+                try
+                {
+                    new QuantumParser(context).LoadResults(folder);
+                }
+                catch (Exception ex)
+                {
+                    errors.Add(ex.Message);
+                }
+
+                break;
+            default:
+                DialogService.Value.ShowInfo($"Závod nemá nastavené načítání výsledků z časomíry.");
+                return;
+        }
+
+        if (errors.Count > 0)
+        {
+            ShowErrors("Načtení výsledků z časomíry", errors);
+        }
+        else
+        {
+            DialogService.Value.ShowInfo($"Výsledky byly načteny.");
+        }
     }
 }
