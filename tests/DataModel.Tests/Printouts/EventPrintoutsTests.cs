@@ -96,7 +96,7 @@ public class EventPrintoutsTests
     }
 
     [Fact]
-    public async Task Diplomas_give_each_placed_entry_of_the_chosen_category_a_page()
+    public async Task Diplomas_give_each_placed_entry_of_the_chosen_categories_or_birth_years_a_page()
     {
         var context = await PdfHost.OpenAsync();
         var layout = PdfHost.Layout();
@@ -111,6 +111,11 @@ public class EventPrintoutsTests
         Assert.Contains("Novák Jan", pages[0]);
         Assert.Contains("1. místo", pages[0]);
         Assert.Contains("Dvořák Petr", pages[1]);
+
+        // By birth year instead: 2012 has Svobodová alone.
+        var page = Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [2012], 1)));
+        Assert.Contains("Svobodová Eva", page);
+        Assert.Contains("1. místo", page);
     }
 
     [Fact]
