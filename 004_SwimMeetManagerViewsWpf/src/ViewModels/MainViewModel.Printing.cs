@@ -27,14 +27,18 @@ public partial class MainViewModel
     }), _ => IsCompetitionOpen);
 
     /// <summary>
-    /// The club points rankings offered: men, women and all together, each scored by the points
-    /// of the final times in every finished event.
+    /// The club points definitions made in the editors; without any, a ranking of men, of women
+    /// and of all, each scored by the points of the final times in every finished event.
     /// </summary>
     public RelayCommand PrintClubPointsCommand => new(_ => OpenPrint<Printing.ClubPointsViewModel>(new ClubPointsView(), vm =>
     {
-        vm.ClubPoints.Add(new Printing.ClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Male, Gender.Male, "Muži"));
-        vm.ClubPoints.Add(new Printing.ClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Female, Gender.Female, "Ženy"));
-        vm.ClubPoints.Add(new Printing.ClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Mix, Gender.Mix, "Celkem"));
+        vm.Definitions.AddRange(ClubPointsDefinitions.Count > 0
+            ? ClubPointsDefinitions
+            : [new() { Name = "Muži", Gender = Gender.Male }, new() { Name = "Ženy", Gender = Gender.Female }, new() { Name = "Celkem", Gender = Gender.Mix }]);
+        for (var i = 0; i < vm.Definitions.Count; i++)
+        {
+            vm.ClubPoints.Add(new Printing.ClubPointsViewModel.ClubPointsItemViewModel(i, vm.Definitions[i].Gender, vm.Definitions[i].Name));
+        }
         vm.PrintFinaPoints = true;
     }), _ => IsCompetitionOpen);
 
@@ -101,11 +105,11 @@ public partial class MainViewModel
     public RelayCommand PrintEventResultsCommand => new(_ => OpenPrint<Printing.EventResultsViewModel>(new EventResultsView(), vm => FillEvents(vm.Sessions, vm.Events)), _ => IsCompetitionOpen);
 
     public RelayCommand PrintIndividualPointsCommand => new(_ => OpenPrint<Printing.IndividualPointsViewModel>(new IndividualPointsView(), vm =>
-        vm.Settings = new PointsIndividualSettings { Name = "Body jednotlivců" }), _ => IsCompetitionOpen);
+        vm.Settings = FillIndividualPoints(vm.Definitions)), _ => IsCompetitionOpen);
 
     public RelayCommand PrintIndividualPointsDiplomaCommand => new(_ => OpenPrint<Printing.IndividualPointsDiplomaViewModel>(new IndividualPointsDiplomaView(), vm =>
     {
-        vm.Settings = new PointsIndividualSettings { Name = "Body jednotlivců" };
+        vm.Settings = FillIndividualPoints(vm.Definitions);
         vm.DiplomaCount = 3;
     }), _ => IsCompetitionOpen);
 
@@ -137,6 +141,16 @@ public partial class MainViewModel
     {
         fill(view.GetViewModel<TViewModel>());
         ShowDialog(view);
+    }
+
+    /// <summary>
+    /// The individual points definitions made in the editors; without any, the points of the
+    /// final times in every event. Returns the first.
+    /// </summary>
+    private PointsIndividualSettings FillIndividualPoints(ObservableCollection<PointsIndividualSettings> definitions)
+    {
+        (IndividualPointsDefinitions.Count > 0 ? IndividualPointsDefinitions : [new() { Name = "Body jednotlivců" }]).ForEach(definitions.Add);
+        return definitions[0];
     }
 
     private void FillClubs(ObservableCollection<ClubItemViewModel> clubs)

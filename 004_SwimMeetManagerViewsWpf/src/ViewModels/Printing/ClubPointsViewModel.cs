@@ -19,6 +19,11 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
 
         public ObservableCollection<ClubPointsItemViewModel> ClubPoints { get; } = new();
 
+        /// <summary>
+        /// The club points definitions behind the rows: a row's Id is its definition's index.
+        /// </summary>
+        public List<PointsClubSettings> Definitions { get; } = new();
+
 
         /// <summary>
         /// No CustomSort is set here, unlike the other club screens. Rows show in the order they
@@ -159,13 +164,11 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
         #endregion
 
         /// <summary>
-        /// Each ticked row is a ranking of its gender, named after the row.
+        /// A ranking for each ticked row.
         /// </summary>
         protected override PdfPrintBase CreatePrint()
         {
-            var rankings = ClubPoints.Where(x => x.IsChecked)
-                .Select(x => new PointsClubSettings { Name = x.Name, Gender = x.Gender })
-                .ToList();
+            var rankings = ClubPoints.Where(x => x.IsChecked).Select(x => Definitions[(int)x.Id]).ToList();
 
             return new PdfClubPoints(rankings, PageTitle, PageSetting, SeparatePages, PrintClubName, PrintFinaPoints,
                 PrintPositionPoints, PrintEntryCount, PrintCompetitorsCount, PrintAverageAge);

@@ -1,3 +1,4 @@
+using System.Collections.ObjectModel;
 using DataModel.Pdf.Base;
 using DataModel.Pdf;
 using DataModel;
@@ -19,7 +20,12 @@ public class IndividualPointsDiplomaViewModel : PrintViewModel
     }
 
     /// <summary>
-    /// The scoring the points are counted by; the opener hands on the one chosen in the program.
+    /// The individual points definitions of the competition (made in the editors).
+    /// </summary>
+    public ObservableCollection<PointsIndividualSettings> Definitions { get; } = [];
+
+    /// <summary>
+    /// The definition the ranking is counted by, one of Definitions.
     /// </summary>
     public PointsIndividualSettings Settings
     {

@@ -1,3 +1,4 @@
+using System.Collections.ObjectModel;
 using DataModel.Pdf.Base;
 using DataModel.Pdf;
 using DataModel;
@@ -24,7 +25,12 @@ public class IndividualPointsViewModel : PrintViewModel
     }
 
     /// <summary>
-    /// The scoring the points are counted by; the opener hands on the one chosen in the program.
+    /// The individual points definitions of the competition (made in the editors).
+    /// </summary>
+    public ObservableCollection<PointsIndividualSettings> Definitions { get; } = [];
+
+    /// <summary>
+    /// The definition the ranking is counted by, one of Definitions.
     /// </summary>
     public PointsIndividualSettings Settings
     {
