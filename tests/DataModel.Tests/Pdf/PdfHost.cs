@@ -37,14 +37,27 @@ public static class PdfHost
     }
 
     /// <summary>
-    /// A layout with a header text, a footer page number and the given zone heights (pixels).
+    /// A layout with a header text and logo, a footer page number and the given zone heights (pixels).
     /// </summary>
     public static PageSetting Layout(double logoHeight = 40, double footHeight = 30)
     {
         var setting = new PageSetting { Name = "Test", LogoHeight = logoHeight, FootHeight = footHeight };
         setting.LogoTexts.Add(new PrintText("Velká cena Plzně", string.Empty, PrintCategory.StaticText, "Arial", 16, "Bold", 0) { Left = 40, Top = 10 });
+        setting.LogoImages.Add(new PrintImage(Logo()) { Left = 600, Top = 5, Height = 30 });
         setting.FootTexts.Add(new PrintText("Strana {0}", string.Empty, PrintCategory.PageNumber, "Arial", 12, string.Empty, 0) { Left = 40, Top = 5 });
         return setting;
+    }
+
+    private static byte[] Logo()
+    {
+        using var bitmap = new System.Drawing.Bitmap(40, 40);
+        using (var graphics = System.Drawing.Graphics.FromImage(bitmap))
+        {
+            graphics.FillEllipse(System.Drawing.Brushes.Blue, 0, 0, 40, 40);
+        }
+        using var stream = new MemoryStream();
+        bitmap.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+        return stream.ToArray();
     }
 
     /// <summary>

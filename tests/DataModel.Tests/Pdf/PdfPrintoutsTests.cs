@@ -22,11 +22,11 @@ public class PdfPrintoutsTests
         Assert.Contains("100 m VZ - přihlášky", page.Text);
         Assert.Contains("1 Příliš žluťoučký kůň 2010 Ž10 KPS 01:05,00 A 1/3 2 Dvořák Petr", page.Text);
         Assert.Contains("4x50 m VZ - přihlášky", page.Text);
-        // Header, footer with the licence, and the watermark of the unlicensed copy.
+        // Header text and logo, footer with the licence, and the watermark of the unlicensed copy.
         Assert.StartsWith("Velká cena Plzně", page.Text);
         Assert.Contains("Licence: Neregistrovaná", page.Text);
         Assert.EndsWith("Strana 1", page.Text);
-        Assert.Equal(1, page.Images);
+        Assert.Equal(2, page.Images);
     }
 
     [Fact]
@@ -70,7 +70,7 @@ public class PdfPrintoutsTests
         Assert.Contains("50m 100m", pages[1].Text);
         Assert.Contains("150m", pages[1].Text);
         Assert.DoesNotContain("200m", pages[1].Text);
-        // Cards print the main zone only: no footer, but the watermark.
+        // Cards print the main zone only: no footer and no logo, but the watermark.
         Assert.All(pages, p => Assert.DoesNotContain("Licence:", p.Text));
         Assert.All(pages, p => Assert.Equal(1, p.Images));
     }
@@ -95,7 +95,7 @@ public class PdfPrintoutsTests
         {
             Assert.StartsWith("Velká cena Plzně", pages[i].Text);
             Assert.EndsWith($"Strana {i + 1}", pages[i].Text);
-            Assert.Equal(1, pages[i].Images);
+            Assert.Equal(2, pages[i].Images);
         }
         // The session title, times and column headers head every following page.
         Assert.StartsWith("Velká cena Plzně 1. část - 4. 5. 2024 Začátek: 09:00 Rozplavání: 08:00 - 08:50 Disciplína", pages[1].Text);
