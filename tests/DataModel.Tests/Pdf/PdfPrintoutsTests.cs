@@ -102,14 +102,20 @@ public class PdfPrintoutsTests
     }
 
     [Fact]
-    public async Task Seeding_PrintsHeatsWithLanesRelaysAndReserves()
+    public async Task Seeding_PrintsRecordsHeatsWithLanesRelaysAndReserves()
     {
         var context = await PdfHost.OpenAsync();
-        var settings = new EventPrintSeedingSettings { PrintBirthYear = true, PrintCategory = true, PrintEntryTime = true, PrintReserves = true };
+        var settings = new EventPrintSeedingSettings { PrintBirthYear = true, PrintCategory = true, PrintEntryTime = true, PrintReserves = true, PrintRecords = true };
+        SwimMeetManager.Core.Repository.Resolve<Settings>().Records.Add(new Records
+        {
+            ShortName = "KR", PoolLength = 25, Print = true,
+            MixRecords = { new Record { LastName = "Rychlý", FirstName = "Josef", Distance = "100 m", Stroke = "VZ", Time = TimePeriod.ParseExact("00:58,00"), Year = 2020 } }
+        });
 
         var pages = PdfHost.Print(new PdfSeeding(StartListOf(context), PdfHost.Layout(), settings, "Startovní listina", true, null!));
 
         var text = Assert.Single(pages).Text;
+        Assert.Contains("100 m VZ KR 00:58,00 Rychlý Josef", text);
         Assert.Contains("Rozplavba 1/2", text);
         Assert.Contains("Rozplavba 2/2", text);
         Assert.Contains("3 Novák Jan 2010 Ž10 KPS", text);
