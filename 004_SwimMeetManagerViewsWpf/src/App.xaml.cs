@@ -100,6 +100,8 @@ public partial class App : Application
         Repository.Register(restApiClient);
         Repository.Register(licenseManager);
         Repository.Register(new Updater());
+        Repository.Register<IOnlineResultsService>(new OnlineResultsService());
+        Repository.Register<IHeatService>(new HeatService());
         Repository.Register<IExportResultsClient>(new ExportResultsClient(string.IsNullOrEmpty(settings.App.ResultsSystemUrl) ? DefaultResultsSystemUrl : settings.App.ResultsSystemUrl));
         Repository.Register<IExportService<ExportClubResultsViewModel>>(new ClubResultsExportService());
         Repository.Register<IExportService<ExportClubStartListViewModel>>(new ClubStartListExportService());

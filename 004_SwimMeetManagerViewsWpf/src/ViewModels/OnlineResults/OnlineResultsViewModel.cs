@@ -64,7 +64,6 @@ public class OnlineResultsViewModel : ViewModelBase
 
         IsDisconnected = true;
         ButtonConnectName = ConnectButtonText;
-        RequestClose += OnCloseRequested;
 
         DebugVisibility = Visibility.Collapsed;
     }
@@ -379,8 +378,7 @@ public class OnlineResultsViewModel : ViewModelBase
             StopStopwatch();
         }
 
-        // Unsubscribes itself before Dispose so the handler runs once per window.
-        RequestClose -= OnCloseRequested;
+        // The window calls this once, on closing.
         Dispose();
     }
 
