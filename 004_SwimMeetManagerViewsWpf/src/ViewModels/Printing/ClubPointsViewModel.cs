@@ -1,3 +1,6 @@
+using DataModel;
+using DataModel.Pdf.Base;
+using DataModel.Pdf;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Enums;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
@@ -15,6 +18,11 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
         #region -- Public properties -------------------------------------------
 
         public ObservableCollection<ClubPointsItemViewModel> ClubPoints { get; } = new();
+
+        /// <summary>
+        /// The club points definitions behind the rows: a row's Id is its definition's index.
+        /// </summary>
+        public List<PointsClubSettings> Definitions { get; } = new();
 
 
         /// <summary>
@@ -154,5 +162,16 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing
             #endregion
         }
         #endregion
+
+        /// <summary>
+        /// A ranking for each ticked row.
+        /// </summary>
+        protected override PdfPrintBase CreatePrint()
+        {
+            var rankings = ClubPoints.Where(x => x.IsChecked).Select(x => Definitions[(int)x.Id]).ToList();
+
+            return new PdfClubPoints(rankings, PageTitle, PageSetting, SeparatePages, PrintClubName, PrintFinaPoints,
+                PrintPositionPoints, PrintEntryCount, PrintCompetitorsCount, PrintAverageAge);
+        }
     }
 }
