@@ -16,11 +16,12 @@ public readonly struct TimePeriod : IComparable<TimePeriod>, IEquatable<TimePeri
     }
 
     /// <summary>
-    /// Empty text gives a zero time; other text must match <see cref="ParseExact"/>.
+    /// Empty text gives a zero time; other text must match <see cref="ParseExact"/> once its missing minutes are put in
+    /// front, as timing devices write them ("30,12" is "00:30,12", "1:02,45" is "01:02,45").
     /// </summary>
     public TimePeriod(string? time)
     {
-        Time = string.IsNullOrWhiteSpace(time) ? decimal.Zero : ParseExact(time).Time;
+        Time = string.IsNullOrWhiteSpace(time) ? decimal.Zero : ParseExact((time.Contains(':') ? time.Trim() : "0:" + time.Trim()).PadLeft(8, '0')).Time;
     }
 
     /// <summary>

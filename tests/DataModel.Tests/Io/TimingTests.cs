@@ -16,7 +16,7 @@ public class TimingTests
         }
         var heat2 = context.Heats.Find(12)!;
         Assert.Equal("00102.txt", Io.Settings.GetOmegaFileName(heat2));
-        File.WriteAllLines(Path.Combine(folder, "00101.txt"), ["3. 00:30,50 01:01,10 01:40,00", "4. 00:31.00 01:05.20"]);
+        File.WriteAllLines(Path.Combine(folder, "00101.txt"), ["3. 30,50 1:01,10 1:40,00", "4. 00:31.00 01:05.20"]);
         File.WriteAllLines(Path.Combine(folder, "00102.txt"), ["3. 00:33,00 01:09,90", "4. 00:35,00 01:15,00", "6. xx", "5. 00:40,00 01:20,00"]);
 
         new OmegaStream(folder, Io.Settings).LoadResults(evt);
