@@ -106,7 +106,7 @@ public partial class App : Application
         Repository.Register<IExportService<ExportClubResultsViewModel>>(new ClubResultsExportService());
         Repository.Register<IExportService<ExportClubStartListViewModel>>(new ClubStartListExportService());
         Repository.Register<IExportService<ExportEventStartListViewModel>>(new EventStartListExportService());
-        Repository.Register<IExportService<ExportClubPointsViewModel>>(new ClubPointsExportService());
+        Repository.Register<IExportService<ExportClubPointsViewModel>>(new ClubPointsExportService(() => ((MainWindow)Current.MainWindow).ViewModel.ClubPointsDefinitions));
         Repository.Register<IExportService<ExportEventResultsViewModel>>(new EventResultsExportService());
         Repository.Register<ITextResultsExportService>(new TextResultsExportService());
         Repository.Register<IServiceLogger>(new ServiceLogger(settings, new SystemVersionInfo(), licenseManager, restApiClient));

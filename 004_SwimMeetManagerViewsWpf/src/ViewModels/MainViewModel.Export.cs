@@ -76,13 +76,18 @@ public partial class MainViewModel
 
     private void OpenExportClubPoints()
     {
-        // The competition keeps no club points definitions: the tables offered are all clubs'
-        // points over all events, for both genders and for each.
+        // The club points definitions of the editors (Id = index), and all clubs' points over all
+        // events for both genders and for each (negative Ids).
         var view = new ExportClubPointsView();
         var items = view.ViewModel.ClubPoints;
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Mix, Gender.Mix, "Celkem"));
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Male, Gender.Male, "Muži"));
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Female, Gender.Female, "Ženy"));
+        for (var i = 0; i < ClubPointsDefinitions.Count; i++)
+        {
+            items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(i, ClubPointsDefinitions[i].Gender, ClubPointsDefinitions[i].Name));
+        }
+
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-1, Gender.Mix, "Celkem"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-2, Gender.Male, "Muži"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-3, Gender.Female, "Ženy"));
         view.ViewModel.ExportClubName = true;
         view.ViewModel.ExportFinaPoints = true;
         view.ViewModel.ExportPositionPoints = true;

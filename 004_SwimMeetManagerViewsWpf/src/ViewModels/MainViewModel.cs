@@ -40,6 +40,7 @@ public partial class MainViewModel : ViewModelBase
             IsCompetitionOpen = true;
             Title = $"SwimMeetManager - {Context.Value.Competition.Title}";
             Settings.Value.App.LastCompetitionPath = path;
+            SaveAppSettings();
             RefreshEvents();
         }
         catch (Exception ex)

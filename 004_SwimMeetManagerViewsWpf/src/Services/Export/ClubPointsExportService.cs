@@ -5,11 +5,12 @@ using SwimMeetManager.Views.Wpf.ViewModels.Export;
 namespace SwimMeetManager.Views.Wpf.Services.Export;
 
 /// <summary>
-/// The checked club points tables (ClubPointsManager, over all events, for the item's gender) to a
-/// spreadsheet (ClubPointsExcelExport). Clubs are ranked by position points when only those are
+/// The checked club points tables (ClubPointsManager) to a spreadsheet (ClubPointsExcelExport).
+/// An item's Id is the index of its club points definition (the editors'), or, when negative, a
+/// table over all events for the item's gender, ranked by position points when only those are
 /// asked for, else by FINA points.
 /// </summary>
-public class ClubPointsExportService : IExportService<ExportClubPointsViewModel>
+public class ClubPointsExportService(Func<IReadOnlyList<PointsClubSettings>> definitions) : IExportService<ExportClubPointsViewModel>
 {
     private Core.Data.Lazy<DataContext> Context { get; } = new();
     private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
@@ -32,7 +33,9 @@ public class ClubPointsExportService : IExportService<ExportClubPointsViewModel>
         var pointsType = viewModel.ExportPositionPoints && !viewModel.ExportFinaPoints ? PointsType.Position : PointsType.Fina;
         var manager = new ClubPointsManager(Context.Value, new ResultsManager(Context.Value));
         var tables = items
-            .Select(x => new ClubPointsTable(x.Name, manager.GetResults(new PointsClubSettings { Name = x.Name, Gender = x.Gender, PointsType = pointsType })))
+            .Select(x => new ClubPointsTable(x.Name, manager.GetResults(x.Id >= 0
+                ? definitions()[(int)x.Id]
+                : new PointsClubSettings { Name = x.Name, Gender = x.Gender, PointsType = pointsType })))
             .ToList();
         var configuration = new ExportClubPointsConfiguration
         {
