@@ -37,7 +37,7 @@ public partial class MainViewModel
         return Context.Value.Clubs.Select(x => x.Region).Where(x => !string.IsNullOrEmpty(x)).Distinct().Order();
     }
 
-    private void FillEvents(ICollection<SessionsItemViewModel> sessions, ICollection<EventItemViewModel> events)
+    private void AddEventItems(ICollection<SessionsItemViewModel> sessions, ICollection<EventItemViewModel> events)
     {
         foreach (var session in Context.Value.Sessions)
         {
@@ -70,7 +70,7 @@ public partial class MainViewModel
     private void OpenExportEventStartList()
     {
         var view = new ExportEventStartListView();
-        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        AddEventItems(view.ViewModel.Sessions, view.ViewModel.Events);
         ShowDialog(view);
     }
 
@@ -97,7 +97,7 @@ public partial class MainViewModel
     private void OpenExportEventResults()
     {
         var view = new ExportEventResultsView();
-        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        AddEventItems(view.ViewModel.Sessions, view.ViewModel.Events);
         view.ViewModel.PrintSettingsType = PrintSettingsType.Default;
         ShowDialog(view);
     }
@@ -106,7 +106,7 @@ public partial class MainViewModel
     {
         var view = new ExportCsvEventResultsView();
         var viewModel = view.ViewModel;
-        FillEvents(viewModel.Sessions, viewModel.Events);
+        AddEventItems(viewModel.Sessions, viewModel.Events);
         viewModel.ExportAction = async vm =>
         {
             var events = Context.Value.Events.GetEventsSorted().Where(e => vm.Events.Any(x => x.IsChecked && x.Id == e.Id)).ToList();
