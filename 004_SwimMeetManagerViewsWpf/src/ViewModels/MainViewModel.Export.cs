@@ -37,7 +37,7 @@ public partial class MainViewModel
         return Context.Value.Clubs.Select(x => x.Region).Where(x => !string.IsNullOrEmpty(x)).Distinct().Order();
     }
 
-    private void FillEvents(ICollection<SessionsItemViewModel> sessions, ICollection<EventItemViewModel> events)
+    private void AddEventItems(ICollection<SessionsItemViewModel> sessions, ICollection<EventItemViewModel> events)
     {
         foreach (var session in Context.Value.Sessions)
         {
@@ -70,19 +70,24 @@ public partial class MainViewModel
     private void OpenExportEventStartList()
     {
         var view = new ExportEventStartListView();
-        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        AddEventItems(view.ViewModel.Sessions, view.ViewModel.Events);
         ShowDialog(view);
     }
 
     private void OpenExportClubPoints()
     {
-        // The competition keeps no club points definitions: the tables offered are all clubs'
-        // points over all events, for both genders and for each.
+        // The club points definitions of the editors (Id = index), and all clubs' points over all
+        // events for both genders and for each (negative Ids).
         var view = new ExportClubPointsView();
         var items = view.ViewModel.ClubPoints;
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Mix, Gender.Mix, "Celkem"));
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Male, Gender.Male, "Muži"));
-        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel((long)Gender.Female, Gender.Female, "Ženy"));
+        for (var i = 0; i < ClubPointsDefinitions.Count; i++)
+        {
+            items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(i, ClubPointsDefinitions[i].Gender, ClubPointsDefinitions[i].Name));
+        }
+
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-1, Gender.Mix, "Celkem"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-2, Gender.Male, "Muži"));
+        items.Add(new ExportClubPointsViewModel.ClubPointsItemViewModel(-3, Gender.Female, "Ženy"));
         view.ViewModel.ExportClubName = true;
         view.ViewModel.ExportFinaPoints = true;
         view.ViewModel.ExportPositionPoints = true;
@@ -92,7 +97,7 @@ public partial class MainViewModel
     private void OpenExportEventResults()
     {
         var view = new ExportEventResultsView();
-        FillEvents(view.ViewModel.Sessions, view.ViewModel.Events);
+        AddEventItems(view.ViewModel.Sessions, view.ViewModel.Events);
         view.ViewModel.PrintSettingsType = PrintSettingsType.Default;
         ShowDialog(view);
     }
@@ -101,7 +106,7 @@ public partial class MainViewModel
     {
         var view = new ExportCsvEventResultsView();
         var viewModel = view.ViewModel;
-        FillEvents(viewModel.Sessions, viewModel.Events);
+        AddEventItems(viewModel.Sessions, viewModel.Events);
         viewModel.ExportAction = async vm =>
         {
             var events = Context.Value.Events.GetEventsSorted().Where(e => vm.Events.Any(x => x.IsChecked && x.Id == e.Id)).ToList();
