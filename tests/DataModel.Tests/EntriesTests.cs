@@ -17,14 +17,15 @@ public class EntriesTests
         context.CalculateFees();
         var summary = new SummaryCalculator(context).Calculate(null!);
 
-        // KPS: 100 + 3 competitors * 50 + 4 starts * 80 + 1 relay * 200; SKB: 100 + 2 * 50 + 3 * 80 + 200.
-        Assert.Equal([770, 640], context.Clubs.Select(c => c.EntryFee));
-        Assert.Equal("770 Kč", context.Clubs.Find(1)!.CalcFeeFormated());
+        // Fees of accepted entries only, and event 2 is not seeded: KPS: 100 + 3 competitors * 50 + 3 starts * 80
+        // + 1 relay * 200; SKB: 100 + 2 * 50 + 2 * 80 + 200.
+        Assert.Equal([690, 560], context.Clubs.Select(c => c.EntryFee));
+        Assert.Equal("690 Kč", context.Clubs.Find(1)!.CalcFeeFormated());
         Assert.Equal(3, summary.Count);
         var kps = summary[0].Summaries[0];
         Assert.Equal((3, 2, 1, 4, 3, 1), (kps.TotalCompetitors, kps.MaleCompetitors, kps.FemaleCompetitors, kps.TotalEntries, kps.MaleEntries, kps.FemaleEntries));
-        Assert.Equal(1410, summary[0].TotalSummary.TotalFee);
-        Assert.Equal(7, summary[0].TotalSummary.AcceptedTotalEntries);
+        Assert.Equal(1250, summary[0].TotalSummary.TotalFee);
+        Assert.Equal(5, summary[0].TotalSummary.AcceptedTotalEntries);
         // Category 2012-13: Eva and Adam.
         Assert.Equal(2, summary[2].TotalSummary.TotalCompetitors);
     }
@@ -58,8 +59,8 @@ public class EntriesTests
         var message = Assert.Single(list.Messages);
         Assert.Equal(LoadResultType.Update, message.Code);
         Assert.Contains("Jana Černá (SKB)", message.Description);
-        // Jana is no longer counted: 100 + 50 + 2 * 80 + 200.
-        Assert.Equal(510, context.Clubs.Find(2)!.CalcFee());
+        // Jana is no longer counted: 100 + 50 + 80 + 200 (Petr's unseeded event 2 is not accepted).
+        Assert.Equal(430, context.Clubs.Find(2)!.CalcFee());
     }
 
     [Fact]

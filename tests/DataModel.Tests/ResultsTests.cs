@@ -9,7 +9,7 @@ public class ResultsTests
         context.IndividualEntries.Find(102)!.Withdraw();
         context.IndividualEntries.Add(new EntryIndividual(TimePeriod.ParseExact("01:03,00"), context.Events.Find(1)!, false, context.Competitors.Find(2)!)
         {
-            FinalTime = TimePeriod.ParseExact("01:02,00")
+            FinalTime = TimePeriod.ParseExact("01:02,00"), Heat = context.Heats.Find(11), LineNumber = 5
         });
 
         var group = Assert.Single(new ResultsManager(context).GetResults(context.Events.Find(1)!).Groups);

@@ -50,9 +50,9 @@ public abstract class EntryBase : IIdentity
     public bool HasFinished => FinalTime.Time > 0 || IsDisqualified;
 
     /// <summary>
-    /// Entries that were withdrawn or deregistrated do not start.
+    /// An entry placed into a heat that was neither withdrawn nor deregistrated; the others do not start.
     /// </summary>
-    public bool IsAccepted => !Withdrawn && !Deregistrated;
+    public bool IsAccepted => Heat != null && !Withdrawn && !Deregistrated;
 
     /// <summary>
     /// Points of the final time after the base times of the settings (1000 for the base time).

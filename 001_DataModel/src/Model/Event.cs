@@ -129,9 +129,9 @@ public class Event : IIdentity
     }
 
     /// <summary>
-    /// Accepted entries that were not placed into a heat.
+    /// Entries neither withdrawn nor deregistrated that were not placed into a heat.
     /// </summary>
-    public List<EntryBase> GetReserves() => GetEntries().Where(e => e.IsAccepted && e.Heat == null).OrderBy(e => e.EntryTime.Time == 0 ? decimal.MaxValue : e.EntryTime.Time).ToList();
+    public List<EntryBase> GetReserves() => GetEntries().Where(e => !e.Withdrawn && !e.Deregistrated && e.Heat == null).OrderBy(e => e.EntryTime.Time == 0 ? decimal.MaxValue : e.EntryTime.Time).ToList();
 
     public string GetCategoriesShortText() => string.Join(", ", Categories.Select(c => c.ShortName));
 

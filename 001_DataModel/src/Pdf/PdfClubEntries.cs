@@ -65,9 +65,9 @@ public class PdfClubEntries(List<Club> clubs, PageSetting pageSetting, IComparer
             return;
 
         var heat = entry.Heat is null ? string.Empty : $"{entry.Heat.HeatNumberText}/{entry.LineNumber}";
-        // A reserve is an accepted entry without a heat; its position counts from 1.
+        // A reserve is an entry without a heat, neither withdrawn nor deregistrated; its position counts from 1.
         var reserves = entry.Event.GetReserves();
-        var reserve = entry.IsAccepted && entry.Heat is null ? $"N{reserves.FindIndex(r => r.Id == entry.Id) + 1}" : string.Empty;
+        var reserve = !entry.Withdrawn && !entry.Deregistrated && entry.Heat is null ? $"N{reserves.FindIndex(r => r.Id == entry.Id) + 1}" : string.Empty;
 
         table.AddRow(
         [
@@ -75,7 +75,7 @@ public class PdfClubEntries(List<Club> clubs, PageSetting pageSetting, IComparer
             new PdfTextCell(entry.EntryTime.ToString()),
             new PdfTextCell(heat),
             new PdfTextCell(reserve),
-            new PdfTextCell(entry.IsAccepted ? string.Empty : "odhlášen"),
+            new PdfTextCell(entry.Withdrawn || entry.Deregistrated ? "odhlášen" : string.Empty),
         ]);
     }
 

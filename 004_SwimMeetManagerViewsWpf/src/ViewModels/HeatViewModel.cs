@@ -52,7 +52,7 @@ public class HeatViewModel : ViewModelBase
 
         Entries.Clear();
         Entries.Add(new ListItem<long>(0, string.Empty));
-        var entries = swimEvent.GetEntries().Where(e => e.IsAccepted && (e.Heat == null || e.Heat.Id == heat?.Id)).ToList();
+        var entries = swimEvent.GetEntries().Where(e => !e.Withdrawn && !e.Deregistrated && (e.Heat == null || e.Heat.Id == heat?.Id)).ToList();
         foreach (var entry in entries.OrderBy(e => e.EntryName))
         {
             Entries.Add(new ListItem<long>(entry.Id, $"{entry.EntryName} ({entry.Club?.ShortName}) {entry.EntryTime}"));

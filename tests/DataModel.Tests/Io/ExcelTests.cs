@@ -83,6 +83,20 @@ public class ExcelTests
     }
 
     [Fact]
+    public async Task Start_list_shows_an_entry_without_a_heat_as_not_accepted()
+    {
+        var context = Io.Open();
+        var evt = new EventStartListExcelExport.EventEntries(context.Events.Find(2)!);
+        evt.Entries.AddRange(evt.Event.GetEntries());
+        var path = Path.Combine(Io.TempFolder(), "event.xlsx");
+
+        await new EventStartListExcelExport(path, [evt], true, true, true, true, true, true, true).ExportAsync(CancellationToken.None, null!);
+
+        using var file = SpreadsheetDocument.Open(path, false);
+        Assert.Equal(["Novák Jan", "2010", "M", "", "KPS", "01:30,00", "-", "N"], Cells.Read(file, 0).Row(2));
+    }
+
+    [Fact]
     public void Entries_summary_has_merged_group_headers_and_a_total_row()
     {
         var context = Io.Open();
@@ -97,7 +111,7 @@ public class ExcelTests
         Assert.Equal(("Přihlášení závodníci", HorizontalAlignmentValues.Center), (sheet["B1"], sheet.Align("B1")));
         Assert.Equal(["Klub", "Muži", "Ženy", "Celkem"], sheet.Row(2)[..4]);
         Assert.Equal("Startovné", sheet.Row(2)[^1]);
-        Assert.Equal(["KPS", "2", "1", "3", "3", "1", "4", "2", "1", "3", "3", "1", "4", "100 Kč"], sheet.Row(4));
+        Assert.Equal(["KPS", "2", "1", "3", "3", "1", "4", "2", "1", "3", "2", "1", "3", "100 Kč"], sheet.Row(4));
         Assert.Equal((true, HorizontalAlignmentValues.Right), (sheet.Bold("A4"), sheet.Align("A4")));
         Assert.Equal(["", "3", "2", "5", "5", "2", "7"], sheet.Row(6)[..7]);
         Assert.Equal("200 Kč", sheet.Row(6)[^1]);

@@ -111,7 +111,9 @@ public class ClubPrintoutsTests
         Assert.Equal(2, pages.Length);
         Assert.Contains("KPS", pages[0]);
         Assert.Contains("Vážení trenéři, posíláme rozpis startů.", pages[0]);
-        Assert.Contains("Novák Jan 100 m VZ 01:05,00 1/3 Novák Jan 100 m PRS 01:30,00", pages[0]);
+        // Only the starts placed into heats: event 2 is not seeded.
+        Assert.Contains("Novák Jan 100 m VZ 01:05,00 1/3", pages[0]);
+        Assert.DoesNotContain("100 m PRS", pages[0]);
         Assert.Contains("Dvořák Petr 100 m VZ 01:06,00 1/4", pages[1]);
     }
 
