@@ -74,9 +74,9 @@ public class Event : IIdentity
     public List<Heat> GetHeats() => new DataContext().Heats.Where(h => h.Event.Id == Id).OrderBy(h => h.HeatNumber).ToList();
 
     /// <summary>
-    /// Accepted entries with a result. The competition type does not change which entries count.
+    /// Accepted entries with a result, by final time with the disqualified last. The competition type does not change which entries count.
     /// </summary>
-    public List<EntryBase> GetResults(CompetitionType competitionType) => GetEntries().Where(e => e.IsAccepted && e.HasFinished).ToList();
+    public List<EntryBase> GetResults(CompetitionType competitionType) => GetEntries().Where(e => e.IsAccepted && e.HasFinished).OrderBy(e => e.IsDisqualified).ThenBy(e => e.FinalTime.Time).ToList();
 
     public List<EntryBase> GetResultsByCategory(Category[] categories) => GetResults(default).Where(e => e.MatchCategory(categories)).ToList();
 

@@ -80,12 +80,13 @@ public class ExportTests
         var omegaEntries = Io.ReadLines(Path.Combine(folder, "omega-entries.csv"));
         Assert.Equal(["Z-42", "Velká cena", "04.05.2024", "Plzeň", "25"], omegaEntries[..5]);
         Assert.Equal("C", omegaEntries[6]);
-        Assert.Equal("1;\"100V\";1;\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";01:05,00;0;1;3;04.05.2024;\"00:30,00\";\"\";\"\";\"\";\"\";\" \";\" \";\" \";\" \"", omegaEntries[19]);
+        // The finished event is listed by final time: Adam (out of competition, 01:00,00) first, then Jan.
+        Assert.Equal("1;\"100V\";2;\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";01:05,00;0;1;3;04.05.2024;\"00:30,00\";\"\";\"\";\"\";\"\";\" \";\" \";\" \";\" \"", omegaEntries[20]);
         Assert.Equal(19 + 7 + 2, omegaEntries.Length);
         Assert.Equal(omegaEntries.Length, Io.ReadLines(Path.Combine(folder, "omega-seeding.csv")).Length);
-        // Only SKB's rows, ranked as in the full list: Petr ties Jan for first, Jana is disqualified.
+        // Only SKB's rows, ranked as in the full list: Petr ties Jan for second after Adam, Jana is disqualified.
         var omegaResults = Io.ReadLines(Path.Combine(folder, "omega-results.csv"))[19..];
-        Assert.Equal(["1;\"100V\";1;\"DVOŘÁK\"", "1;\"100V\";0;\"ČERNÁ\"", "3;\"4x50V\";2;\"A\""], omegaResults.Select(l => string.Join(';', l.Split(';')[..4])));
+        Assert.Equal(["1;\"100V\";2;\"DVOŘÁK\"", "1;\"100V\";0;\"ČERNÁ\"", "3;\"4x50V\";2;\"A\""], omegaResults.Select(l => string.Join(';', l.Split(';')[..4])));
         Assert.Contains(";99:99,99;0;", omegaResults[1]);
 
         // PLAV09: date, lanes, then seven lines per event (number, distance and stroke, name, round, heats, gender, splits).

@@ -36,7 +36,8 @@ public class ResultsSystemTests
         Assert.Equal(["Z-42", "Velká cena", "04.05.2024", "Plzeň", "25"], lines[..5]);
         Assert.Equal(["C", "PLM50"], lines[6..8]);
         Assert.All(lines[8..19], l => Assert.Equal("", l));
-        Assert.StartsWith("1;\"100V\";1;\"100\";\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";\"CZE\";\"01:02,00\";524;1;3;04.05.2024;\"00:30,00\";\"\";", lines[19]);
+        // By final time: Adam (out of competition, 01:00,00) comes first, Jan second.
+        Assert.StartsWith("1;\"100V\";2;\"100\";\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";\"CZE\";\"01:02,00\";524;1;3;04.05.2024;\"00:30,00\";\"\";", lines[20]);
         var uploaded = File.ReadAllBytes(Path.Combine(data, "Z-42", ResultsSystemApp.ResultsFile));
         Assert.Equal(lines[19..], encoding.GetString(uploaded).Split(Environment.NewLine)[19..^1]);
         Assert.Equal("windows-1250", File.ReadAllText(Path.Combine(data, "Z-42", ResultsSystemApp.CharsetFile)));
@@ -59,8 +60,9 @@ public class ResultsSystemTests
         new ISExporter("Z-42", "tajne").ExportResults(path, [context.Clubs.Find(2)!], Encoding.UTF8);
 
         var rows = File.ReadAllLines(path)[19..].Select(l => l.Split(';')).ToList();
-        // SKB only: Petr shares first place; Jana is disqualified (place 0, no points, 99:99,99); the relay is second.
-        Assert.Equal([("1", "\"DVOŘÁK\"", "\"01:02,00\""), ("0", "\"ČERNÁ\"", "\"99:99,99\""), ("2", "\"A\"", "\"02:05,00\"")], rows.Select(r => (r[2], r[4], r[10])));
+        // SKB only: Petr shares second place with Jan (Adam of KPS swam 01:00,00 out of competition, the export ranks
+        // him too); Jana is disqualified (place 0, no points, 99:99,99); the relay is second.
+        Assert.Equal([("2", "\"DVOŘÁK\"", "\"01:02,00\""), ("0", "\"ČERNÁ\"", "\"99:99,99\""), ("2", "\"A\"", "\"02:05,00\"")], rows.Select(r => (r[2], r[4], r[10])));
         Assert.Equal("0", rows[1][11]);
         // A relay row has 29 split columns and four legs of four columns, the first leg named.
         Assert.Equal(15 + 29 + 16 + 1, rows[2].Length);
