@@ -5,14 +5,14 @@ namespace DataModel.Extensions
     public static class EnumExtensions
     {
         /// <summary>
-        /// Letter of the gender in exchanged files, whatever the program's language: M, F or X.
+        /// Letter of the gender in exchanged files, whatever the program's language: M, Z or X (the import readers take Z as female).
         /// </summary>
         public static string GetShortNameInvariant(this Gender gender)
         {
             return gender switch
             {
                 Gender.Male => "M",
-                Gender.Female => "F",
+                Gender.Female => "Z",
                 _ => "X"
             };
         }

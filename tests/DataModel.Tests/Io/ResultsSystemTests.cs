@@ -64,6 +64,8 @@ public class ResultsSystemTests
         // him too); Jana is disqualified (place 0, no points, 99:99,99); the relay is second.
         Assert.Equal([("2", "\"DVOŘÁK\"", "\"01:02,00\""), ("0", "\"ČERNÁ\"", "\"99:99,99\""), ("2", "\"A\"", "\"02:05,00\"")], rows.Select(r => (r[2], r[4], r[10])));
         Assert.Equal("0", rows[1][11]);
+        // A woman is "Z", the letter the import and deregistration readers take as female.
+        Assert.Equal("\"Z\"", rows[1][7]);
         // A relay row has 29 split columns and four legs of four columns, the first leg named.
         Assert.Equal(15 + 29 + 16 + 1, rows[2].Length);
         Assert.Equal(["\"Dvořák\"", "\"Petr\"", "\"2011\"", "\"M\""], rows[2][44..48]);
