@@ -60,13 +60,11 @@ public class RefereeSerializer
     public void SaveToFile(string path, List<Referee> referees)
     {
         using StreamWriter sw = new StreamWriter(path, false, context.DefaultEncoding);
-        // The saved order is function, name, club and class, which differs from the order
-        // LoadFromFile reads.
-        sw.WriteLine(@"Funkce;Jméno a příjmení;Klub;Třída");
+        sw.WriteLine(@"Jméno a příjmení;Klub;Třída;Funkce");
 
         foreach (Referee referee in referees)
         {
-            List<string> values = [referee.Function, referee.Name, referee.Club, referee.Qualification];
+            List<string> values = [referee.Name, referee.Club, referee.Qualification, referee.Function];
             sw.WriteLine(values.Join(col => col ?? string.Empty, ';'));
         }
     }

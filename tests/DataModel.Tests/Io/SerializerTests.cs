@@ -48,6 +48,9 @@ public class SerializerTests
 
         Assert.Equal([("Jan Novák", "KPS", "Vrchní rozhodčí", "I."), ("Eva Malá", "SKB", "Startér", ""), ("Petr Dvořák", "SKB", "", "")],
             referees.Select(r => (r.Name, r.Club, r.Function, r.Qualification)));
-        Assert.Equal(["Funkce;Jméno a příjmení;Klub;Třída", "Vrchní rozhodčí;Jan Novák;KPS;I.", "Startér;Eva Malá;SKB;", ";Petr Dvořák;SKB;"], Io.ReadLines(path));
+        Assert.Equal("Jméno a příjmení;Klub;Třída;Funkce", Io.ReadLines(path)[0]);
+        // What is saved reads back the same.
+        Assert.Equal(referees.Select(r => (r.Name, r.Club, r.Function, r.Qualification)),
+            serializer.LoadFromFile(path).Select(r => (r.Name, r.Club, r.Function, r.Qualification)));
     }
 }
