@@ -56,6 +56,8 @@ public class UpdaterTests : IDisposable
         await using var server = await StartServerAsync();
         var data = await server.CreateRestApiClient().GetLastVersionAsync();
 
+        // An installer large enough that the download is still running when the first progress report cancels it.
+        await File.WriteAllBytesAsync(Path.Combine(server.DataFolder, "files", data.FileName), new byte[64 * 1024 * 1024]);
         using var cancellation = new CancellationTokenSource();
         var updater = new Updater();
         updater.DownloadProgressChanged += (_, _) => cancellation.Cancel();
