@@ -19,6 +19,10 @@ public class DataContext
     private static readonly IdentityList<EntryIndividual> IndividualEntryList = [];
     private static readonly IdentityList<EntryRelay> RelayEntryList = [];
     private static readonly List<PointsPair> PositionPointsList = [];
+    private static readonly List<PointsClubSettings> ClubPointsList = [];
+    private static readonly List<PointsIndividualSettings> IndividualPointsList = [];
+    private static readonly List<PageSetting> PageSettingList = [];
+    private static readonly List<Referee> RefereeList = [];
 
     static DataContext()
     {
@@ -53,6 +57,20 @@ public class DataContext
     public List<PointsPair> PositionPoints => PositionPointsList;
 
     /// <summary>
+    /// The club points and individual points definitions made in the editors.
+    /// </summary>
+    public List<PointsClubSettings> ClubPointsSettings => ClubPointsList;
+
+    public List<PointsIndividualSettings> IndividualPointsSettings => IndividualPointsList;
+
+    /// <summary>
+    /// The print layouts of the competition: diploma layouts and page layouts of the other printouts.
+    /// </summary>
+    public List<PageSetting> PageSettings => PageSettingList;
+
+    public List<Referee> Referees => RefereeList;
+
+    /// <summary>
     /// Encoding of the text files the program reads and writes (Windows-1250, Central European).
     /// </summary>
     public Encoding DefaultEncoding => Encoding.GetEncoding(1250);
@@ -67,6 +85,10 @@ public class DataContext
             competition = new CompetitionInfo();
             RelayEntryList.Clear();
             PositionPointsList.Clear();
+            ClubPointsList.Clear();
+            IndividualPointsList.Clear();
+            PageSettingList.Clear();
+            RefereeList.Clear();
             IndividualEntryList.Clear();
             CompetitorList.Clear();
             ClubList.Clear();

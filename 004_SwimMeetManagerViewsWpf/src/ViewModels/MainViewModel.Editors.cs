@@ -34,10 +34,11 @@ public partial class MainViewModel
     public ObservableCollection<EditorMenuItem> IndividualPointsItems { get; } = [];
 
     /// <summary>
-    /// The club points and individual points definitions made in the editors, for the points screens.
+    /// The club points and individual points definitions made in the editors, for the points screens: the open
+    /// competition's, saved with it.
     /// </summary>
-    public List<PointsClubSettings> ClubPointsDefinitions { get; } = [];
-    public List<PointsIndividualSettings> IndividualPointsDefinitions { get; } = [];
+    public List<PointsClubSettings> ClubPointsDefinitions => Context.Value.ClubPointsSettings;
+    public List<PointsIndividualSettings> IndividualPointsDefinitions => Context.Value.IndividualPointsSettings;
 
     public RelayCommand SaveCompetitionCommand => new(_ => SaveCompetition(), _ => IsCompetitionOpen);
     public RelayCommand BackupsCommand => new(_ => OpenBackups(), _ => IsCompetitionOpen);

@@ -134,12 +134,17 @@ public partial class MainViewModel
     }), _ => IsCompetitionOpen);
 
     /// <summary>
-    /// Fills the screen's view model and shows the screen.
+    /// Fills the screen's view model and shows the screen. The screen offers the competition's page layouts by name,
+    /// the diploma layouts for diplomas and the others for the other printouts, the first chosen.
     /// </summary>
-    private static void OpenPrint<TViewModel>(Window view, Action<TViewModel> fill)
+    private void OpenPrint<TViewModel>(Window view, Action<TViewModel> fill)
         where TViewModel : PrintViewModel
     {
-        fill(view.GetViewModel<TViewModel>());
+        var vm = view.GetViewModel<TViewModel>();
+        var isDiploma = vm is Printing.DiplomaViewModel or Printing.IndividualPointsDiplomaViewModel;
+        Context.Value.PageSettings.Where(p => p.IsDiploma == isDiploma).ToList().ForEach(vm.PageSettings.Add);
+        vm.PageSetting = vm.PageSettings.FirstOrDefault() ?? new();
+        fill(vm);
         ShowDialog(view);
     }
 

@@ -1,5 +1,6 @@
 using System.IO.Compression;
 using DataModel.Serialization.Competition;
+using DataModel.Tests.Pdf;
 using SwimMeetManager.Core;
 
 namespace DataModel.Tests.Editors;
@@ -20,6 +21,14 @@ public class CompetitionSaveTests
         evt.ReservesPrintLimit = 3;
         context.Categories.Find(2)!.RelayCategory = RelayCategoryType.Junior;
         context.IndividualEntries.Find(104)!.Note = "pozdě";
+        // The editors' points definitions, the referees and a page layout with its logo image.
+        context.ClubPointsSettings.Add(new PointsClubSettings { Name = "Oddíly", Gender = Gender.Male, ClubsLimit = 2, PointsType = PointsType.Position,
+            UseJackpot = true, Categories = [context.Categories.Find(1)!], Events = [context.Events.Find(1)!, context.Events.Find(3)!] });
+        context.IndividualPointsSettings.Add(new PointsIndividualSettings { Name = "Jednotlivci", AllEvents = false, EventsNumber = 2,
+            IndividualScorePoints = PointsType.Masters, Events = [context.Events.Find(1)!] });
+        context.Referees.Add(new Referee("Karel Sudí", "KPS", "Vrchní rozhodčí", "I") { Id = 7 });
+        var layout = PdfHost.Layout();
+        context.PageSettings.Add(layout);
         var path1 = Path.Combine(TempFolder(), "závod.zip");
         var path2 = Path.Combine(TempFolder(), "závod.zip");
 
@@ -50,6 +59,18 @@ public class CompetitionSaveTests
         Assert.Equal(("pozdě", "SW 5.1"), (context.IndividualEntries.Find(104)!.Note, context.IndividualEntries.Find(104)!.DisqualificationRule));
         Assert.Equal([1L, 5L], context.RelayEntries.Find(301)!.Competitors.Select(c => c.Id));
         Assert.Equal("08:50", context.Sessions[0].WarmUpEnd.ToString());
+        var clubPoints = Assert.Single(context.ClubPointsSettings);
+        Assert.Equal(("Oddíly", Gender.Male, 2, PointsType.Position, true), (clubPoints.Name, clubPoints.Gender, clubPoints.ClubsLimit, clubPoints.PointsType, clubPoints.UseJackpot));
+        Assert.Equal([1L], clubPoints.Categories.Select(c => c.Id));
+        Assert.Equal([1L, 3L], clubPoints.Events.Select(e => e.Id));
+        var individualPoints = Assert.Single(context.IndividualPointsSettings);
+        Assert.Equal(("Jednotlivci", false, 2, PointsType.Masters, 1L), (individualPoints.Name, individualPoints.AllEvents, individualPoints.EventsNumber,
+            individualPoints.IndividualScorePoints, Assert.Single(individualPoints.Events).Id));
+        var referee = Assert.Single(context.Referees);
+        Assert.Equal((7L, "Karel Sudí", "KPS", "Vrchní rozhodčí", "I"), (referee.Id, referee.Name, referee.Club, referee.Function, referee.Qualification));
+        var page = Assert.Single(context.PageSettings);
+        Assert.Equal(("Test", 40d, 30d, "Velká cena Plzně", "Strana {0}"), (page.Name, page.LogoHeight, page.FootHeight, Assert.Single(page.LogoTexts).Text, Assert.Single(page.FootTexts).Text));
+        Assert.Equal(layout.LogoImages[0].Image, Assert.Single(page.LogoImages).Image);
     }
 
     [Fact]

@@ -1,6 +1,7 @@
 using DataModel.Pdf;
 using DataModel.Pdf.Base;
 using DataModel.Serialization;
+using DataModel.Serialization.Competition;
 using DataModel.Tests.Pdf;
 using RalteVik.PrintPageLayout.Enums;
 using RalteVik.PrintPageLayout.ViewModels;
@@ -116,6 +117,26 @@ public class EventPrintoutsTests
         var page = Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [2012], 1)));
         Assert.Contains("Svobodová Eva", page);
         Assert.Contains("1. místo", page);
+    }
+
+    [Fact]
+    public async Task A_diploma_layout_saved_with_the_competition_prints_its_texts_once_loaded()
+    {
+        var context = await PdfHost.OpenAsync();
+        var diploma = PdfHost.Layout();
+        diploma.Name = "Diplom";
+        diploma.IsDiploma = true;
+        diploma.MainTexts.Add(new PrintText("Diplom pro {0}", string.Empty, PrintCategory.CompetitorName, "Arial", 20, string.Empty, 0) { Left = 40, Top = 100 });
+        context.PageSettings.AddRange([PdfHost.Layout(), diploma]);
+        var path = Path.Combine(Directory.CreateTempSubdirectory("datamodel-diploma").FullName, "competition.zip");
+        new CompetitionFileWriter(context).Save(path);
+        new CompetitionFileReader(context, SwimMeetManager.Core.Repository.Resolve<Settings>()).Load(path);
+
+        var page = Assert.Single(PdfHost.Print(new PdfDiploma(context.PageSettings.Single(p => p.IsDiploma), [.. context.Events], [], [2012], 1)));
+        Assert.Contains("Diplom pro Svobodová Eva", page.Text);
+        Assert.Contains("Velká cena Plzně", page.Text);
+        // The layout's logo and the watermark.
+        Assert.Equal(2, page.Images);
     }
 
     [Fact]

@@ -7,7 +7,8 @@ namespace DataModel.Serialization.Competition;
 /// <summary>
 /// Opens a competition file: a zip archive with one XML document per list (Competition.xml, Categories.xml,
 /// Sessions.xml, Events.xml, Heats.xml, Clubs.xml, Competitors.xml, Entries.xml, Relays.xml and, optionally,
-/// Distances.xml, Strokes.xml and PositionPoints.xml), each written by the DataContractSerializer of its Data type.
+/// Distances.xml, Strokes.xml, PositionPoints.xml, ClubPoints.xml, IndividualPoints.xml, Referees.xml, PageSettings.xml
+/// and Images.xml with the images' files), each written by the DataContractSerializer of its Data type.
 /// The records are mapped by <see cref="CompetitionMapper"/> into the context, which is emptied first.
 /// </summary>
 public class CompetitionFileReader
@@ -81,6 +82,40 @@ public class CompetitionFileReader
         }
 
         context.PositionPoints.AddRange((Read<PositionPointsList>(archive, "PositionPoints.xml") ?? []).Select(mapper.MapPositionPoints));
+        context.ClubPointsSettings.AddRange((Read<ClubPointsList>(archive, "ClubPoints.xml") ?? []).Select(mapper.MapClubPoints));
+        context.IndividualPointsSettings.AddRange((Read<IndividualPointsList>(archive, "IndividualPoints.xml") ?? []).Select(mapper.MapIndividualPoints));
+        context.Referees.AddRange((Read<RefereeList>(archive, "Referees.xml") ?? []).Select(mapper.MapReferee));
+
+        // The page settings place the images of Images.xml by id; an image without its bytes in the archive is left out.
+        IdentityList<MemoryImage> images = [];
+        foreach (ImageFileData image in Read<ImageFileList>(archive, "Images.xml") ?? [])
+        {
+            ZipArchiveEntry? file = archive.GetEntry(ImagePath(image));
+            if (file != null)
+            {
+                images.Add(mapper.MapMemoryImage(image, ReadBytes(file)));
+            }
+        }
+
+        foreach (PageSettingsData data in Read<PageSettingsList>(archive, "PageSettings.xml") ?? [])
+        {
+            PageSetting pageSetting = new();
+            mapper.MapPageSettings(data, pageSetting, images);
+            context.PageSettings.Add(pageSetting);
+        }
+    }
+
+    /// <summary>
+    /// The archive entry holding an image's bytes.
+    /// </summary>
+    public static string ImagePath(ImageFileData image) => $"Images/{image.Name}";
+
+    private static byte[] ReadBytes(ZipArchiveEntry entry)
+    {
+        using System.IO.Stream stream = entry.Open();
+        using MemoryStream memory = new();
+        stream.CopyTo(memory);
+        return memory.ToArray();
     }
 
     private static CompetitionInfo MapCompetition(CompetitionData data)

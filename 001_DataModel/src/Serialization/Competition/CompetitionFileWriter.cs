@@ -8,7 +8,8 @@ namespace DataModel.Serialization.Competition;
 /// Saves the open competition into a competition file: the zip archive that <see cref="CompetitionFileReader"/>
 /// opens, one XML document per list, each written by the DataContractSerializer of its Data type. The records are
 /// the reverse of what <see cref="CompetitionMapper"/> maps: objects refer to each other by id, events to their
-/// distance by name and to their stroke by short name; the distances and strokes the events use are saved too.
+/// distance by name and to their stroke by short name; the distances and strokes the events use are saved too, and the
+/// page settings' images as files of their own.
 /// </summary>
 public class CompetitionFileWriter
 {
@@ -44,6 +45,27 @@ public class CompetitionFileWriter
             Individual = p.IndividualPoints,
             Relay = p.RelayPoints
         })]);
+        Write<ClubPointsList>(archive, "ClubPoints.xml", [.. context.ClubPointsSettings.Select(MapClubPoints)]);
+        Write<IndividualPointsList>(archive, "IndividualPoints.xml", [.. context.IndividualPointsSettings.Select(MapIndividualPoints)]);
+        Write<RefereeList>(archive, "Referees.xml", [.. context.Referees.Select(r => new RefereeData
+        {
+            Id = r.Id,
+            Name = r.Name,
+            Function = r.Function,
+            Qualification = r.Qualification,
+            Club = r.Club
+        })]);
+        Write<PageSettingsList>(archive, "PageSettings.xml", [.. context.PageSettings.Select(MapPageSettings)]);
+
+        // The images the page settings place, once each: listed by id and name, their bytes in the file of that name.
+        List<PrintImage> images = [.. context.PageSettings.SelectMany(p => p.LogoImages.Concat(p.MainImages).Concat(p.FootImages)).DistinctBy(i => i.Id)];
+        ImageFileList imageFiles = [.. images.Select(i => new ImageFileData { Id = i.Id, Name = i.Id.ToString() })];
+        Write(archive, "Images.xml", imageFiles);
+        for (int i = 0; i < images.Count; i++)
+        {
+            using System.IO.Stream stream = archive.CreateEntry(CompetitionFileReader.ImagePath(imageFiles[i])).Open();
+            stream.Write(images[i].Image);
+        }
     }
 
     private static CompetitionData MapCompetition(CompetitionInfo info)
@@ -218,6 +240,92 @@ public class CompetitionFileWriter
             LimitType = limit.LimitType,
             LimitValue = limit.LimitValue,
             OnlyFinalA = limit.OnlyFinalA
+        };
+    }
+
+    private static ClubPointsData MapClubPoints(PointsClubSettings points)
+    {
+        return new ClubPointsData
+        {
+            AllEvents = points.AllEvents,
+            Name = points.Name,
+            ClubsLimit = points.ClubsLimit,
+            Gender = points.Gender,
+            PointsType = points.PointsType,
+            EventCompetitorsLimit = points.EventCompetitorsLimit,
+            Events = [.. points.Events.Select(e => e.Id)],
+            Categories = [.. points.Categories.Select(c => c.Id)],
+            UseJackpot = points.UseJackpot
+        };
+    }
+
+    private static IndividualPointsData MapIndividualPoints(PointsIndividualSettings points)
+    {
+        return new IndividualPointsData
+        {
+            AllEvents = points.AllEvents,
+            Name = points.Name,
+            CompetitorsLimit = points.CompetitorsLimit,
+            EventsNumber = points.EventsNumber,
+            ScoreType = points.IndividualPointsType,
+            Gender = points.Gender,
+            Events = [.. points.Events.Select(e => e.Id)],
+            Categories = [.. points.Categories.Select(c => c.Id)],
+            IndividualScoreType = points.IndividualScorePoints
+        };
+    }
+
+    private static PageSettingsData MapPageSettings(PageSetting setting)
+    {
+        return new PageSettingsData
+        {
+            Name = setting.Name,
+            IsDiploma = setting.IsDiploma,
+            PaperSize = setting.PaperSize,
+            FootHeight = setting.FootHeight,
+            LogoHeight = setting.LogoHeight,
+            LogoImages = [.. setting.LogoImages.Select(MapPrintImage)],
+            MainImages = [.. setting.MainImages.Select(MapPrintImage)],
+            FootImages = [.. setting.FootImages.Select(MapPrintImage)],
+            LogoTexts = [.. setting.LogoTexts.Select(MapPrintText)],
+            MainTexts = [.. setting.MainTexts.Select(MapPrintText)],
+            FootTexts = [.. setting.FootTexts.Select(MapPrintText)]
+        };
+    }
+
+    private static PrintImageData MapPrintImage(PrintImage image)
+    {
+        return new PrintImageData
+        {
+            ImageId = image.Id,
+            Left = image.Left,
+            Top = image.Top,
+            Width = image.Width,
+            Height = image.Height,
+            Opacity = image.Opacity
+        };
+    }
+
+    /// <summary>
+    /// The text as written in the layout, not formatted with the parameters of the last printout.
+    /// </summary>
+    private static PrintTextData MapPrintText(PrintText text)
+    {
+        return new PrintTextData
+        {
+            Text = text.Text,
+            DateTimeFormat = text.DateTimeFormat,
+            Category = text.Category,
+            Align = text.Align,
+            Left = text.Left,
+            Top = text.Top,
+            Width = text.Width,
+            Height = text.Height,
+            FontFamily = text.FontFamily,
+            FontSize = text.FontSize,
+            FontStyle = text.FontStyle,
+            FontWeight = text.FontWeight,
+            FontColor = text.FontColor
         };
     }
 

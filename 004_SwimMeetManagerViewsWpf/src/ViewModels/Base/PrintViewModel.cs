@@ -34,10 +34,19 @@ public abstract class PrintViewModel : ViewModelBase
     public RelayCommand SaveCommand { get; }
 
     /// <summary>
-    /// The page layout (header, footer, images) the printout is drawn in; the opener sets the one
-    /// chosen in the program, else the page is plain.
+    /// The page layout (header, footer, images, diploma texts) the printout is drawn in, chosen by
+    /// name among <see cref="PageSettings"/>; without one the page is plain.
     /// </summary>
-    public PageSetting PageSetting { get; set; } = new();
+    public PageSetting PageSetting
+    {
+        get => GetValue(() => PageSetting) ?? new();
+        set => SetValue(() => PageSetting, value);
+    }
+
+    /// <summary>
+    /// The page layouts the screen offers; the opener fills them from the open competition.
+    /// </summary>
+    public ObservableCollection<PageSetting> PageSettings { get; } = [];
 
     /// <summary>
     /// The open competition.

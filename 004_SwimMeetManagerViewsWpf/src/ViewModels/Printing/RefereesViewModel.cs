@@ -19,9 +19,18 @@ public class RefereesViewModel : PrintViewModel
 
     private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
 
+    /// <summary>
+    /// The list starts with the open competition's referees and is kept in it, so it is saved with the competition.
+    /// </summary>
     public RefereesViewModel()
     {
         LoadCommand = new RelayCommand(_ => Load());
+        Context.Referees.ForEach(Referees.Add);
+        Referees.CollectionChanged += (_, _) =>
+        {
+            Context.Referees.Clear();
+            Context.Referees.AddRange(Referees);
+        };
     }
 
     #region Bindings

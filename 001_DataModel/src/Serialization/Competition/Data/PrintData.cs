@@ -178,4 +178,17 @@ namespace DataModel.Serialization.Competition.Data
         [DataMember(Name = "FootTexts", Order = 11)]
         public List<PrintTextData> FootTexts { get; set; } = [];
     }
+
+    [CollectionDataContract(Name = "PageSettingsList", Namespace = "", ItemName = "PageSettings")]
+    public class PageSettingsList : List<PageSettingsData>
+    {
+    }
+
+    /// <summary>
+    /// The images the page settings place; each one's bytes are the archive entry "Images/" + its name.
+    /// </summary>
+    [CollectionDataContract(Name = "ImageFiles", Namespace = "", ItemName = "ImageFile")]
+    public class ImageFileList : List<ImageFileData>
+    {
+    }
 }
