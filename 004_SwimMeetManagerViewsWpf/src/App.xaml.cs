@@ -116,7 +116,8 @@ public partial class App : Application
 
     /// <summary>
     /// The first start after an older version moves its configuration file into the JSON files
-    /// (the configuration folder does not exist yet); later starts read the JSON files.
+    /// (the configuration folder does not exist yet); later starts read the JSON files: app settings,
+    /// distances, strokes, disqualification codes, club register and records tables.
     /// </summary>
     private static Settings LoadSettings(ConfigurationService configurationService)
     {
@@ -145,6 +146,31 @@ public partial class App : Application
             Country = x.Country,
             Region = x.Region
         }));
+        settings.Records = configurationService.GetRecords().Select(t => new Records
+        {
+            Id = t.Id,
+            Name = t.Name,
+            ShortName = t.ShortName,
+            PoolLength = t.PoolLength,
+            Print = t.Print,
+            MenRecords = t.MenRecords.Select(ToRecord).ToList(),
+            WomenRecords = t.WomenRecords.Select(ToRecord).ToList(),
+            MixRecords = t.MixRecords.Select(ToRecord).ToList()
+        }).ToList();
         return settings;
     }
+
+    private static Record ToRecord(DataModel.Configuration.RecordItem item) => new()
+    {
+        Id = item.Id,
+        FirstName = item.FirstName,
+        LastName = item.LastName,
+        BirthYear = item.BirthYear,
+        Club = item.Club,
+        Place = item.Place,
+        Distance = item.Distance,
+        Stroke = item.Stroke,
+        Time = new TimePeriod(item.Time),
+        Year = item.Year
+    };
 }

@@ -208,26 +208,11 @@ public partial class MainViewModel
     }
 
     /// <summary>
-    /// The records tables are read from the configuration when the settings hold none, and saved into it on OK.
+    /// The records tables of the settings (the start reads them from the configuration), saved into the configuration on OK.
     /// </summary>
     private void OpenRecords()
     {
         var settings = Settings.Value;
-        if (settings.Records.Count == 0)
-        {
-            settings.Records = ConfigurationService.Value.GetRecords().Select(t => new Records
-            {
-                Id = t.Id,
-                Name = t.Name,
-                ShortName = t.ShortName,
-                PoolLength = t.PoolLength,
-                Print = t.Print,
-                MenRecords = t.MenRecords.Select(ToRecord).ToList(),
-                WomenRecords = t.WomenRecords.Select(ToRecord).ToList(),
-                MixRecords = t.MixRecords.Select(ToRecord).ToList()
-            }).ToList();
-        }
-
         var view = new RecordsView();
         var viewModel = view.ViewModel;
         viewModel.EditRecordFunc = record =>
@@ -257,20 +242,6 @@ public partial class MainViewModel
         }));
         ConfigurationService.Value.SaveRecords(list);
     }
-
-    private static Record ToRecord(RecordItem item) => new()
-    {
-        Id = item.Id,
-        FirstName = item.FirstName,
-        LastName = item.LastName,
-        BirthYear = item.BirthYear,
-        Club = item.Club,
-        Place = item.Place,
-        Distance = item.Distance,
-        Stroke = item.Stroke,
-        Time = new TimePeriod(item.Time),
-        Year = item.Year
-    };
 
     private static RecordItem ToRecordItem(Record record) => new()
     {
