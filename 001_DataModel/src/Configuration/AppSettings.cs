@@ -40,6 +40,12 @@ public class AppSettings : IConfiguration
     public DateTime LastNewsDate { get; set; }
     public bool ShowWebNews { get; set; }
     public OnlineResultsSettings OnlineResultsSettings { get; set; } = new();
+    public bool ShowFinalA { get; set; }
+    public bool KeepHeatNumbers { get; set; }
+    public bool PreviewPlaceholders { get; set; }
+    public string RecordsUrl { get; set; } = string.Empty;
+    public bool IsAutoXmlExportEnabled { get; set; }
+    public string AutoXmlExportFilePath { get; set; } = string.Empty;
 
     /// <summary>
     /// Base address of the national results system (the results export uploads there).

@@ -64,6 +64,12 @@ public partial class MainViewModel
         viewModel.UpdateEnabled = app.UpdateOption != UpdateOption.Never;
         viewModel.ShowWebNews = app.ShowWebNews;
         viewModel.Localization = viewModel.Localizations.FirstOrDefault(x => x.Code == app.Localization) ?? viewModel.Localizations[0];
+        viewModel.ShowFinalA = app.ShowFinalA;
+        viewModel.KeepHeatNumbers = app.KeepHeatNumbers;
+        viewModel.PreviewPlaceholders = app.PreviewPlaceholders;
+        viewModel.RecordsUrl = app.RecordsUrl;
+        viewModel.IsAutoXmlExportEnabled = app.IsAutoXmlExportEnabled;
+        viewModel.AutoXmlExportFilePath = app.AutoXmlExportFilePath;
 
         if (!ShowDialog(view, viewModel))
         {
@@ -77,6 +83,12 @@ public partial class MainViewModel
         app.UpdateOption = viewModel.UpdateEnabled ? UpdateOption.Automatic : UpdateOption.Never;
         app.ShowWebNews = viewModel.ShowWebNews;
         app.Localization = viewModel.Localization.Code;
+        app.ShowFinalA = viewModel.ShowFinalA;
+        app.KeepHeatNumbers = viewModel.KeepHeatNumbers;
+        app.PreviewPlaceholders = viewModel.PreviewPlaceholders;
+        app.RecordsUrl = viewModel.RecordsUrl;
+        app.IsAutoXmlExportEnabled = viewModel.IsAutoXmlExportEnabled;
+        app.AutoXmlExportFilePath = viewModel.AutoXmlExportFilePath;
         SaveAppSettings();
     }
 

@@ -16,7 +16,8 @@ public class ConfigurationTests
         Assert.Empty(service.GetClubs());
         Assert.NotNull(service.GetAppSettings().OnlineResultsSettings);
 
-        var settings = new AppSettings { BackupCount = 5, OmegaFolderPath = "/omega", ResultsSystemUrl = "http://127.0.0.1:5070", TimeStamp = new DateTime(2024, 5, 4), LastNewsDate = new DateTime(2024, 1, 1), UpdateOption = UpdateOption.Never };
+        var settings = new AppSettings { BackupCount = 5, OmegaFolderPath = "/omega", ResultsSystemUrl = "http://127.0.0.1:5070", TimeStamp = new DateTime(2024, 5, 4), LastNewsDate = new DateTime(2024, 1, 1), UpdateOption = UpdateOption.Never,
+            KeepHeatNumbers = true, AutoXmlExportFilePath = "/xml/výsledky.xml" };
         service.SaveAppSettings(settings);
         service.SaveDistances([new DistanceItem { Name = "100", Length = 100, SplitLength = 50, SectionCount = 1, UseDefaultSplitLength = true, DistanceType = DistanceType.Fina }]);
         service.SaveStrokes([new StrokeItem { Name = "Volný způsob", ShortName = "VZ", CstvShortName = "V", StrokeType = StrokeType.Fina }]);
@@ -29,6 +30,7 @@ public class ConfigurationTests
         var read = new ConfigurationService(new AppDataPath(folder));
         var app = read.GetAppSettings();
         Assert.Equal((5, "/omega", "http://127.0.0.1:5070", UpdateOption.Never), (app.BackupCount, app.OmegaFolderPath, app.ResultsSystemUrl, app.UpdateOption));
+        Assert.Equal((true, false, "/xml/výsledky.xml", string.Empty), (app.KeepHeatNumbers, app.ShowFinalA, app.AutoXmlExportFilePath, app.RecordsUrl));
         Assert.Equal((100, true), (read.GetDistances().Single().Length, read.GetDistances().Single().UseDefaultSplitLength));
         Assert.Equal("V", read.GetStrokes().Single().CstvShortName);
         Assert.Equal("SW 5.1", read.GetDisqualifications().Single().Rule);
