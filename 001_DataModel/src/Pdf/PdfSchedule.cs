@@ -112,7 +112,7 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
 
         table.AddCell(headerTitleCell);
         // Each header row is kept whole rather than split across a page break (the port sets this
-        // per table: a row that fits on a page is moved whole to the next page).
+        // once per table: a row that fits on a page is moved whole to the next page).
         table.SplitLate = true;
 
         var startTimeCellText = $"{Localization.ScheduleSessionStart}{session.SessionBegin}";
@@ -127,7 +127,6 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
 
         table.AddCell(startTimeCell);
         table.AddCell(warmupCell);
-        table.SplitLate = true;
 
         if (!string.IsNullOrEmpty(session.Note))
         {
@@ -135,13 +134,11 @@ public class PdfSchedule(Session? session, string title, PageSetting pageSetting
                 .SetColspan(table.ColumnsCount);
 
             table.AddCell(noteCell);
-            table.SplitLate = true;
 
             rowsCount = rowsCount + 1;
         }
 
         table.SetHeader(false);
-        table.SplitLate = true;
 
         table.SetHeaderRows(rowsCount);
     }
