@@ -34,6 +34,30 @@ public class ConversionTests : WorkFolderTest
     }
 
     [Fact]
+    public void Generate_SecondPackageOfRun_UsesItsOwnTemplate()
+    {
+        File.CreateSymbolicLink(Path.Combine(Work, "wkhtmltopdf.exe"), "/usr/bin/wkhtmltopdf");
+        string Convert(string package, string heading, string field, string value)
+        {
+            string data = Path.Combine(Work, package, "data");
+            Directory.CreateDirectory(data);
+            File.WriteAllText(Path.Combine(data, "t.html"),
+                $"<html><body><h1>{heading}</h1><table id=\"tbl_cert\"><tr><td><span id=\"{field}\"></span></td></tr></table></body></html>");
+            File.WriteAllText(Path.Combine(data, "r.json"), $"[{{ \"{field}\": \"{value}\", \"showCertificateLink\": true }}]");
+            HTML_Generator.Generate(new List<JSONFile> { new JSONFile { FileName = Path.Combine(data, "r.json") } }, Path.Combine(data, "t.html"));
+            return File.ReadAllText(data + "\\result\\r.html");
+        }
+
+        string first = Convert("cert_1", "Label A", "owner", "Alice");
+        string second = Convert("cert_2", "Label B", "area", "123 m2");
+
+        Assert.Contains("Label A", first);
+        Assert.Contains("Label B", second);
+        Assert.DoesNotContain("Label A", second);
+        Assert.Contains(">123 m2<", second);
+    }
+
+    [Fact]
     public void Start_PackageWithoutJson_EmptiesOldWorkingFolderThenStopsBeforeFinish()
     {
         // A left-over file from an earlier run would make the unzip throw if the folder were not emptied.

@@ -326,17 +326,10 @@ namespace PDFGenerator
         {
             return node.SelectSingleNode("//table[@id='tbl_cert'] ");
         }
-        /// <summary>
-        /// The template is loaded once and cached, so later calls with a different path still
-        /// return the first template.
-        /// </summary>
         private static HtmlDocument GetHtmlDocument(string path)
         {
-            if (htmlDocument == null)
-            {
-                htmlDocument = new HtmlDocument();
-                htmlDocument.Load(path, System.Text.Encoding.UTF8);
-            }
+            htmlDocument = new HtmlDocument();
+            htmlDocument.Load(path, System.Text.Encoding.UTF8);
             return htmlDocument;
         }
         /// <summary>
