@@ -74,6 +74,60 @@ public class CompetitionSaveTests
     }
 
     [Fact]
+    public void A_file_that_fails_to_load_leaves_the_open_competition_as_it_was()
+    {
+        var context = CompetitionFile.Open();
+        var settings = Repository.Resolve<Settings>();
+        // A file whose event names a session it does not hold.
+        var evt = context.Events.Find(2)!;
+        var session = evt.Session;
+        evt.Session = new Session(99, 2, "2. část", new DateTime(2024, 5, 5), new Time(), new Time(), new Time(), "");
+        var damaged = Path.Combine(TempFolder(), "závod.zip");
+        new CompetitionFileWriter(context).Save(damaged);
+        evt.Session = session;
+        var title = context.Competition.Title;
+
+        Assert.ThrowsAny<Exception>(() => new CompetitionFileReader(context, settings).Load(damaged));
+
+        Assert.Equal(title, context.Competition.Title);
+        Assert.Equal((1, 3, 3, 2, 5, 7, 2), (context.Sessions.Count, context.Events.Count, context.Heats.Count, context.Clubs.Count,
+            context.Competitors.Count, context.IndividualEntries.Count, context.RelayEntries.Count));
+        Assert.Same(evt, context.Events.Find(2));
+    }
+
+    [Fact]
+    public void A_save_that_fails_leaves_the_old_file()
+    {
+        var context = CompetitionFile.Open();
+        var settings = Repository.Resolve<Settings>();
+        var path = Path.Combine(TempFolder(), "závod.zip");
+        new CompetitionFileWriter(context).Save(path);
+        // An event without a session cannot be written.
+        context.Events.Add(new Event(4, "50 m VZ", 4, [], Seeding.Normal, EventType.QualifyIndividual, null,
+            settings.Distances[0], settings.Strokes[0], Gender.Male, LimitType.NoLimit, 0));
+
+        Assert.ThrowsAny<Exception>(() => new CompetitionFileWriter(context).Save(path));
+
+        new CompetitionFileReader(context, settings).Load(path);
+        Assert.Equal(3, context.Events.Count);
+        Assert.Equal(["závod.zip"], Directory.GetFiles(Path.GetDirectoryName(path)!).Select(Path.GetFileName));
+    }
+
+    [Fact]
+    public void Relay_swimmers_keep_their_order()
+    {
+        var context = CompetitionFile.Open();
+        var relay = context.RelayEntries.Find(301)!;
+        relay.Competitors = [context.Competitors.Find(5)!, context.Competitors.Find(1)!];
+        var path = Path.Combine(TempFolder(), "závod.zip");
+
+        new CompetitionFileWriter(context).Save(path);
+        new CompetitionFileReader(context, Repository.Resolve<Settings>()).Load(path);
+
+        Assert.Equal([5L, 1L], context.RelayEntries.Find(301)!.Competitors.Select(c => c.Id));
+    }
+
+    [Fact]
     public void Backups_keep_the_configured_count_and_restore_the_saved_state()
     {
         var context = CompetitionFile.Open();

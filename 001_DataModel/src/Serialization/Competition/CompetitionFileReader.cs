@@ -9,7 +9,8 @@ namespace DataModel.Serialization.Competition;
 /// Sessions.xml, Events.xml, Heats.xml, Clubs.xml, Competitors.xml, Entries.xml, Relays.xml and, optionally,
 /// Distances.xml, Strokes.xml, PositionPoints.xml, ClubPoints.xml, IndividualPoints.xml, Referees.xml, PageSettings.xml
 /// and Images.xml with the images' files), each written by the DataContractSerializer of its Data type.
-/// The records are mapped by <see cref="CompetitionMapper"/> into the context, which is emptied first.
+/// The records are mapped by <see cref="CompetitionMapper"/> into the context, which is emptied first; a file that
+/// fails to load leaves the open competition as it was.
 /// </summary>
 public class CompetitionFileReader
 {
@@ -30,6 +31,38 @@ public class CompetitionFileReader
         CompetitionData competition = Read<CompetitionData>(archive, "Competition.xml")
             ?? throw new InvalidDataException($"Soubor {path} neobsahuje závod.");
 
+        // The open competition is kept aside and put back when the file fails to map.
+        CompetitionInfo openCompetition = context.Competition;
+        Action restore = Keep(context.Categories) + Keep(context.Sessions) + Keep(context.Events) + Keep(context.Heats) + Keep(context.Clubs)
+            + Keep(context.Competitors) + Keep(context.IndividualEntries) + Keep(context.RelayEntries) + Keep(context.PositionPoints)
+            + Keep(context.ClubPointsSettings) + Keep(context.IndividualPointsSettings) + Keep(context.Referees) + Keep(context.PageSettings);
+        try
+        {
+            Load(archive, competition, mapper);
+        }
+        catch
+        {
+            context.Competition = openCompetition;
+            restore();
+            throw;
+        }
+    }
+
+    /// <summary>
+    /// A copy of the list's items; the action puts them back.
+    /// </summary>
+    private static Action Keep<T>(List<T> list)
+    {
+        T[] items = [.. list];
+        return () =>
+        {
+            list.Clear();
+            list.AddRange(items);
+        };
+    }
+
+    private void Load(ZipArchive archive, CompetitionData competition, CompetitionMapper mapper)
+    {
         context.Clear();
         context.Competition = MapCompetition(competition);
 

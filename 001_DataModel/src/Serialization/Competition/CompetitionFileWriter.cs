@@ -21,9 +21,24 @@ public class CompetitionFileWriter
     }
 
     /// <summary>
-    /// Writes the file, replacing one that exists.
+    /// Writes the file, replacing one that exists. It is written to a temporary file first, so a save that fails
+    /// leaves the old file as it was.
     /// </summary>
     public void Save(string path)
+    {
+        string temporaryPath = path + ".tmp";
+        try
+        {
+            WriteArchive(temporaryPath);
+            File.Move(temporaryPath, path, true);
+        }
+        finally
+        {
+            File.Delete(temporaryPath);
+        }
+    }
+
+    private void WriteArchive(string path)
     {
         using FileStream file = File.Create(path);
         using ZipArchive archive = new(file, ZipArchiveMode.Create);

@@ -257,9 +257,8 @@ namespace DataModel.Serialization.Competition.Data
         /// </summary>
         public EntryRelay MapRelay(RelayData data)
         {
-            // Swimmers come out in context order, not stored order, because GetByIds walks the
-            // context collection.
-            Competitor[] competitors = GetByIds(context.Competitors, data.Competitors).ToArray();
+            // Swimmers come out in stored order.
+            Competitor[] competitors = data.Competitors.Select(context.Competitors.TryFind).OfType<Competitor>().ToArray();
             Event swimEvent = context.Events.TryFind(data.EventId);
             Club club = context.Clubs.TryFind(data.ClubId);
             Heat heat = data.HeatId > 0 ? context.Heats.TryFind(data.HeatId) : null;
