@@ -99,7 +99,7 @@ public partial class MainViewModel
             tab.AutoEventName = tab.IsAutoEventName(evt.Name);
         }
 
-        if (!ShowDialog(view, viewModel) || tab.Distance == null || tab.Stroke == null)
+        if (!ShowDialog(view, viewModel) || tab.Distance == null || tab.Stroke == null || tab.Session == null)
         {
             return;
         }

@@ -42,6 +42,7 @@ public partial class MainViewModel : ViewModelBase
             Settings.Value.App.LastCompetitionPath = path;
             SaveAppSettings();
             RefreshEvents();
+            RefreshEditorMenus();
         }
         catch (Exception ex)
         {
