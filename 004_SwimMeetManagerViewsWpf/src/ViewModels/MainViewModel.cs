@@ -1,5 +1,7 @@
 using DataModel;
+using DataModel.Localizations;
 using DataModel.Serialization.Competition;
+using DataModel.Stream.Import;
 
 namespace SwimMeetManager.Views.Wpf.ViewModels;
 
@@ -22,6 +24,8 @@ public partial class MainViewModel : ViewModelBase
     }
 
     public RelayCommand OpenCompetitionCommand { get; }
+
+    public RelayCommand ImportCompetitionCommand => new(_ => ImportCompetition());
 
     public RelayCommand ExitCommand { get; }
 
@@ -56,6 +60,34 @@ public partial class MainViewModel : ViewModelBase
         if (path != null)
         {
             OpenCompetition(path);
+        }
+    }
+
+    /// <summary>
+    /// A competition started from an exported results list: the open competition is emptied, the list is read into
+    /// it and saved as the competition file the user names, which is then opened.
+    /// </summary>
+    private void ImportCompetition()
+    {
+        var path = DialogService.Value.ShowOpenFile(new FileFilter("Výsledková listina (*.csv; *.txt)", "*.csv;*.txt"), new FileFilter("Všechny soubory (*.*)", "*.*"));
+        var competitionPath = path == null ? null : DialogService.Value.ShowSaveFile(Path.ChangeExtension(Path.GetFileName(path), ".zip"), new FileFilter("Závod (*.zip)", "*.zip"));
+        if (competitionPath == null)
+        {
+            return;
+        }
+
+        try
+        {
+            Context.Value.Clear();
+            new CompetitionReader(Settings.Value, Core.Repository.Resolve<ILocalizationManager>(), Context.Value).LoadCompetition(path!);
+            new CompetitionFileWriter(Context.Value).Save(competitionPath);
+            OpenCompetition(competitionPath);
+        }
+        catch (Exception ex)
+        {
+            // The competition that was open is gone, so its file is not saved over.
+            IsCompetitionOpen = false;
+            DialogService.Value.ShowError(ex, "Výsledkovou listinu se nepodařilo načíst.");
         }
     }
 

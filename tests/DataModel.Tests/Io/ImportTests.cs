@@ -1,5 +1,6 @@
 using System.Net;
 using DataModel.Localizations;
+using DataModel.Serialization.Competition;
 using DataModel.Stream.Import;
 
 namespace DataModel.Tests.Io;
@@ -115,6 +116,8 @@ public class ImportTests
     public void Competition_is_rebuilt_from_a_results_list()
     {
         var context = Io.Open();
+        var competitionPath = Path.Combine(Io.TempFolder(), "results.zip");
+        // The calls of Soubor > Závod z výsledkové listiny: the list is read into an emptied competition, saved and opened.
         context.Clear();
         const string Splits = "\"00:30,00\";\"\";\"\";\"\";\"\"";
         var path = Io.WriteFile("results.csv", "Z-42", "Velká cena", "04.05.2024", "Plzeň", "50", "04.05.2024 12:00", "C", "",
@@ -125,6 +128,8 @@ public class ImportTests
             $"999;\"50 V\"; ;\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";00:30,00; ; ; ;05.05.2024;{Splits};\"\";\"\";\"\";\"\"");
 
         new CompetitionReader(Io.Settings, new LocalizationManager(), context).LoadCompetition(path);
+        new CompetitionFileWriter(context).Save(competitionPath);
+        new CompetitionFileReader(context, Io.Settings).Load(competitionPath);
 
         Assert.Equal(("Z-42", "Velká cena", 50, Timing.Automatic), (context.Competition.OnlineId, context.Competition.Title, context.Competition.PoolLength, context.Competition.Timing));
         Assert.Equal([(1, "04.05."), (2, "05.05.")], context.Sessions.Select(s => (s.SessionNumber, s.Date.ToString("dd.MM."))));
