@@ -45,20 +45,22 @@ public class EntriesTests
     }
 
     [Fact]
-    public void Withdrawals_withdraw_entries_and_lower_the_fee()
+    public async Task Withdrawals_withdraw_entries_and_lower_the_fee()
     {
         var context = CompetitionFile.Open();
         var path = Path.Combine(Directory.CreateTempSubdirectory("datamodel-tests").FullName, "odhlasky.csv");
-        File.WriteAllLines(path, ["Z-42", "Velká cena", "Plzeň", "04.05.2024", "400;ČERNÁ;Jana;2010;SKB;Z;1;100 V;01.05.2024"], context.DefaultEncoding);
-        var list = new DeregistrationsReader(Repository.Resolve<Settings>(), new LocalizationManager(), context).LoadDeregistrations(path);
+        File.WriteAllLines(path, ["Z-42", "Velká cena", "Plzeň", "04.05.2024", "400;ČERNÁ;Jana;2010;SKB;Z;1;100 V;01.05.2024", "500;MALÝ;Adam;2013;KPS;M;1"], context.DefaultEncoding);
+        // The calls of Závod > Import odhlášek.
+        var list = await new DeregistrationsReader(Repository.Resolve<Settings>(), new LocalizationManager(), context).LoadDeregistrationsAsync(path);
 
         new DeregistrationService(context).Deregistrate(list);
 
         Assert.True(context.IndividualEntries.Find(104)!.Withdrawn);
         Assert.True(context.Competitors.Find(4)!.Withdrawn);
-        var message = Assert.Single(list.Messages);
-        Assert.Equal(LoadResultType.Update, message.Code);
-        Assert.Contains("Jana Černá (SKB)", message.Description);
+        Assert.False(context.IndividualEntries.Find(105)!.Withdrawn);
+        Assert.Equal([LoadResultType.Error, LoadResultType.Update], list.Messages.Select(m => m.Code));
+        Assert.Equal("Chybný formát záznamu", list.Messages[0].Description);
+        Assert.Contains("Jana Černá (SKB)", list.Messages[1].Description);
         // Jana is no longer counted: 100 + 50 + 80 + 200 (Petr's unseeded event 2 is not accepted).
         Assert.Equal(430, context.Clubs.Find(2)!.CalcFee());
     }

@@ -28,6 +28,8 @@ public partial class MainViewModel
 
     public AsyncCommand<object> ImportEntriesCommand => new(_ => ImportEntriesAsync());
 
+    public AsyncCommand<object> ImportDeregistrationsCommand => new(_ => ImportDeregistrationsAsync());
+
     public RelayCommand OmegaSourceCommand => new(_ => OpenOmegaSource(), _ => IsCompetitionOpen);
 
     public RelayCommand LoadResultsCommand => new(_ => LoadResults(), _ => IsCompetitionOpen);
@@ -205,6 +207,43 @@ public partial class MainViewModel
         catch (Exception ex)
         {
             DialogService.Value.ShowError(ex, "Přihlášky se nepodařilo načíst.");
+        }
+    }
+
+    /// <summary>
+    /// Withdrawals from the semicolon file: the competitors' entries of the named events are withdrawn; the log
+    /// (withdrawn entries, unknown IDs and events, bad lines) is shown at the end.
+    /// </summary>
+    private async Task ImportDeregistrationsAsync()
+    {
+        if (!IsCompetitionOpen)
+        {
+            return;
+        }
+
+        var path = DialogService.Value.ShowOpenFile(new FileFilter("Odhlášky (*.csv; *.txt)", "*.csv;*.txt"), new FileFilter("Všechny soubory (*.*)", "*.*"));
+        if (path == null)
+        {
+            return;
+        }
+
+        try
+        {
+            var result = await new DeregistrationsReader(Settings.Value, Core.Repository.Resolve<ILocalizationManager>(), Context.Value).LoadDeregistrationsAsync(path);
+            new DataModel.Services.DeregistrationService(Context.Value).Deregistrate(result);
+            RefreshEvents();
+            if (result.Messages.Count > 0)
+            {
+                ShowErrors($"Import odhlášek ze souboru {path}", result.Messages.Select(x => $"{x.Description} ({x.Line})"));
+            }
+            else
+            {
+                DialogService.Value.ShowInfo($"Odhlášky byly načteny.");
+            }
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, "Odhlášky se nepodařilo načíst.");
         }
     }
 
