@@ -99,6 +99,50 @@ public partial class MainViewModel
             tab.AutoEventName = tab.IsAutoEventName(evt.Name);
         }
 
+        // The other tabs show the event's values, or a new event's defaults; the print tab edits copies.
+        var limits = viewModel.LimitsTab;
+        limits.LimitType = evt?.EventLimit.LimitType ?? LimitType.NoLimit;
+        limits.LimitValue = evt?.EventLimit.LimitValue ?? 0;
+        limits.OnlyFinalA = evt?.EventLimit.OnlyFinalA ?? false;
+        limits.ReservesLimit = evt?.ReservesLimit ?? 0;
+        limits.ReservesPrintLimit = evt?.ReservesPrintLimit ?? -1;
+        var printSeeding = evt?.PrintSettings.PrintSeedingSettings ?? new EventPrintSeedingSettings();
+        var printResults = evt?.PrintSettings.PrintResultsSettings ?? new EventPrintResultsSettings();
+        viewModel.PrintTab.PrintSeedingSettings = new EventPrintSeedingSettings
+        {
+            PrintBirthYear = printSeeding.PrintBirthYear,
+            SeparatePages = printSeeding.SeparatePages,
+            PrintRecords = printSeeding.PrintRecords,
+            PrintCategory = printSeeding.PrintCategory,
+            PrintEntryTime = printSeeding.PrintEntryTime,
+            OneColumn = printSeeding.OneColumn,
+            PrintReserves = printSeeding.PrintReserves,
+            PrintClubFullName = printSeeding.PrintClubFullName
+        };
+        viewModel.PrintTab.PrintResultsSettings = new EventPrintResultsSettings
+        {
+            SeparatePages = printResults.SeparatePages,
+            PrintRecords = printResults.PrintRecords,
+            PrintBirthYear = printResults.PrintBirthYear,
+            PrintSplits = printResults.PrintSplits,
+            PrintCategories = printResults.PrintCategories,
+            PrintHeat = printResults.PrintHeat,
+            PrintDelay = printResults.PrintDelay,
+            PrintSplitPosition = printResults.PrintSplitPosition,
+            PrintPositionPoints = printResults.PrintPositionPoints,
+            PrintDisqualification = printResults.PrintDisqualification,
+            PrintResultClass = printResults.PrintResultClass,
+            PrintFinaPoints = printResults.PrintFinaPoints,
+            PrintMastersPoints = printResults.PrintMastersPoints
+        };
+        var others = viewModel.OthersTab;
+        others.Duration = evt?.Duration ?? 0;
+        others.SplitLength = evt?.SplitLength ?? 0;
+        others.CursorStartPosition = evt?.CursortStartPosition ?? 0;
+        others.JackpotEnabled = evt?.JackpotEnabled ?? false;
+        others.JackpotGap = evt?.JackpotGap ?? 0;
+        others.EventStatus = evt?.EventStatus ?? EventStatus.Created;
+
         if (!ShowDialog(view, viewModel) || tab.Distance == null || tab.Stroke == null)
         {
             return;
@@ -132,6 +176,16 @@ public partial class MainViewModel
         evt.FinaHeatsCount = tab.FinaHeatsCount;
         evt.FinalBlockHeatsCount = tab.FinalBlockHeatsCount;
         evt.ResultsGrouping = tab.ResultsGrouping?.Grouping ?? ResultsGrouping.All;
+        evt.EventLimit = new EventLimit(limits.LimitType, limits.LimitValue, limits.OnlyFinalA);
+        evt.ReservesLimit = limits.ReservesLimit;
+        evt.ReservesPrintLimit = limits.ReservesPrintLimit;
+        evt.PrintSettings = new EventPrintSettings { PrintSeedingSettings = viewModel.PrintTab.PrintSeedingSettings, PrintResultsSettings = viewModel.PrintTab.PrintResultsSettings };
+        evt.Duration = others.Duration;
+        evt.SplitLength = others.SplitLength;
+        evt.CursortStartPosition = others.CursorStartPosition;
+        evt.JackpotEnabled = others.JackpotEnabled;
+        evt.JackpotGap = others.JackpotGap;
+        evt.EventStatus = others.EventStatus;
         RefreshEvents();
         SelectedEvent = evt;
     }
