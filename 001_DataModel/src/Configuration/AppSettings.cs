@@ -35,9 +35,9 @@ public class AppSettings : IConfiguration
     public int ResultClass3Limit { get; set; }
     public string ResultClass3Name { get; set; } = string.Empty;
     public bool SelectAllCategories { get; set; }
-    public DateTime TimeStamp { get; set; }
+    public DateTime TimeStamp { get; set; } = DateTime.Today;
     public UpdateOption UpdateOption { get; set; }
-    public DateTime LastNewsDate { get; set; }
+    public DateTime LastNewsDate { get; set; } = new(1970, 1, 1);
     public bool ShowWebNews { get; set; }
     public OnlineResultsSettings OnlineResultsSettings { get; set; } = new();
     public bool ShowFinalA { get; set; }

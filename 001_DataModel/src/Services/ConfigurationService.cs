@@ -76,9 +76,10 @@ public class ConfigurationService
 
         this.EnsureAppDataPathExists(this.AppDataPath);
 
-        using var stream = File.Open(filePath, FileMode.Create);
+        using var stream = new MemoryStream();
         t.OnBeforeSerialization();
         this.Serializer.Serialize(stream, t);
+        File.WriteAllBytes(filePath, stream.ToArray());
     }
 
     private void EnsureAppDataPathExists(string appDataPath)
