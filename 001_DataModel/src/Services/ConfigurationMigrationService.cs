@@ -209,6 +209,11 @@ public class ConfigurationMigrationService
 
     private void RemoveConfigurationSection(string xpath)
     {
+        if (!File.Exists(OldConfigurationFileName))
+        {
+            return;
+        }
+
         try
         {
             var document = this.GetConfigurationXml();

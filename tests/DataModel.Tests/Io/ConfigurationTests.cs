@@ -103,8 +103,40 @@ public class ConfigurationTests
 
         // Without an old file the settings start from today (a date JSON can write in any time zone).
         var fresh = new ConfigurationService(new AppDataPath(Path.Combine(Io.TempFolder(), "AppData")));
-        Migrate(Io.TempFolder(), fresh);
+        var current = Io.TempFolder();
+        Migrate(current, fresh);
         Assert.Equal((DateTime.Today, new DateTime(1970, 1, 1), true), (fresh.GetAppSettings().TimeStamp, fresh.GetAppSettings().LastNewsDate, fresh.GetAppSettings().ShowWebNews));
+        // Nor is an (empty) old file left behind, which a later first start could not read.
+        Assert.Empty(Directory.GetFiles(current));
+    }
+
+    [Fact]
+    public void Settings_are_saved_east_of_utc_and_a_failed_save_keeps_the_old_file()
+    {
+        var timeZone = Environment.GetEnvironmentVariable("TZ");
+        try
+        {
+            Environment.SetEnvironmentVariable("TZ", "Europe/Prague");
+            TimeZoneInfo.ClearCachedData();
+            Assert.Equal("Europe/Prague", TimeZoneInfo.Local.Id);
+
+            // The configuration folder exists without AppSettings.json: the start's default settings, saved by the settings screen.
+            var folder = Io.TempFolder();
+            var service = new ConfigurationService(new AppDataPath(folder));
+            var app = service.GetAppSettings();
+            app.BackupCount = 4;
+            service.SaveAppSettings(app);
+            Assert.Equal((4, DateTime.Today), (service.GetAppSettings().BackupCount, service.GetAppSettings().TimeStamp));
+
+            var saved = File.ReadAllText(Path.Combine(folder, "AppSettings.json"));
+            Assert.ThrowsAny<Exception>(() => service.SaveAppSettings(new AppSettings { TimeStamp = DateTime.MinValue }));
+            Assert.Equal(saved, File.ReadAllText(Path.Combine(folder, "AppSettings.json")));
+        }
+        finally
+        {
+            Environment.SetEnvironmentVariable("TZ", timeZone);
+            TimeZoneInfo.ClearCachedData();
+        }
     }
 
     /// <summary>
