@@ -153,6 +153,8 @@ public partial class App : Application
             ShortName = t.ShortName,
             PoolLength = t.PoolLength,
             Print = t.Print,
+            AgeFrom = t.AgeFrom,
+            AgeTo = t.AgeTo,
             MenRecords = t.MenRecords.Select(ToRecord).ToList(),
             WomenRecords = t.WomenRecords.Select(ToRecord).ToList(),
             MixRecords = t.MixRecords.Select(ToRecord).ToList()

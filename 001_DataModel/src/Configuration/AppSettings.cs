@@ -146,6 +146,8 @@ public class RecordsTableItem
     public string ShortName { get; set; } = string.Empty;
     public int PoolLength { get; set; }
     public bool Print { get; set; }
+    public int? AgeFrom { get; set; }
+    public int? AgeTo { get; set; }
     public List<RecordItem> MenRecords { get; set; } = [];
     public List<RecordItem> WomenRecords { get; set; } = [];
     public List<RecordItem> MixRecords { get; set; } = [];

@@ -236,6 +236,8 @@ public partial class MainViewModel
             ShortName = t.ShortName,
             PoolLength = t.PoolLength,
             Print = t.Print,
+            AgeFrom = t.AgeFrom,
+            AgeTo = t.AgeTo,
             MenRecords = t.MenRecords.Select(ToRecordItem).ToList(),
             WomenRecords = t.WomenRecords.Select(ToRecordItem).ToList(),
             MixRecords = t.MixRecords.Select(ToRecordItem).ToList()

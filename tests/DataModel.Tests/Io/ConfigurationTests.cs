@@ -23,7 +23,7 @@ public class ConfigurationTests
         service.SaveStrokes([new StrokeItem { Name = "Volný způsob", ShortName = "VZ", CstvShortName = "V", StrokeType = StrokeType.Fina }]);
         service.SaveDisqualifications([new DisqualificationItem { Id = 1, Rule = "SW 5.1", Reason = "Nedohmátnutí" }]);
         service.SaveClubs([new ClubItem { ShortName = "KPS", Name = "Klub plaveckých sportů", WebId = 7 }]);
-        service.SaveRecords([new RecordsTableItem { Name = "junioři", PoolLength = 25, MenRecords = [new RecordItem { LastName = "Novák", Time = "00:55,10" }] }]);
+        service.SaveRecords([new RecordsTableItem { Name = "junioři", PoolLength = 25, AgeFrom = 15, AgeTo = 18, MenRecords = [new RecordItem { LastName = "Novák", Time = "00:55,10" }] }]);
 
         Assert.True(service.ConfigurationExists);
         Assert.Equal(["AppSettings.json", "Clubs.json", "Disqualifications.json", "Distances.json", "Records.json", "Strokes.json"], Directory.GetFiles(folder).Select(Path.GetFileName).Order());
@@ -36,6 +36,7 @@ public class ConfigurationTests
         Assert.Equal("SW 5.1", read.GetDisqualifications().Single().Rule);
         Assert.Equal(7, read.GetClubs().Single().WebId);
         Assert.Equal("00:55,10", read.GetRecords().Single().MenRecords.Single().Time);
+        Assert.Equal((15, 18), (read.GetRecords().Single().AgeFrom, read.GetRecords().Single().AgeTo));
     }
 
     [Fact]
