@@ -1,16 +1,20 @@
 using DataModel;
+using DataModel.Localizations;
+using DataModel.Stream.Import;
 
 namespace SwimMeetManager.Views.Wpf.ViewModels;
 
 /// <summary>
 /// Edits the records tables of the configuration: each table's name, short name, pool, age span and whether it is
 /// printed, and its records of men, women and mixed relays. A record is edited in its own window, which the opener
-/// sets through EditRecordFunc. The tables are edited as copies; OK writes them into the settings.
+/// sets through EditRecordFunc. Tables can be loaded from a file or from the settings' records URL. The tables are
+/// edited as copies; OK writes them into the settings.
 /// </summary>
 public class RecordsViewModel : ViewModelBase
 {
     private Core.Data.Lazy<Settings> Settings { get; } = new();
     private Core.Data.Lazy<IDialogService> DialogService { get; } = new();
+    private Core.Data.Lazy<DataContext> Context { get; } = new();
 
     public RecordsViewModel()
     {
@@ -21,6 +25,8 @@ public class RecordsViewModel : ViewModelBase
         AddRecordCommand = new RelayCommand(_ => AddRecord(), _ => SelectedTable != null);
         EditRecordCommand = new RelayCommand(_ => EditRecord(SelectedRecord!), _ => SelectedRecord != null);
         DeleteRecordCommand = new RelayCommand(_ => DeleteRecord(SelectedRecord!), _ => SelectedRecord != null);
+        LoadFromFileCommand = new AsyncCommand<object>(_ => LoadFromFileAsync());
+        LoadFromWebCommand = new AsyncCommand<object>(_ => LoadTablesAsync(reader => reader.LoadRecordsFromUrlAsync(Settings.Value.App.RecordsUrl, CancellationToken.None)));
     }
 
     public ObservableCollection<RecordsTableViewModel> Tables { get; } = [];
@@ -36,6 +42,10 @@ public class RecordsViewModel : ViewModelBase
     public RelayCommand EditRecordCommand { get; }
 
     public RelayCommand DeleteRecordCommand { get; }
+
+    public AsyncCommand<object> LoadFromFileCommand { get; }
+
+    public AsyncCommand<object> LoadFromWebCommand { get; }
 
     /// <summary>
     /// Opens the record's window; true when the record was confirmed there.
@@ -136,6 +146,34 @@ public class RecordsViewModel : ViewModelBase
         {
             CurrentList!.Remove(record);
             ShowRecords();
+        }
+    }
+
+    private async Task LoadFromFileAsync()
+    {
+        var path = DialogService.Value.ShowOpenFile(new FileFilter("Rekordy (*.csv; *.txt)", "*.csv;*.txt"), new FileFilter("Všechny soubory (*.*)", "*.*"));
+        if (path != null)
+        {
+            await LoadTablesAsync(reader => reader.LoadRecordsFromPathAsync(path));
+        }
+    }
+
+    /// <summary>
+    /// Adds the loaded tables to the screen's tables; a file or web that cannot be read is shown as an error.
+    /// </summary>
+    private async Task LoadTablesAsync(Func<RecordsReader, Task<List<Records>>> load)
+    {
+        try
+        {
+            var reader = new RecordsReader(Settings.Value, Core.Repository.Resolve<ILocalizationManager>(), Context.Value);
+            var tables = await load(reader);
+            tables.ForEach(t => Tables.Add(new RecordsTableViewModel(t)));
+            SelectedTable = Tables.FirstOrDefault();
+            DialogService.Value.ShowInfo($"Načteno tabulek rekordů: {tables.Count}.");
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, "Rekordy se nepodařilo načíst.");
         }
     }
 

@@ -105,10 +105,36 @@ public class ImportTests
             request.Response.Close();
         });
 
-        var fromUrl = await reader.LoadRecordsFromUrlAsync(url + "records.txt", CancellationToken.None);
+        // The records screen reads the settings' records URL.
+        Io.Settings.App.RecordsUrl = url + "records.txt";
+        var fromUrl = await reader.LoadRecordsFromUrlAsync(Io.Settings.App.RecordsUrl, CancellationToken.None);
         await serving;
 
         Assert.Equal(3, Assert.Single(fromUrl).MenRecords.Count + fromUrl[0].WomenRecords.Count);
+    }
+
+    [Fact]
+    public async Task Records_url_that_is_not_found_or_unreachable_is_an_error()
+    {
+        var reader = new RecordsReader(Io.Settings, new LocalizationManager(), Io.Open());
+        using var listener = new HttpListener();
+        var url = $"http://127.0.0.1:{Io.FreePort()}/records/";
+        listener.Prefixes.Add(url);
+        listener.Start();
+        var serving = Task.Run(async () =>
+        {
+            var request = await listener.GetContextAsync();
+            request.Response.StatusCode = 404;
+            await request.Response.OutputStream.WriteAsync("<html>Not found</html>"u8.ToArray());
+            request.Response.Close();
+        });
+
+        var notFound = await Assert.ThrowsAsync<HttpRequestException>(() => reader.LoadRecordsFromUrlAsync(url + "records.txt", CancellationToken.None));
+        await serving;
+        listener.Stop();
+
+        Assert.Equal(HttpStatusCode.NotFound, notFound.StatusCode);
+        await Assert.ThrowsAsync<HttpRequestException>(() => reader.LoadRecordsFromUrlAsync(url + "records.txt", CancellationToken.None));
     }
 
     [Fact]

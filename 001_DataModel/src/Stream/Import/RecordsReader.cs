@@ -30,8 +30,7 @@ public class RecordsReader(Settings settings, ILocalizationManager localizationM
             {
                 using (var response = await httpClient.GetAsync(url, cancellationToken))
                 {
-                    // The HTTP status is not checked, so an error page is parsed like data and
-                    // usually gives no rows.
+                    response.EnsureSuccessStatusCode();
                     var content = await response.Content.ReadAsStringAsync();
                     return LoadRecords(content);
                 }
