@@ -50,6 +50,7 @@ public partial class App : Application
             }
 
             await window.ViewModel.OpenWebNewsAsync(true);
+            await window.ViewModel.UpdateAsync(true);
         }
         catch (Exception ex)
         {

@@ -40,6 +40,24 @@ public class UpdaterTests : IDisposable
         Assert.Equal(Installer.Length, received);
     }
 
+    /// <summary>
+    /// The start's check (settings ask for updates): the last version of the web against the program's own; only a
+    /// newer one is offered for download, the same one is passed over in silence.
+    /// </summary>
+    [Theory]
+    [InlineData("4.3.17.0", true)]
+    [InlineData("4.3.18", false)]
+    public async Task StartCheck_OffersOnlyANewerVersion(string assemblyVersion, bool offered)
+    {
+        await using var server = await StartServerAsync();
+        var settings = new Settings { AssemblyVersion = assemblyVersion, App = new() { UpdateOption = UpdateOption.Automatic } };
+        Assert.NotEqual(UpdateOption.Never, settings.App.UpdateOption);
+
+        var last = await server.CreateRestApiClient().GetLastVersionAsync();
+
+        Assert.Equal(offered, Version.Parse(last.Version) > Version.Parse(settings.AssemblyVersion));
+    }
+
     [Fact]
     public async Task DownloadUpdatorAsync_WithoutFileName_ReturnsNull()
     {

@@ -34,7 +34,7 @@ public partial class MainViewModel
 
     public AsyncCommand<object> ReleaseNotesCommand => new(_ => OpenReleaseNotesAsync());
 
-    public AsyncCommand<object> UpdateCommand => new(_ => UpdateAsync());
+    public AsyncCommand<object> UpdateCommand => new(_ => UpdateAsync(false));
 
     public RelayCommand LogCommand => new(_ => OpenLog());
 
@@ -207,16 +207,26 @@ public partial class MainViewModel
 
     /// <summary>
     /// Looks for a newer version on the vendor's web; when the user wants it, downloads its
-    /// installer with a progress window and starts it.
+    /// installer with a progress window and starts it. At the start only when the settings ask for
+    /// it, and only a newer version is told.
     /// </summary>
-    private async Task UpdateAsync()
+    public async Task UpdateAsync(bool atStart)
     {
+        if (atStart && Settings.Value.App.UpdateOption == UpdateOption.Never)
+        {
+            return;
+        }
+
         try
         {
             var last = await RestApiClient.Value.GetLastVersionAsync();
             if (last?.Version == null || ParseVersion(last.Version) <= ParseVersion(Settings.Value.AssemblyVersion))
             {
-                DialogService.Value.ShowInfo($"Používáte nejnovější verzi programu.");
+                if (!atStart)
+                {
+                    DialogService.Value.ShowInfo($"Používáte nejnovější verzi programu.");
+                }
+
                 return;
             }
 
@@ -257,7 +267,12 @@ public partial class MainViewModel
         }
         catch (Exception ex)
         {
-            DialogService.Value.ShowError(ex, "Aktualizaci se nepodařilo stáhnout.");
+            // At the start an unreachable web only goes to the log.
+            AddLog("Varování", "Aktualizaci se nepodařilo stáhnout.", ex.ToString());
+            if (!atStart)
+            {
+                DialogService.Value.ShowError(ex, "Aktualizaci se nepodařilo stáhnout.");
+            }
         }
     }
 
