@@ -12,6 +12,7 @@ using SwimMeetManager.Views.Wpf.Services.Export;
 using SwimMeetManager.Views.Wpf.ViewModels.Export;
 using SwimMeetManager.Views.Wpf.ViewModels;
 using SwimMeetManager.Views.Wpf.Views;
+using SwimMeetManager.Views.Wpf.Views.Other;
 
 namespace SwimMeetManager.Views.Wpf;
 
@@ -43,6 +44,12 @@ public partial class App : Application
                 args.Handled = true;
                 window.ViewModel.ReportError(args.Exception);
             };
+
+            // A held licence that has expired: the support of this version has ended.
+            if (licenseManager.IsLicensed && licenseManager.DaysToExpiration < 0)
+            {
+                new SupportWarningView { Owner = window }.ShowDialog();
+            }
 
             if (competitionPath != null)
             {
