@@ -12,6 +12,7 @@ using SwimMeetManager.Views.Wpf.Services.Export;
 using SwimMeetManager.Views.Wpf.ViewModels.Export;
 using SwimMeetManager.Views.Wpf.ViewModels;
 using SwimMeetManager.Views.Wpf.Views;
+using SwimMeetManager.Views.Wpf.Views.Other;
 
 namespace SwimMeetManager.Views.Wpf;
 
@@ -44,12 +45,19 @@ public partial class App : Application
                 window.ViewModel.ReportError(args.Exception);
             };
 
+            // A held licence that has expired: the support of this version has ended.
+            if (licenseManager.IsLicensed && licenseManager.DaysToExpiration < 0)
+            {
+                new SupportWarningView { Owner = window }.ShowDialog();
+            }
+
             if (competitionPath != null)
             {
                 window.ViewModel.OpenCompetition(competitionPath);
             }
 
             await window.ViewModel.OpenWebNewsAsync(true);
+            await window.ViewModel.UpdateAsync(true);
         }
         catch (Exception ex)
         {
@@ -153,6 +161,8 @@ public partial class App : Application
             ShortName = t.ShortName,
             PoolLength = t.PoolLength,
             Print = t.Print,
+            AgeFrom = t.AgeFrom,
+            AgeTo = t.AgeTo,
             MenRecords = t.MenRecords.Select(ToRecord).ToList(),
             WomenRecords = t.WomenRecords.Select(ToRecord).ToList(),
             MixRecords = t.MixRecords.Select(ToRecord).ToList()

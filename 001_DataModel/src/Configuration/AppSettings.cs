@@ -35,9 +35,9 @@ public class AppSettings : IConfiguration
     public int ResultClass3Limit { get; set; }
     public string ResultClass3Name { get; set; } = string.Empty;
     public bool SelectAllCategories { get; set; }
-    public DateTime TimeStamp { get; set; }
+    public DateTime TimeStamp { get; set; } = DateTime.Today;
     public UpdateOption UpdateOption { get; set; }
-    public DateTime LastNewsDate { get; set; }
+    public DateTime LastNewsDate { get; set; } = new(1970, 1, 1);
     public bool ShowWebNews { get; set; }
     public OnlineResultsSettings OnlineResultsSettings { get; set; } = new();
     public bool ShowFinalA { get; set; }
@@ -146,6 +146,8 @@ public class RecordsTableItem
     public string ShortName { get; set; } = string.Empty;
     public int PoolLength { get; set; }
     public bool Print { get; set; }
+    public int? AgeFrom { get; set; }
+    public int? AgeTo { get; set; }
     public List<RecordItem> MenRecords { get; set; } = [];
     public List<RecordItem> WomenRecords { get; set; } = [];
     public List<RecordItem> MixRecords { get; set; } = [];

@@ -23,7 +23,7 @@ public class ConfigurationTests
         service.SaveStrokes([new StrokeItem { Name = "Volný způsob", ShortName = "VZ", CstvShortName = "V", StrokeType = StrokeType.Fina }]);
         service.SaveDisqualifications([new DisqualificationItem { Id = 1, Rule = "SW 5.1", Reason = "Nedohmátnutí" }]);
         service.SaveClubs([new ClubItem { ShortName = "KPS", Name = "Klub plaveckých sportů", WebId = 7 }]);
-        service.SaveRecords([new RecordsTableItem { Name = "junioři", PoolLength = 25, MenRecords = [new RecordItem { LastName = "Novák", Time = "00:55,10" }] }]);
+        service.SaveRecords([new RecordsTableItem { Name = "junioři", PoolLength = 25, AgeFrom = 15, AgeTo = 18, MenRecords = [new RecordItem { LastName = "Novák", Time = "00:55,10" }] }]);
 
         Assert.True(service.ConfigurationExists);
         Assert.Equal(["AppSettings.json", "Clubs.json", "Disqualifications.json", "Distances.json", "Records.json", "Strokes.json"], Directory.GetFiles(folder).Select(Path.GetFileName).Order());
@@ -36,6 +36,7 @@ public class ConfigurationTests
         Assert.Equal("SW 5.1", read.GetDisqualifications().Single().Rule);
         Assert.Equal(7, read.GetClubs().Single().WebId);
         Assert.Equal("00:55,10", read.GetRecords().Single().MenRecords.Single().Time);
+        Assert.Equal((15, 18), (read.GetRecords().Single().AgeFrom, read.GetRecords().Single().AgeTo));
     }
 
     [Fact]
@@ -103,8 +104,40 @@ public class ConfigurationTests
 
         // Without an old file the settings start from today (a date JSON can write in any time zone).
         var fresh = new ConfigurationService(new AppDataPath(Path.Combine(Io.TempFolder(), "AppData")));
-        Migrate(Io.TempFolder(), fresh);
+        var current = Io.TempFolder();
+        Migrate(current, fresh);
         Assert.Equal((DateTime.Today, new DateTime(1970, 1, 1), true), (fresh.GetAppSettings().TimeStamp, fresh.GetAppSettings().LastNewsDate, fresh.GetAppSettings().ShowWebNews));
+        // Nor is an (empty) old file left behind, which a later first start could not read.
+        Assert.Empty(Directory.GetFiles(current));
+    }
+
+    [Fact]
+    public void Settings_are_saved_east_of_utc_and_a_failed_save_keeps_the_old_file()
+    {
+        var timeZone = Environment.GetEnvironmentVariable("TZ");
+        try
+        {
+            Environment.SetEnvironmentVariable("TZ", "Europe/Prague");
+            TimeZoneInfo.ClearCachedData();
+            Assert.Equal("Europe/Prague", TimeZoneInfo.Local.Id);
+
+            // The configuration folder exists without AppSettings.json: the start's default settings, saved by the settings screen.
+            var folder = Io.TempFolder();
+            var service = new ConfigurationService(new AppDataPath(folder));
+            var app = service.GetAppSettings();
+            app.BackupCount = 4;
+            service.SaveAppSettings(app);
+            Assert.Equal((4, DateTime.Today), (service.GetAppSettings().BackupCount, service.GetAppSettings().TimeStamp));
+
+            var saved = File.ReadAllText(Path.Combine(folder, "AppSettings.json"));
+            Assert.ThrowsAny<Exception>(() => service.SaveAppSettings(new AppSettings { TimeStamp = DateTime.MinValue }));
+            Assert.Equal(saved, File.ReadAllText(Path.Combine(folder, "AppSettings.json")));
+        }
+        finally
+        {
+            Environment.SetEnvironmentVariable("TZ", timeZone);
+            TimeZoneInfo.ClearCachedData();
+        }
     }
 
     /// <summary>
