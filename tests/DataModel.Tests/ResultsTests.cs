@@ -19,6 +19,19 @@ public class ResultsTests
     }
 
     [Fact]
+    public void Tied_results_are_ordered_by_their_sub_position()
+    {
+        var context = CompetitionFile.Open();
+        context.IndividualEntries.Find(101)!.SubPosition = 2;
+        context.IndividualEntries.Find(102)!.SubPosition = 1;
+
+        var group = Assert.Single(new ResultsManager(context).GetResults(context.Events.Find(1)!).Groups);
+
+        Assert.Equal(["Dvořák Petr", "Novák Jan"], group.Results.Take(2).Select(r => r.Entry.EntryName));
+        Assert.Equal([1, 1], group.Results.Take(2).Select(r => r.Position));
+    }
+
+    [Fact]
     public void Results_by_category_and_unfinished_event()
     {
         var context = CompetitionFile.Open();

@@ -44,8 +44,8 @@ public class ResultGroup
     public List<Result> Results { get; } = [];
 
     /// <summary>
-    /// Placed results first (by time, or by points when the group sorts by points), then out-of-competition swims, then
-    /// disqualifications.
+    /// Placed results first (by time, or by points when the group sorts by points; equal ones by their sub-position), then
+    /// out-of-competition swims, then disqualifications.
     /// </summary>
     public void Sort()
     {
@@ -53,6 +53,7 @@ public class ResultGroup
             .OrderBy(r => r.Entry.IsDisqualified ? 2 : r.Entry.OutOfCompetition ? 1 : 0)
             .ThenByDescending(r => SortType == ResultsSort.Points ? r.Entry.Points : 0)
             .ThenBy(r => r.Entry.FinalTime.Time)
+            .ThenBy(r => r.Entry.SubPosition)
             .ToList();
         Results.Clear();
         Results.AddRange(ordered);
@@ -107,19 +108,19 @@ public class Result
     public int? JackpotBonus { get; set; }
 
     /// <summary>
-    /// Points for the entry's placing from the competition's position points table; null when the entry has no placing
+    /// Points for the result's placing from the competition's position points table; null when the result has no placing
     /// or the table has none for it.
     /// </summary>
     public int? PositionPoints
     {
         get
         {
-            if (Entry.Position <= 0 || Entry.IsDisqualified || Entry.OutOfCompetition)
+            if (Position is not > 0 || Entry.IsDisqualified || Entry.OutOfCompetition)
             {
                 return null;
             }
 
-            var pair = context.PositionPoints.FirstOrDefault(p => p.Position == Entry.Position);
+            var pair = context.PositionPoints.FirstOrDefault(p => p.Position == Position);
             return pair is null ? null : Entry.Event.IsRelay ? pair.RelayPoints : pair.IndividualPoints;
         }
     }

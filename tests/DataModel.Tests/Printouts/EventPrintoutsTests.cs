@@ -33,6 +33,18 @@ public class EventPrintoutsTests
     }
 
     [Fact]
+    public async Task Event_results_give_each_placed_result_the_points_of_its_own_place()
+    {
+        var context = await PdfHost.OpenAsync();
+        var settings = new EventPrintResultsSettings { PrintPositionPoints = true };
+
+        var text = Assert.Single(Print(new PdfEventResults([context.Events.Find(1)!], PdfHost.Layout(), settings, string.Empty, true)));
+
+        // The tie shares the first place's points; the third place gets its own.
+        Assert.Contains("1. Novák Jan KPS 01:02,00 10 1. Dvořák Petr SKB 01:02,00 10 3. Svobodová Eva KPS 01:10,00 6", text);
+    }
+
+    [Fact]
     public async Task Event_results_with_each_events_own_settings()
     {
         var context = await PdfHost.OpenAsync();
