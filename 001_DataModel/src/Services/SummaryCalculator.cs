@@ -23,6 +23,7 @@ namespace DataModel.Services
         public List<EntriesSummary> Calculate(ICollection<Category> categories)
         {
             List<EntriesSummary> summary = [];
+            context.CalculateFees();
 
             // calculate summary for all categories
             EntriesSummary categorySummary = CalculateCategory(null);

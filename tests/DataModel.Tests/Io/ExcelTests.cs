@@ -100,7 +100,6 @@ public class ExcelTests
     public void Entries_summary_has_merged_group_headers_and_a_total_row()
     {
         var context = Io.Open();
-        context.Clubs.ForEach(c => c.EntryFee = 100);
         var path = Path.Combine(Io.TempFolder(), "summary.xlsx");
 
         new EntriesSumaryExport(true, new SummaryCalculator(context)).Export(path);
@@ -111,10 +110,10 @@ public class ExcelTests
         Assert.Equal(("Přihlášení závodníci", HorizontalAlignmentValues.Center), (sheet["B1"], sheet.Align("B1")));
         Assert.Equal(["Klub", "Muži", "Ženy", "Celkem"], sheet.Row(2)[..4]);
         Assert.Equal("Startovné", sheet.Row(2)[^1]);
-        Assert.Equal(["KPS", "2", "1", "3", "3", "1", "4", "2", "1", "3", "2", "1", "3", "100 Kč"], sheet.Row(4));
+        Assert.Equal(["KPS", "2", "1", "3", "3", "1", "4", "2", "1", "3", "2", "1", "3", "690 Kč"], sheet.Row(4));
         Assert.Equal((true, HorizontalAlignmentValues.Right), (sheet.Bold("A4"), sheet.Align("A4")));
         Assert.Equal(["", "3", "2", "5", "5", "2", "7"], sheet.Row(6)[..7]);
-        Assert.Equal("200 Kč", sheet.Row(6)[^1]);
+        Assert.Equal("1250 Kč", sheet.Row(6)[^1]);
     }
 
     private class Recorder(Action<ExportProgress>? onStep = null) : IProgress<ExportProgress>

@@ -101,6 +101,19 @@ public class ClubPrintoutsTests
     }
 
     [Fact]
+    public async Task Counts_give_the_current_fees_of_a_freshly_opened_competition()
+    {
+        await PdfHost.OpenAsync();
+
+        var text = Assert.Single(Print(new PdfCounts([], "Počty", PdfHost.Layout(), false, true)));
+
+        // KPS 690 Kč and SKB 560 Kč (see EntriesTests.Summary_and_fees).
+        Assert.Contains(" 690 ", text);
+        Assert.Contains(" 560 ", text);
+        Assert.Contains(" 1250", text);
+    }
+
+    [Fact]
     public async Task Participant_letters_give_each_club_a_page_with_its_starts()
     {
         var context = await PdfHost.OpenAsync();
