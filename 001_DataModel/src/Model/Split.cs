@@ -20,6 +20,10 @@ public class Split
     {
     }
 
+    public Split(int distance, decimal time) : this(distance, new TimePeriod(time))
+    {
+    }
+
     public int Distance { get; set; }
     public TimePeriod Time { get; set; }
 }

@@ -101,7 +101,7 @@ public readonly struct TimePeriod : IComparable<TimePeriod>, IEquatable<TimePeri
 
     public static bool operator >=(TimePeriod a, TimePeriod b) => a.Time >= b.Time;
 
-    public static implicit operator TimePeriod(decimal time) => new(time);
+    public static explicit operator TimePeriod(decimal time) => new(time);
 }
 
 /// <summary>

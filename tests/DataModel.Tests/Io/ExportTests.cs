@@ -24,7 +24,7 @@ public class ExportTests
         var dsq = results.Elements().Single(r => r.Attribute("entryId")!.Value == "104");
         Assert.Equal(("SW 5.1", false), (dsq.Attribute("time")!.Value, dsq.HasElements));
         Assert.Equal(results.Attribute("hash")!.Value, Hash(exporter));
-        context.IndividualEntries.Find(101)!.FinalTime = 62.01m;
+        context.IndividualEntries.Find(101)!.FinalTime = new(62.01m);
         Assert.NotEqual(results.Attribute("hash")!.Value, Hash(exporter));
         Assert.Equal(2, XDocument.Load(path).Root!.Element("Schedule")!.Element("Session")!.Elements("Event").Count(e => e.HasElements));
     }

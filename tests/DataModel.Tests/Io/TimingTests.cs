@@ -44,7 +44,7 @@ public class TimingTests
             entry.SplitTimes.Clear();
             entry.DisqualificationRule = string.Empty;
         }
-        context.IndividualEntries.Find(104)!.FinalTime = 70m;
+        context.IndividualEntries.Find(104)!.FinalTime = new(70m);
         var folder = Io.TempFolder();
         File.WriteAllLines(Path.Combine(folder, "LstRslt.txt"),
         [

@@ -149,6 +149,20 @@ public class PdfPrintoutsTests
         }
     }
 
+    [Fact]
+    public async Task IndividualPointsDiploma_PrintsThePointsAsANumber()
+    {
+        var context = await PdfHost.OpenAsync();
+        var results = new IndividualPointsManager(context).GetResults(new PointsIndividualSettings { Name = "Žactvo" });
+        var layout = new PageSetting { Name = "Diplom", IsDiploma = true, PaperSize = PaperSizeType.A5Landscape };
+        layout.MainTexts.Add(new PrintText("body {0}", string.Empty, PrintCategory.FinaPoints, "Arial", 16, string.Empty, 0) { Left = 100, Top = 160 });
+
+        var pages = PdfHost.Print(new PdfIndividualPointsDiploma(layout, results));
+
+        Assert.True(results[0].FinaPoints > 0);
+        Assert.Contains($"body {results[0].FinaPoints}", pages[0].Text);
+    }
+
     /// <summary>
     /// The start list as the print action hands it over: heats with their entries by lane, and the reserves.
     /// </summary>
