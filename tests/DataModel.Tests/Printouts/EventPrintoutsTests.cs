@@ -132,6 +132,20 @@ public class EventPrintoutsTests
     }
 
     [Fact]
+    public async Task A_diploma_printout_without_items_shows_no_values_of_the_one_before()
+    {
+        var context = await PdfHost.OpenAsync();
+        var layout = PdfHost.Layout();
+        layout.IsDiploma = true;
+        layout.MainTexts.Add(new PrintText("Diplom pro {0}", string.Empty, PrintCategory.CompetitorName, "Arial", 20, string.Empty, 0) { Left = 40, Top = 100 });
+        Assert.Contains("Svobodová Eva", Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [2012], 1))));
+
+        var page = Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [], 1)));
+
+        Assert.DoesNotContain("Svobodová", page);
+    }
+
+    [Fact]
     public async Task A_diploma_layout_saved_with_the_competition_prints_its_texts_once_loaded()
     {
         var context = await PdfHost.OpenAsync();

@@ -23,6 +23,11 @@ namespace DataModel.Pdf.Base
 
         protected override void StartPage(PdfWriter writer)
         {
+            // The layout is the competition's shared object: no values of an earlier printout stay in its texts.
+            foreach (PrintText text in PageSetting.MainTexts)
+            {
+                text.Parameters = null;
+            }
             base.StartPage(writer);
             int index = writer.PageNumber - 1;
             if (index < Items.Count)
