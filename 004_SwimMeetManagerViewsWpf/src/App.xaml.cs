@@ -157,6 +157,8 @@ public partial class App : Application
             WomenRecords = t.WomenRecords.Select(ToRecord).ToList(),
             MixRecords = t.MixRecords.Select(ToRecord).ToList()
         }).ToList();
+        settings.FinaPoints.AddRange(configurationService.GetFinaPoints().Select(x => x.ToFinaEventPoints()));
+        settings.MastersPoints.AddRange(configurationService.GetMastersPoints().Select(x => x.ToMastersPointsTable()));
         return settings;
     }
 

@@ -152,3 +152,62 @@ public class RecordsTableItem
 }
 
 public class RecordsList : ConfigurationList<RecordsTableItem>;
+
+/// <summary>
+/// Base time of an individual event for FINA points (1000 points for the base time): distance length, stroke short name
+/// and the time as text ("mm:ss,hh").
+/// </summary>
+public class FinaPointsItem
+{
+    public int DistanceLength { get; set; }
+    public string Stroke { get; set; } = string.Empty;
+    public Gender Gender { get; set; }
+    public int PoolLength { get; set; }
+    public int Exponent { get; set; }
+    public string BaseTime { get; set; } = string.Empty;
+
+    public FinaEventPoints ToFinaEventPoints() => new(new DataModel.Distance($"{DistanceLength} m", DistanceLength, 0, true, DistanceType.Fina, 1),
+        new Stroke(Stroke, Stroke, string.Empty, StrokeType.Fina), PoolLength, Gender, Exponent, new TimePeriod(BaseTime));
+}
+
+public class FinaPointsList : ConfigurationList<FinaPointsItem>;
+
+/// <summary>
+/// One version of the masters points tables, in the shape of <see cref="MastersPointsTable"/> with the times as text.
+/// </summary>
+public class MastersPointsItem
+{
+    public int Version { get; set; }
+    public List<MastersEventItem> EventTimes { get; set; } = [];
+
+    public MastersPointsTable ToMastersPointsTable() => new()
+    {
+        Version = Version,
+        EventTimes = [.. EventTimes.Select(e => new MastersEventBaseTimes
+        {
+            DistanceLength = e.DistanceLength,
+            Stroke = e.Stroke,
+            Gender = e.Gender,
+            PoolLength = e.PoolLength,
+            BaseTimes = e.BaseTimes.Select(b => new MastersBaseTime { AgeFrom = b.AgeFrom, AgeTo = b.AgeTo, BaseTime = new TimePeriod(b.BaseTime) }).ToList()
+        })]
+    };
+}
+
+public class MastersEventItem
+{
+    public int DistanceLength { get; set; }
+    public string Stroke { get; set; } = string.Empty;
+    public Gender Gender { get; set; }
+    public int PoolLength { get; set; }
+    public List<MastersBaseTimeItem> BaseTimes { get; set; } = [];
+}
+
+public class MastersBaseTimeItem
+{
+    public int AgeFrom { get; set; }
+    public int AgeTo { get; set; }
+    public string BaseTime { get; set; } = string.Empty;
+}
+
+public class MastersPointsList : ConfigurationList<MastersPointsItem>;

@@ -13,6 +13,8 @@ public class ConfigurationService
     private const string DisqualificationsFileName = "Disqualifications.json";
     private const string ClubsFileName = "Clubs.json";
     private const string RecordsFileName = "Records.json";
+    private const string FinaPointsFileName = "FinaPoints.json";
+    private const string MastersPointsFileName = "MastersPoints.json";
 
     public ConfigurationService(AppDataPath appDataPath)
     {
@@ -31,6 +33,8 @@ public class ConfigurationService
     public DisqualificationList GetDisqualifications() => DeserializeItem<DisqualificationList>(DisqualificationsFileName);
     public ClubsList GetClubs() => DeserializeItem<ClubsList>(ClubsFileName);
     public RecordsList GetRecords() => DeserializeItem<RecordsList>(RecordsFileName);
+    public FinaPointsList GetFinaPoints() => DeserializeShippedItem<FinaPointsList>(FinaPointsFileName);
+    public MastersPointsList GetMastersPoints() => DeserializeShippedItem<MastersPointsList>(MastersPointsFileName);
 
     public void SaveAppSettings(AppSettings appSettings) => SerializeItem<AppSettings>(AppSettingsFileName, appSettings);
     public void SaveDistances(DistancesList distances) => SerializeItem<DistancesList>(DistancesFileName, distances);
@@ -44,6 +48,15 @@ public class ConfigurationService
         var filePath = this.GetFilePath(this.AppDataPath, fileName);
         var item = this.Deserialize<T>(filePath);
         return item;
+    }
+
+    /// <summary>
+    /// A table that ships with the program: the configuration folder's copy when there is one, else the program's own.
+    /// </summary>
+    private T DeserializeShippedItem<T>(string fileName) where T : IConfiguration, new()
+    {
+        var filePath = this.GetFilePath(this.AppDataPath, fileName);
+        return this.Deserialize<T>(File.Exists(filePath) ? filePath : this.GetFilePath(AppContext.BaseDirectory, fileName));
     }
 
     private T Deserialize<T>(string filePath) where T : IConfiguration, new()

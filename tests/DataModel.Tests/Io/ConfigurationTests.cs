@@ -39,6 +39,27 @@ public class ConfigurationTests
     }
 
     [Fact]
+    public void The_shipped_base_time_tables_load_into_the_settings_and_give_points()
+    {
+        var service = new ConfigurationService(new AppDataPath(Path.Combine(Io.TempFolder(), "SwimMeetManager")));
+        var settings = new Settings();
+        SwimMeetManager.Core.Repository.Register(settings);
+
+        // As the start's LoadSettings does.
+        settings.FinaPoints.AddRange(service.GetFinaPoints().Select(x => x.ToFinaEventPoints()));
+        settings.MastersPoints.AddRange(service.GetMastersPoints().Select(x => x.ToMastersPointsTable()));
+
+        // 100 m VZ men, 50 m pool, base 00:46,40: 1000 × (46.40 / 50.00)³ = 799.18.
+        var freestyle = new Stroke("Volný způsob", "VZ", "V", StrokeType.Fina);
+        var basePoints = FinaPointsCalculator.FindBaseTime(settings, new Distance("100 m", 100, 50, true, DistanceType.Fina, 1), freestyle, Gender.Male, 50)!;
+        Assert.Equal(799, FinaPointsCalculator.GetPoints(basePoints, TimePeriod.ParseExact("00:50,00")));
+        // 50 m VZ men of 32, 25 m pool: 00:23,50 at 30-34 and 00:24,00 at 35-39 give 00:23,70 at 32, so 00:25,00 is 94.8.
+        var masters = new MastersPointsCalculator(freestyle, new Distance("50 m", 50, 50, true, DistanceType.Masters, 1), Gender.Male, 32,
+            TimePeriod.ParseExact("00:25,00"), 1, 25);
+        Assert.Equal(94.8, masters.Points, 6);
+    }
+
+    [Fact]
     public void Old_configuration_file_moves_into_the_json_files()
     {
         var folder = Io.TempFolder();
