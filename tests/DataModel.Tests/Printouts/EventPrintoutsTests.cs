@@ -33,6 +33,18 @@ public class EventPrintoutsTests
     }
 
     [Fact]
+    public async Task Event_results_give_each_placed_result_the_points_of_its_own_place()
+    {
+        var context = await PdfHost.OpenAsync();
+        var settings = new EventPrintResultsSettings { PrintPositionPoints = true };
+
+        var text = Assert.Single(Print(new PdfEventResults([context.Events.Find(1)!], PdfHost.Layout(), settings, string.Empty, true)));
+
+        // The tie shares the first place's points; the third place gets its own.
+        Assert.Contains("1. Novák Jan KPS 01:02,00 10 1. Dvořák Petr SKB 01:02,00 10 3. Svobodová Eva KPS 01:10,00 6", text);
+    }
+
+    [Fact]
     public async Task Event_results_with_each_events_own_settings()
     {
         var context = await PdfHost.OpenAsync();
@@ -117,6 +129,20 @@ public class EventPrintoutsTests
         var page = Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [2012], 1)));
         Assert.Contains("Svobodová Eva", page);
         Assert.Contains("1. místo", page);
+    }
+
+    [Fact]
+    public async Task A_diploma_printout_without_items_shows_no_values_of_the_one_before()
+    {
+        var context = await PdfHost.OpenAsync();
+        var layout = PdfHost.Layout();
+        layout.IsDiploma = true;
+        layout.MainTexts.Add(new PrintText("Diplom pro {0}", string.Empty, PrintCategory.CompetitorName, "Arial", 20, string.Empty, 0) { Left = 40, Top = 100 });
+        Assert.Contains("Svobodová Eva", Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [2012], 1))));
+
+        var page = Assert.Single(Print(new PdfDiploma(layout, [.. context.Events], [], [], 1)));
+
+        Assert.DoesNotContain("Svobodová", page);
     }
 
     [Fact]
