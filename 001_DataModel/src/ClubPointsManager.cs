@@ -128,7 +128,7 @@ namespace DataModel
                                 && settings.PointsType == PointsType.Position
                                 ? results.JackpotBonus ?? 0
                                 : 0;
-                            clubResult.PositionPoints += (results.PositionPoints ?? 0) + jackpotBonus;
+                            clubResult.PositionPoints += (results.EntryPositionPoints ?? 0) + jackpotBonus;
                         }
                     }
                 }
@@ -147,7 +147,7 @@ namespace DataModel
                                 && settings.PointsType == PointsType.Position
                                 ? results.JackpotBonus ?? 0
                                 : 0;
-                        clubResult.PositionPoints += (results.PositionPoints ?? 0) + jackpotBonus;
+                        clubResult.PositionPoints += (results.EntryPositionPoints ?? 0) + jackpotBonus;
                     }
                 }
             }

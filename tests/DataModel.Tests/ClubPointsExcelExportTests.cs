@@ -36,8 +36,8 @@ public class ClubPointsExcelExportTests
             .ToDictionary(c => c.CellReference!.Value!, c => c.CellValue!.Text);
         Assert.Equal(["Poř.", "Klub", "Název klubu", "Body za umístění", "Počet startů", "Počet závodníků"],
             new[] { "A2", "B2", "C2", "D2", "E2", "F2" }.Select(x => cells[x]));
-        // KPS: 36 position points (see PointsTests) from two individual swims and a relay.
-        Assert.Equal(["1.", "KPS", "36"], new[] { "A3", "B3", "D3" }.Select(x => cells[x]));
+        // KPS: 40 position points (see PointsTests) from two individual swims and a relay.
+        Assert.Equal(["1.", "KPS", "40"], new[] { "A3", "B3", "D3" }.Select(x => cells[x]));
         Assert.Equal(["2.", "SKB", "26"], new[] { "A4", "B4", "D4" }.Select(x => cells[x]));
         Assert.False(cells.ContainsKey("G2"));
         Assert.Equal([ExportProgressType.IndeterminateStart, ExportProgressType.ItemStart, ExportProgressType.ItemEnd, ExportProgressType.Cancelled], progress.Reports);

@@ -12,10 +12,9 @@ public class PointsTests
 
         var results = manager.GetResults(new PointsClubSettings { PointsType = PointsType.Position });
 
-        // The places of the event's results: KPS: 10 + 6 (places 1 and 3) + 20 (relay); SKB: 10 + 16, its disqualification
-        // scores nothing.
+        // KPS: 10 + 10 (places 1 in both categories) + 20 (relay); SKB: 10 + 16, its disqualification scores nothing.
         Assert.Equal(["KPS", "SKB"], results.Select(r => r.Club.ShortName));
-        Assert.Equal([36, 26], results.Select(r => r.PositionPoints));
+        Assert.Equal([40, 26], results.Select(r => r.PositionPoints));
         Assert.Equal([1, 2], results.Select(r => r.Position));
         Assert.DoesNotContain(results[0].Entries, e => e.OutOfCompetition);
         Assert.Single(manager.GetResults(new PointsClubSettings { PointsType = PointsType.Position, ClubsLimit = 1 }));

@@ -111,18 +111,22 @@ public class Result
     /// Points for the result's placing from the competition's position points table; null when the result has no placing
     /// or the table has none for it.
     /// </summary>
-    public int? PositionPoints
-    {
-        get
-        {
-            if (Position is not > 0 || Entry.IsDisqualified || Entry.OutOfCompetition)
-            {
-                return null;
-            }
+    public int? PositionPoints => PointsFor(Position);
 
-            var pair = context.PositionPoints.FirstOrDefault(p => p.Position == Position);
-            return pair is null ? null : Entry.Event.IsRelay ? pair.RelayPoints : pair.IndividualPoints;
+    /// <summary>
+    /// Points for the entry's placing as the club points set it (per category, <see cref="Event.SetPositionsByFinalTime"/>).
+    /// </summary>
+    public int? EntryPositionPoints => PointsFor(Entry.Position);
+
+    private int? PointsFor(int? position)
+    {
+        if (position is not > 0 || Entry.IsDisqualified || Entry.OutOfCompetition)
+        {
+            return null;
         }
+
+        var pair = context.PositionPoints.FirstOrDefault(p => p.Position == position);
+        return pair is null ? null : Entry.Event.IsRelay ? pair.RelayPoints : pair.IndividualPoints;
     }
 
     public string PositionText => Position.HasValue ? $"{Position}." : string.Empty;
