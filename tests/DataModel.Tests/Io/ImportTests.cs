@@ -31,7 +31,7 @@ public class ImportTests
             "Malý;Adam;2013;M;2;100 V;01:30,00;01.04.2024;Plzeň;500",        // event 2 is breaststroke
             "Malý;Adam;2013;M;9;100 V;01:30,00;01.04.2024;Plzeň;500",        // no such event
             "Malý;Adam;rok;M;1;100 V;01:30,00;01.04.2024;Plzeň;500",         // birth year
-            "Malý;Adam;2013;M;1;100 V;01:30,00;01.04.2024"]);                // too few columns
+            "Malý;Adam;2013;M;1;100 V;01:30,00;01.04.2024;Plzeň"]);          // no registration number: 9 columns
         var reader = new EntriesReader(Io.Settings, new LocalizationManager(), context);
 
         var entries = await reader.ParseEntriesAsync(path);
@@ -43,7 +43,7 @@ public class ImportTests
         Assert.Contains("nesouhlasí", entries[1].ErrorMessage);
         // Errors are logged when read and again for entries marked for import; the warned line is not imported.
         Assert.All(log, l => Assert.Equal(LoadResultType.Error, l.Code));
-        Assert.Equal(["Disciplína s číslem 9 neexistuje.", "Ročník narození musí mít číselný formát", "Řádek musí obsahovat minimálně 9 sloupců.", "Závodník Novák Jan (KPS) má již přihlášenou přihlášku do disciplíny číslo 1."],
+        Assert.Equal(["Disciplína s číslem 9 neexistuje.", "Ročník narození musí mít číselný formát", "Řádek musí obsahovat minimálně 10 sloupců.", "Závodník Novák Jan (KPS) má již přihlášenou přihlášku do disciplíny číslo 1."],
             log.Select(l => l.Description));
         Assert.Equal(7, context.IndividualEntries.Count);
     }

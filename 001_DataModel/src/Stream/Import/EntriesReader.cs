@@ -222,7 +222,7 @@ public class EntriesReader(Settings settings, ILocalizationManager localizationM
     {
         var item = new EntryItem { Club = clubShortName };
         // Despite its name, this is true when the header club is empty, and only then does each
-        // row carry a club column (11 columns instead of 9).
+        // row carry a club column (11 columns instead of 10).
         var hasClub = string.IsNullOrEmpty(clubShortName);
         var row = new Row(line, ColumnSeparator);
         if (hasClub)
@@ -233,9 +233,9 @@ public class EntriesReader(Settings settings, ILocalizationManager localizationM
                 return item;
             }
         }
-        else if (row.Columns.Count < 9)
+        else if (row.Columns.Count < 10)
         {
-            item.ErrorMessage = "Řádek musí obsahovat minimálně 9 sloupců.";
+            item.ErrorMessage = "Řádek musí obsahovat minimálně 10 sloupců.";
             return item;
         }
         var columnIndex = 0;
@@ -256,7 +256,7 @@ public class EntriesReader(Settings settings, ILocalizationManager localizationM
         item.RegistrationNumber = row[columnIndex++];
         if (columnIndex < row.Columns.Count)
         {
-            // Column 12 (or 10 without a club column) marks out-of-competition only for values
+            // Column 12 (or 11 without a club column) marks out-of-competition only for values
             // above 1; an unparsable value counts as in competition.
             item.OutOfCompetition = ParseInt(row[columnIndex++]) > 1;
         }
