@@ -26,6 +26,11 @@ public class HeatViewModel : ViewModelBase
 
     public ObservableCollection<HeatLaneViewModel> Lanes { get; } = [];
 
+    /// <summary>
+    /// The heat edited; after OK the heat written (a new one too).
+    /// </summary>
+    public Heat? Heat => heat;
+
     public string EventName { get => GetValue(() => EventName); set => SetValue(() => EventName, value); }
 
     [Required(ErrorMessage = "Pole je povinné")]

@@ -275,6 +275,8 @@ public partial class MainViewModel
                 return;
         }
 
+        ExportXmlAutomatically();
+
         if (errors.Count > 0)
         {
             ShowErrors("Načtení výsledků z časomíry", errors);

@@ -48,7 +48,7 @@ public partial class MainViewModel
     public RelayCommand NewClubCommand => new(_ => OpenEditor(new ClubView(), v => v.ViewModel, vm => vm.Load(null)), _ => IsCompetitionOpen);
     public RelayCommand NewCompetitorCommand => new(_ => OpenEditor(new CompetitorView(), v => v.ViewModel, vm => vm.Load(null)), _ => IsCompetitionOpen);
     public RelayCommand NewPauseCommand => new(_ => OpenEditor(new PauseView(), v => v.ViewModel, vm => vm.Load(null, SelectedEvent?.Session)), _ => IsCompetitionOpen);
-    public RelayCommand NewHeatCommand => new(_ => OpenEditor(new HeatView(), v => v.ViewModel, vm => vm.Load(SelectedEvent!, null)), _ => IsEventSelected);
+    public RelayCommand NewHeatCommand => new(_ => OpenEditor(new HeatView(), v => v.ViewModel, vm => LoadHeat(vm, SelectedEvent!, null)), _ => IsEventSelected);
     public RelayCommand NewEventEntryCommand => new(_ => OpenEntry(SelectedEvent!, null), _ => IsEventSelected);
     public RelayCommand NewClubPointsCommand => new(_ => OpenEditor(new ClubPointsView(), v => v.ViewModel, vm => vm.Load(null, ClubPointsDefinitions)), _ => IsCompetitionOpen);
     public RelayCommand NewIndividualPointsCommand => new(_ => OpenEditor(new IndividualPointsView(), v => v.ViewModel, vm => vm.Load(null, IndividualPointsDefinitions)), _ => IsCompetitionOpen);
@@ -128,7 +128,7 @@ public partial class MainViewModel
         var swimEvent = IsEventSelected ? SelectedEvent! : null;
         var entries = swimEvent?.GetEntries().OrderBy(e => e.Heat?.HeatNumber ?? int.MaxValue).ThenBy(e => e.LineNumber).ThenBy(e => e.EntryName).ToList() ?? [];
         Fill(HeatItems, swimEvent?.GetHeats() ?? [], h => h.Name,
-            h => OpenEditor(new HeatView(), v => v.ViewModel, vm => vm.Load(swimEvent!, h)));
+            h => OpenEditor(new HeatView(), v => v.ViewModel, vm => LoadHeat(vm, swimEvent!, h)));
         Fill(EntryItems, entries, e => e.EntryName,
             e => OpenEditor(new EntryView(), v => v.ViewModel, vm => vm.Load(e)));
         Fill(EventEntryItems, entries, e => e.EntryName, e => OpenEntry(swimEvent!, e));
@@ -155,6 +155,7 @@ public partial class MainViewModel
         try
         {
             new CompetitionFileWriter(Context.Value).Save(CompetitionPath);
+            ExportXmlAutomatically();
         }
         catch (Exception ex)
         {

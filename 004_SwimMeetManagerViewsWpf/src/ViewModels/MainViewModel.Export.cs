@@ -1,4 +1,6 @@
 using DataModel;
+using DataModel.Excel;
+using DataModel.Services;
 using DataModel.Stream.Export;
 using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.Services.Export;
@@ -26,6 +28,10 @@ public partial class MainViewModel
     public RelayCommand ExportCsvEventResultsCommand => new(_ => OpenExportCsvEventResults(), _ => IsCompetitionOpen);
 
     public RelayCommand ExportResultsCommand => new(_ => OpenExportResults(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportOmegaCsvCommand => new(_ => ExportOmegaCsv(), _ => IsCompetitionOpen);
+
+    public RelayCommand ExportEntriesSummaryCommand => new(_ => ExportEntriesSummary(), _ => IsCompetitionOpen);
 
     private IEnumerable<ClubItemViewModel> GetClubItems()
     {
@@ -146,5 +152,89 @@ public partial class MainViewModel
         GetRegions().ForEach(viewModel.Regions.Add);
         GetClubItems().ForEach(viewModel.Clubs.Add);
         ShowDialog(view);
+    }
+
+    /// <summary>
+    /// The start lists and results of the seeded and finished events for the Omega system.
+    /// </summary>
+    private void ExportOmegaCsv()
+    {
+        var path = DialogService.Value.ShowSaveFile("Omega.csv", new FileFilter("CSV (*.csv)", "*.csv"));
+        if (path == null)
+        {
+            return;
+        }
+
+        try
+        {
+            new OmegaCsvExporter(Context.Value).ExportOmegaSeeding(path);
+            DialogService.Value.ShowInfo($"Data pro Omegu byla uložena do souboru {path}.");
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, "Data pro Omegu se nepodařilo uložit.");
+        }
+    }
+
+    /// <summary>
+    /// The counts of entered and accepted competitors and starts of each club, with its fee.
+    /// </summary>
+    private void ExportEntriesSummary()
+    {
+        var path = DialogService.Value.ShowSaveFile("Počty přihlášek.xlsx", ExcelExportRunner.ExcelFilter);
+        if (path == null)
+        {
+            return;
+        }
+
+        try
+        {
+            new EntriesSumaryExport(true, new SummaryCalculator(Context.Value)).Export(path);
+            DialogService.Value.ShowInfo($"Počty přihlášek byly uloženy do souboru {path}.");
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, "Počty přihlášek se nepodařilo uložit.");
+        }
+    }
+
+    /// <summary>
+    /// With the setting on, writes the competition XML to the settings' file whenever results change through the
+    /// program and when the competition is saved; a failed write is reported.
+    /// </summary>
+    private void ExportXmlAutomatically()
+    {
+        var app = Settings.Value.App;
+        if (!app.IsAutoXmlExportEnabled)
+        {
+            return;
+        }
+
+        try
+        {
+            new CompetitionXmlExporter(Context.Value, Settings.Value).Export(app.AutoXmlExportFilePath);
+        }
+        catch (Exception ex)
+        {
+            DialogService.Value.ShowError(ex, $"Závod se nepodařilo exportovat do souboru XML {app.AutoXmlExportFilePath}.");
+        }
+    }
+
+    /// <summary>
+    /// The heat editor saves the heat's results on OK: a competition that loads its results from Omega writes the
+    /// heat into Omega's backup folder (OmegaDataExporter reports its own errors), then the automatic XML export runs.
+    /// </summary>
+    private void LoadHeat(HeatViewModel viewModel, DataModel.Event swimEvent, Heat? heat)
+    {
+        viewModel.Load(swimEvent, heat);
+        viewModel.RequestClose += () =>
+        {
+            if (Context.Value.Competition.ResultLoadType == OmegaType.Omega && !string.IsNullOrEmpty(Settings.Value.App.OmegaBackupFolderPath))
+            {
+                new OmegaDataExporter(Settings.Value, DialogService.Value, Context.Value).ExportHeat(viewModel.Heat!);
+            }
+
+            ExportXmlAutomatically();
+        };
     }
 }

@@ -1,6 +1,7 @@
 using System.Security.Cryptography;
 using System.Text;
 using System.Xml.Linq;
+using DataModel.Stream;
 using DataModel.Stream.Export;
 
 namespace DataModel.Tests.Io;
@@ -83,7 +84,10 @@ public class ExportTests
         // The finished event is listed by final time: Adam (out of competition, 01:00,00) first, then Jan.
         Assert.Equal("1;\"100V\";2;\"NOVÁK\";\"Jan\";\"2010\";\"M\";\"KPS\";01:05,00;0;1;3;04.05.2024;\"00:30,00\";\"\";\"\";\"\";\"\";\" \";\" \";\" \";\" \"", omegaEntries[20]);
         Assert.Equal(19 + 7 + 2, omegaEntries.Length);
-        Assert.Equal(omegaEntries.Length, Io.ReadLines(Path.Combine(folder, "omega-seeding.csv")).Length);
+        // The Export menu's Omega CSV: the seeded event's start list with heat and lane, entry times in the time column.
+        var omegaSeeding = Io.ReadLines(Path.Combine(folder, "omega-seeding.csv"));
+        Assert.Equal(omegaEntries.Length, omegaSeeding.Length);
+        Assert.StartsWith("2;\"100P\";1;\"DVOŘÁK\";\"Petr\";\"2011\";\"M\";\"SKB\";01:31,00;0;1;4;04.05.2024;", omegaSeeding[25]);
         // Only SKB's rows, ranked as in the full list: Petr ties Jan for second after Adam, Jana is disqualified.
         var omegaResults = Io.ReadLines(Path.Combine(folder, "omega-results.csv"))[19..];
         Assert.Equal(["1;\"100V\";2;\"DVOŘÁK\"", "1;\"100V\";0;\"ČERNÁ\"", "3;\"4x50V\";2;\"A\""], omegaResults.Select(l => string.Join(';', l.Split(';')[..4])));
@@ -109,6 +113,47 @@ public class ExportTests
         Io.Settings.App.OmegaBackupFolderPath = Path.Combine(folder, "missing");
         exporter.ExportHeat(context.Heats.Find(31)!);
         Assert.StartsWith("error: Při ukládání rozplavby 1 (4x50 m VZ)", Assert.Single(dialogs.Messages));
+    }
+
+    [Fact]
+    public void Automatic_xml_export_after_a_results_load_holds_the_loaded_times()
+    {
+        var context = Io.Open();
+        var evt = context.Events.Find(1)!;
+        evt.EventStatus = EventStatus.Seeded;
+        evt.GetEntries().Where(e => !e.IsDisqualified).ToList().ForEach(e => e.FinalTime = default);
+        var folder = Io.TempFolder();
+        File.WriteAllLines(Path.Combine(folder, "00101.txt"), ["3. 00:31.00 01:01.50", "4. 00:32.00 01:03.00"]);
+        Io.Settings.App.IsAutoXmlExportEnabled = true;
+        Io.Settings.App.AutoXmlExportFilePath = Path.Combine(folder, "xml", "competition.xml");
+
+        // The program's "Načíst výsledky z časomíry" for Omega, then its automatic export.
+        var stream = new OmegaStream(folder, Io.Settings);
+        context.Events.GetEventsSorted().Where(x => x.EventStatus != EventStatus.Finished).ToList().ForEach(stream.LoadResults);
+        new CompetitionXmlExporter(context, Io.Settings).Export(Io.Settings.App.AutoXmlExportFilePath);
+
+        var results = XDocument.Load(Io.Settings.App.AutoXmlExportFilePath).Root!.Element("Results")!;
+        var content = string.Concat(results.Elements().Select(e => e.ToString(SaveOptions.DisableFormatting)));
+        Assert.Equal(Convert.ToHexStringLower(SHA256.HashData(Encoding.UTF8.GetBytes(content))), results.Attribute("hash")!.Value);
+        Assert.Equal(["01:01,50", "01:03,00"], results.Elements().Where(r => r.Attribute("eventId")!.Value == "1" && r.Attribute("heatId")!.Value == "11").Select(r => r.Attribute("time")!.Value));
+    }
+
+    [Fact]
+    public void Omega_heat_file_written_on_save_reads_back_through_omega_stream()
+    {
+        var context = Io.Open();
+        var folder = Io.TempFolder();
+        Io.Settings.App.OmegaBackupFolderPath = folder;
+        var heat = context.Heats.Find(11)!;
+        context.IndividualEntries.Find(102)!.FinalTime = 63.4m;
+
+        // The heat editor's OK in a competition that loads its results from Omega.
+        new OmegaDataExporter(Io.Settings, new RecordingDialogs(), context).ExportHeat(heat);
+
+        var entries = heat.Event.GetEntries();
+        entries.ForEach(e => { e.FinalTime = default; e.SplitTimes.Clear(); });
+        new OmegaStream(folder, Io.Settings).LoadHeatResults(heat, entries);
+        Assert.Equal([(62m, 30m), (63.4m, 30m)], new[] { 101L, 102L }.Select(id => context.IndividualEntries.Find(id)!).Select(e => (e.FinalTime.Time, e.SplitTimes[50]!.Time.Time)));
     }
 
     private static string Hash(CompetitionXmlExporter exporter) => exporter.CreateDocument().Root!.Element("Results")!.Attribute("hash")!.Value;
