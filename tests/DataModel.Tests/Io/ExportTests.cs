@@ -145,7 +145,7 @@ public class ExportTests
         var folder = Io.TempFolder();
         Io.Settings.App.OmegaBackupFolderPath = folder;
         var heat = context.Heats.Find(11)!;
-        context.IndividualEntries.Find(102)!.FinalTime = 63.4m;
+        context.IndividualEntries.Find(102)!.FinalTime = new(63.4m);
 
         // The heat editor's OK in a competition that loads its results from Omega.
         new OmegaDataExporter(Io.Settings, new RecordingDialogs(), context).ExportHeat(heat);
