@@ -16,6 +16,8 @@ public class EventPrintSeedingSettings
     public bool OneColumn { get; set; }
     public bool PrintReserves { get; set; }
     public bool PrintClubFullName { get; set; }
+
+    public EventPrintSeedingSettings Copy() => (EventPrintSeedingSettings)MemberwiseClone();
 }
 
 public class EventPrintResultsSettings
@@ -33,4 +35,6 @@ public class EventPrintResultsSettings
     public bool PrintResultClass { get; set; }
     public bool PrintFinaPoints { get; set; }
     public bool PrintMastersPoints { get; set; }
+
+    public EventPrintResultsSettings Copy() => (EventPrintResultsSettings)MemberwiseClone();
 }

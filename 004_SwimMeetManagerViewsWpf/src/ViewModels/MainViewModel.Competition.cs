@@ -108,35 +108,8 @@ public partial class MainViewModel
         limits.OnlyFinalA = evt?.EventLimit.OnlyFinalA ?? false;
         limits.ReservesLimit = evt?.ReservesLimit ?? 0;
         limits.ReservesPrintLimit = evt?.ReservesPrintLimit ?? -1;
-        var printSeeding = evt?.PrintSettings.PrintSeedingSettings ?? new EventPrintSeedingSettings();
-        var printResults = evt?.PrintSettings.PrintResultsSettings ?? new EventPrintResultsSettings();
-        viewModel.PrintTab.PrintSeedingSettings = new EventPrintSeedingSettings
-        {
-            PrintBirthYear = printSeeding.PrintBirthYear,
-            SeparatePages = printSeeding.SeparatePages,
-            PrintRecords = printSeeding.PrintRecords,
-            PrintCategory = printSeeding.PrintCategory,
-            PrintEntryTime = printSeeding.PrintEntryTime,
-            OneColumn = printSeeding.OneColumn,
-            PrintReserves = printSeeding.PrintReserves,
-            PrintClubFullName = printSeeding.PrintClubFullName
-        };
-        viewModel.PrintTab.PrintResultsSettings = new EventPrintResultsSettings
-        {
-            SeparatePages = printResults.SeparatePages,
-            PrintRecords = printResults.PrintRecords,
-            PrintBirthYear = printResults.PrintBirthYear,
-            PrintSplits = printResults.PrintSplits,
-            PrintCategories = printResults.PrintCategories,
-            PrintHeat = printResults.PrintHeat,
-            PrintDelay = printResults.PrintDelay,
-            PrintSplitPosition = printResults.PrintSplitPosition,
-            PrintPositionPoints = printResults.PrintPositionPoints,
-            PrintDisqualification = printResults.PrintDisqualification,
-            PrintResultClass = printResults.PrintResultClass,
-            PrintFinaPoints = printResults.PrintFinaPoints,
-            PrintMastersPoints = printResults.PrintMastersPoints
-        };
+        viewModel.PrintTab.PrintSeedingSettings = evt?.PrintSettings.PrintSeedingSettings.Copy() ?? new();
+        viewModel.PrintTab.PrintResultsSettings = evt?.PrintSettings.PrintResultsSettings.Copy() ?? new();
         var others = viewModel.OthersTab;
         others.Duration = evt?.Duration ?? 0;
         others.SplitLength = evt?.SplitLength ?? 0;
