@@ -1,9 +1,6 @@
 using DataModel.Data;
 using DataModel.Pdf;
 using DataModel.Pdf.Base;
-using System.Collections.ObjectModel;
-using System.Windows.Data;
-using SwimMeetManager.Core.Extensions;
 using SwimMeetManager.Views.Wpf.ViewModels.Base;
 using SwimMeetManager.Views.Wpf.Enums;
 using DataModel;
@@ -14,54 +11,9 @@ namespace SwimMeetManager.Views.Wpf.ViewModels.Printing;
 /// Print options for the start list of the chosen events: each event's own print settings, or the
 /// custom ones chosen on the screen, and which heats of events seeded in blocks.
 /// </summary>
-public class SeedingViewModel : PrintViewModel
+public class SeedingViewModel : EventsPrintViewModel
 {
-    public ObservableCollection<SessionsItemViewModel> Sessions { get; } = [];
-
-    public ObservableCollection<EventItemViewModel> Events { get; } = [];
-
-    public SeedingViewModel()
-    {
-        SessionsSource = new ListCollectionView(Sessions)
-                         {
-                             CustomSort = Comparer<SessionsItemViewModel>.Create((x, y) => x.Order.CompareTo(y.Order))
-                         };
-
-        EventsSource = new ListCollectionView(Events)
-                       {
-                           CustomSort = Comparer<EventItemViewModel>.Create((x, y) => x.Order.CompareTo(y.Order))
-                       };
-
-        EventsSource.GroupDescriptions.Add(new PropertyGroupDescription(nameof(EventItemViewModel.SessionName)));
-    }
-
     #region Bindings
-
-    public ListCollectionView SessionsSource { get; }
-
-    public ListCollectionView EventsSource { get; }
-
-    public bool SelectAll
-    {
-        get => GetValue(() => SelectAll);
-        set
-        {
-            SetValue(() => SelectAll, value);
-            Events.ForEach(x => x.IsChecked = value);
-        }
-    }
-
-    public SessionsItemViewModel SelectedSession
-    {
-        get => GetValue(() => SelectedSession);
-        set
-        {
-            SetValue(() => SelectedSession, value);
-            // Picking a session ticks its events and adds them to the ticks already there.
-            if (value is not null && value.Id != 0)
-                Events.Where(x => x.SessionId == value.Id).ForEach(x => x.IsChecked = true);
-        }
-    }
 
     public string Title
     {
