@@ -203,9 +203,8 @@ namespace DataModel.Configuration
 
 		public void Remove(DataModel.Club disqualification)
 		{
-			// Elements are keyed by short name, so a hash-code key only removes an element whose
-			// key happens to equal it.
-			BaseRemove(disqualification.GetHashCode());
+			// Elements are keyed by short name.
+			BaseRemove(disqualification.ShortName);
 		}
 
 		public void Clear()
@@ -283,8 +282,8 @@ namespace DataModel.Configuration
 
 		public void Remove(DataModel.Disqualification disqualification)
 		{
-			// This key is the object's hash, not the Rule plus Reason hash used by Add.
-			BaseRemove(disqualification.GetHashCode());
+			// The same Rule plus Reason key that Add uses.
+			BaseRemove(Disqualification.Create(disqualification).Id);
 		}
 
 		public void Clear()
@@ -439,8 +438,7 @@ namespace DataModel.Configuration
 		public void Add(FinaEventPoints eventPoints)
 		{
 			var eventPointsSetting = EventPoints.Create(eventPoints);
-			// Every element gets the same Id, so each Add replaces the previous entry and at most
-			// one remains.
+			// Every element gets a new unique Id, so each Add keeps the previous entries.
 			BaseRemove(eventPointsSetting.Id);
 			base.BaseAdd(eventPointsSetting);
 		}
@@ -513,7 +511,7 @@ namespace DataModel.Configuration
 		{
 			return new EventPoints
 			{
-				Id = new Guid().ToString(),
+				Id = Guid.NewGuid().ToString(),
 				Distance = eventPoints.Distance.Name,
 				Stroke = eventPoints.Stroke.ShortName,
 				PoolLength = eventPoints.PoolLength,
