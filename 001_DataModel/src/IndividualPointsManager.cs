@@ -30,10 +30,11 @@ namespace DataModel
                 result.AddRange(GetIndividualPointsResult(settings, competitor, events));
             }
 
-            result.Sort(new ResultPointsComparer(settings.IndividualPointsType
-                , settings.IndividualScorePoints));
+            ResultPointsComparer comparer = new(settings.IndividualPointsType
+                , settings.IndividualScorePoints);
+            result.Sort(comparer);
 
-            SetPositions(result);
+            SetPositions(result, comparer);
 
             if (settings.CompetitorsLimit != 0)
             {
@@ -54,7 +55,8 @@ namespace DataModel
             {
                 foreach (EntryIndividual individual in competitor.GetBestResults())
                 {
-                    if (settings.AllEvents || events.Contains(individual.Event))
+                    if ((settings.AllEvents || events.Contains(individual.Event))
+                        && !individual.OutOfCompetition)
                     {
 
                         result.Add(new(settings, competitor, settings.Name)
@@ -106,18 +108,18 @@ namespace DataModel
         }
 
         /// <summary>
-        /// Ties share a position, as in 50, 50, 40 giving 1, 1, 3, but only time points are
-        /// compared, even when the sort used masters points or times.
+        /// Ties share a position, as in 50, 50, 40 giving 1, 1, 3, judged by the same comparer
+        /// that sorted the list.
         /// </summary>
-        private void SetPositions(List<IndividualPointsResult> results)
+        private void SetPositions(List<IndividualPointsResult> results,
+            IComparer<IndividualPointsResult?> comparer)
         {
             int position = 1;
-            int previousPoints = 0;
 
             for (int i = 1; i <= results.Count; i++)
             {
                 var result = results[i - 1];
-                if (result.FinaPoints == previousPoints)
+                if (i > 1 && comparer.Compare(results[i - 2], result) == 0)
                 {
                     result.Position = position;
                 }
@@ -125,7 +127,6 @@ namespace DataModel
                 {
                     result.Position = i;
                     position = i;
-                    previousPoints = result.FinaPoints;
                 }
             }
         }

@@ -48,6 +48,13 @@ public class PointsTests
         Assert.Equal("Svobodová Eva", results[2].Competitor.FullName);
         Assert.Equal(2, manager.GetResults(new PointsIndividualSettings { CompetitorsLimit = 2 }).Count);
         Assert.Equal(2, manager.GetResults(new PointsIndividualSettings { Gender = Gender.Male }).Count);
+        // One row per start also leaves out the starts out of competition.
+        Assert.DoesNotContain(manager.GetResults(new PointsIndividualSettings { IndividualPointsType = IndividualPoints.AllFinishedEntries }),
+            r => r.Entries.Any(e => e.OutOfCompetition));
+        // Ranked by time totals, equal times share the place though Eva's points differ from the men's.
+        results[2].Entries[0].FinalTime = new TimePeriod(62m);
+        var byTime = manager.GetResults(new PointsIndividualSettings { IndividualPointsType = IndividualPoints.TimesSummary });
+        Assert.Equal([1, 1, 1], byTime.Select(r => r.Position));
     }
 
     [Fact]
