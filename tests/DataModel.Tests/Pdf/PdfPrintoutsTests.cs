@@ -27,6 +27,13 @@ public class PdfPrintoutsTests
         Assert.Contains("Licence: Neregistrovaná", page.Text);
         Assert.EndsWith("Strana 1", page.Text);
         Assert.Equal(2, page.Images);
+
+        // A table text whose second row is short prints that row and leaves the rest of the page, the watermark too, to be drawn.
+        var layout = PdfHost.Layout();
+        layout.MainTexts.Add(new PrintText(string.Empty, string.Empty, PrintCategory.StaticText, "Arial", 12, string.Empty, 0) { CompetitorsText = "Rozhodčí\tJméno\r\nStartér", Left = 40, Top = 10 });
+        var tablePage = Assert.Single(PdfHost.Print(new PdfEventEntries([context.Events[0]], layout, false, true, true, true, true, true)));
+        Assert.Contains("Startér", tablePage.Text);
+        Assert.Equal(2, tablePage.Images);
     }
 
     [Fact]

@@ -351,8 +351,8 @@ namespace DataModel.Pdf.Base
             {
                 return;
             }
-            // The first row decides the column count; a later row with fewer cells makes row[i]
-            // throw.
+            // The first row decides the column count; a later row with fewer cells counts as empty
+            // in its missing columns.
             var columnsWidths = rows.First();
             if (!columnsWidths.Any())
             {
@@ -378,7 +378,7 @@ namespace DataModel.Pdf.Base
                 {
                     // Each column is as wide as its widest cell text, and the widths are used as
                     // relative widths.
-                    float width1 = font.BaseFont.GetWidthPoint(row[i], fontSize);
+                    float width1 = font.BaseFont.GetWidthPoint(i < row.Length ? row[i] : string.Empty, fontSize);
                     widths[i] = Math.Max(widths[i], width1);
                 }
             }
@@ -402,6 +402,10 @@ namespace DataModel.Pdf.Base
                 foreach (var cell in row)
                 {
                     pdfRow.Add(new PdfTextCell(cell, font).SetHorizontalAlign(GetAlign(printText.Align)));
+                }
+                for (int i = row.Length; i < columnsWidths.Length; i++)
+                {
+                    pdfRow.Add(new PdfTextCell(string.Empty, font));
                 }
                 pdfTable.AddRow(pdfRow);
             }
