@@ -93,8 +93,6 @@ public class ClubCountersSerializer
 
             address2 = string.Empty;
             web = string.Empty;
-            // Person is overwritten with empty even though it was just read.
-            person = string.Empty;
             country = string.Empty;
             region = string.Empty;
         }
@@ -111,9 +109,8 @@ public class ClubCountersSerializer
             web = GetColumn(columns, colIndex++);
             country = GetColumn(columns, colIndex++);
             region = GetColumn(columns, colIndex);
-            // The two address columns are joined with ", ", so an empty second column leaves a
-            // trailing ", ".
-            address2 = string.Join(", ", [address2, address3]);
+            // The two address columns are joined with ", ", unless the second column is empty.
+            address2 = string.IsNullOrEmpty(address3) ? address2 : string.Join(", ", [address2, address3]);
         }
 
         ClubCounter? clubCounter = null;

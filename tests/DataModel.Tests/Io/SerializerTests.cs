@@ -15,10 +15,10 @@ public class SerializerTests
         File.AppendAllLines(path, ["SKB;8;Slavia Brno;Petr;555;skb@example.cz", "BAD;id;Name;;;"]);
         var loaded = serializer.Deserialize(path);
 
-        // A row without a name or with a non-numeric web id is dropped; the short form clears the person.
+        // A row without a name or with a non-numeric web id is dropped; the short form keeps the person.
         Assert.Equal(["KPS", "SKB"], loaded.Select(c => c.ShortName));
-        Assert.Equal(("Plzeň, Klatovská 1, ", "Jan Novák", "P"), (loaded[0].Address, loaded[0].Person, loaded[0].Region));
-        Assert.Equal((8, "555", "skb@example.cz", ""), (loaded[1].WebId, loaded[1].Phone, loaded[1].Email, loaded[1].Person));
+        Assert.Equal(("Plzeň, Klatovská 1", "Jan Novák", "P"), (loaded[0].Address, loaded[0].Person, loaded[0].Region));
+        Assert.Equal((8, "555", "skb@example.cz", "Petr"), (loaded[1].WebId, loaded[1].Phone, loaded[1].Email, loaded[1].Person));
     }
 
     [Fact]
