@@ -77,9 +77,9 @@ namespace DataModel.Serialization.Competition.Old
         {
             // Never throws on bad text; an empty or malformed Date reads as today's date instead.
             get { return ParseDate(Date); }
-            // Formats with the current culture but a purely numeric pattern, so the text always
+            // Formats with the invariant culture and a purely numeric pattern, so the text always
             // matches DateFormat and parses back in ParseDate.
-            set { Date = value.ToString(DateFormat); }
+            set { Date = value.ToString(DateFormat, CultureInfo.InvariantCulture); }
         }
 
         /// <summary>
