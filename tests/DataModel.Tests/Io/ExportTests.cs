@@ -67,6 +67,7 @@ public class ExportTests
         omega.ExportOmegaSeeding(Path.Combine(folder, "omega-seeding.csv"));
         omega.ExportOmegaResults(Path.Combine(folder, "omega-results.csv"), [context.Clubs.Find(2)!]);
         new OtherExporter(context).ExportSchedulePlav09(Path.Combine(folder, "plav09.txt"));
+        new OtherExporter(context).ExportSchedulePlav09(Path.Combine(folder, "plav09.txt"));
 
         var entries = Io.ReadLines(Path.Combine(folder, "entries.csv"));
         Assert.Equal("", entries[0]);
@@ -95,6 +96,8 @@ public class ExportTests
 
         // PLAV09: date, lanes, then seven lines per event (number, distance and stroke, name, round, heats, gender, splits).
         Assert.Equal(["240504", "6", "01", "100 VZ", "100 m VZ", "R", "2", "X", "1"], Io.ReadLines(Path.Combine(folder, "plav09.txt"))[..9]);
+        // The repeated export replaces the file: the date, the lanes and seven lines an event.
+        Assert.Equal(2 + 7 * context.Events.Count, Io.ReadLines(Path.Combine(folder, "plav09.txt")).Length);
     }
 
     [Fact]

@@ -22,9 +22,9 @@ namespace DataModel.Stream.Export
         /// <param name="filePath">Cesta k výstupnímu souboru</param>
         public void ExportSchedulePlav09(string filePath)
         {
-            // The true argument appends, so exporting to an existing file adds a second schedule
-            // to it.
-            using (var fs = new StreamWriter(filePath, true))
+            // The false argument overwrites, so exporting to an existing file replaces its
+            // contents.
+            using (var fs = new StreamWriter(filePath, false))
             {
                 fs.WriteLine(Competition.DateSince.ToString("yyMMdd"));
                 fs.WriteLine(Competition.Lines.ToString());
