@@ -111,12 +111,13 @@ public class CompetitionReader(Settings settings, ILocalizationManager localizat
         // Widens the competition's lane range so that every lane seen in the file fits in it.
         if (lane < Competition.FirstLine)
         {
+            Competition.Lines += Competition.FirstLine - lane;
             Competition.FirstLine = lane;
         }
 
         if (lane > Competition.Lines + Competition.FirstLine - 1)
         {
-            Competition.Lines = lane;
+            Competition.Lines = lane - Competition.FirstLine + 1;
         }
 
         DateTime sessionDate = ParseDate(row[col++]);
