@@ -58,35 +58,28 @@ public class OmegaStream(string folderPath, Settings settings) : StreamBase(sett
         // the split length.
         evt ??= heat.Event;
 
-        try
+        using StreamReader reader = new(filePath);
+        while (!reader.EndOfStream)
         {
-            using StreamReader reader = new(filePath);
-            while (!reader.EndOfStream)
+            Result? result = LoadResult(reader.ReadLine());
+            if (result is null)
             {
-                Result? result = LoadResult(reader.ReadLine());
-                if (result is null)
-                {
-                    continue;
-                }
-
-                EntryBase? entry = entries.FirstOrDefault(e => e.Heat?.Id == heat.Id && e.LineNumber == result.LineNumber);
-                // Disqualified entries keep their state; a file line never overwrites them.
-                if (entry is null || entry.IsDisqualified)
-                {
-                    continue;
-                }
-
-                entry.FinalTime = result.FinalTime;
-
-                // Splits are replaced as a whole, so reading the same file twice does not
-                // duplicate them.
-                entry.SplitTimes.Clear();
-                result.Splits.ForEach(s => entry.SplitTimes.Add(s));
+                continue;
             }
-        }
-        catch (Exception)
-        {
 
+            EntryBase? entry = entries.FirstOrDefault(e => e.Heat?.Id == heat.Id && e.LineNumber == result.LineNumber);
+            // Disqualified entries keep their state; a file line never overwrites them.
+            if (entry is null || entry.IsDisqualified)
+            {
+                continue;
+            }
+
+            entry.FinalTime = result.FinalTime;
+
+            // Splits are replaced as a whole, so reading the same file twice does not
+            // duplicate them.
+            entry.SplitTimes.Clear();
+            result.Splits.ForEach(s => entry.SplitTimes.Add(s));
         }
     }
 

@@ -19,7 +19,7 @@ public class TimingTests
         File.WriteAllLines(Path.Combine(folder, "00101.txt"), ["3. 30,50 1:01,10 1:40,00", "4. 00:31.00 01:05.20"]);
         File.WriteAllLines(Path.Combine(folder, "00102.txt"), ["3. 00:33,00 01:09,90", "4. 00:35,00 01:15,00", "6. xx", "5. 00:40,00 01:20,00"]);
 
-        new OmegaStream(folder, Io.Settings).LoadResults(evt);
+        Assert.Throws<FormatException>(() => new OmegaStream(folder, Io.Settings).LoadResults(evt));
 
         var novak = context.IndividualEntries.Find(101)!;
         Assert.Equal(100m, novak.FinalTime.Time);
@@ -27,7 +27,7 @@ public class TimingTests
         Assert.Equal([(50, 30.5m), (100, 61.1m)], novak.SplitTimes.Select(s => (s.Distance, s.Time.Time)));
         Assert.Equal(65.2m, context.IndividualEntries.Find(102)!.FinalTime.Time);
         Assert.Equal(69.9m, context.IndividualEntries.Find(103)!.FinalTime.Time);
-        // A disqualified entry keeps its state; an unreadable line stops the reading of its file.
+        // A disqualified entry keeps its state; an unreadable line stops the reading of its file with an error.
         Assert.Equal(0m, context.IndividualEntries.Find(104)!.FinalTime.Time);
         Assert.Equal(0m, context.IndividualEntries.Find(105)!.FinalTime.Time);
     }
