@@ -190,10 +190,10 @@ namespace PdfGenerator
             // menus, so the ladle menu headings start at the correct x position.
             yCursor += TableSizes.LadleNoticeCellsWidth;
 
-            yCursor = AdvanceCursor(yCursor, DrawTable(ladleMenusArray,
+            DrawTable(ladleMenusArray,
                 xCursor, yCursor,
                 TableSizes.HeaderHeight, TableSizes.LadleMenuCellsWidth, tableStyle
-            ));
+            );
 
             // Restore must come before any further drawing, otherwise the notice headings would
             // also be rotated.
@@ -237,6 +237,11 @@ namespace PdfGenerator
             // The row is as tall as its tallest text cell plus padding, so no text column gets
             // clipped.
             var cellHeight = CalculateCustomerRowHeight(customerData);
+
+            if (topCursor + cellHeight > Page.Height - 2 * Margin)
+            {
+                topCursor = AdvanceCursor(topCursor, new XSize(0, cellHeight));
+            }
 
             var xCursor = Margin;
 
@@ -337,19 +342,19 @@ namespace PdfGenerator
         private double CalculateCustomerRowHeight(CustomerFormData customerData)
         {
             var exactNameAndAddressHeight = Graphics.MeasureStringExact(customerData.NameAndAddress,
-                PdfConstants.SmallTextFont, TableSizes.CustomerCellsWidth).Height;
+                PdfConstants.SmallTextFont, TableSizes.CustomerCellsWidth - 10).Height;
 
             var exactLadleNoticeHeight = Graphics.MeasureStringExact(customerData.LadleNotice
                     ,
-                    PdfConstants.SmallTextFont, TableSizes.LadleNoticeCellsWidth)
+                    PdfConstants.SmallTextFont, TableSizes.LadleNoticeCellsWidth - 10)
                 .Height;
 
             var exactKitchenNoticeHeight = Graphics.MeasureStringExact(customerData.KitchenNotice
                     ,
-                    PdfConstants.SmallTextFont, TableSizes.KitchenNoticeCellsWidth)
+                    PdfConstants.SmallTextFont, TableSizes.KitchenNoticeCellsWidth - 10)
                 .Height;
             var exactDeliveryNoticeHeight = Graphics.MeasureStringExact(customerData.DeliveryNotice,
-                    PdfConstants.ExtraSmallTextFont, TableSizes.DeliveryNoticeCellsWidth)
+                    PdfConstants.ExtraSmallTextFont, TableSizes.DeliveryNoticeCellsWidth - 10)
                 .Height;
             var heights = new List<double>
             {
