@@ -127,6 +127,7 @@ public class DocumentoPDF
                 template.SetColorFill(Color.LIGHT_GRAY);
             }
             template.ShowText(s);
+            if (color != 0) template.SetGrayFill(0);
 
 		    template.EndText();
 	    }
@@ -451,8 +452,8 @@ public class DocumentoPDF
 		    {
 			    if(r.Name=="Template"&&r.IsStartElement())
 			    {
-				    x=m2p((float)double.Parse(r.GetAttribute("Width")));
-				    y=m2p((float)double.Parse(r.GetAttribute("Height")));
+				    x=m2p((float)double.Parse(r.GetAttribute("Width"), System.Globalization.CultureInfo.InvariantCulture));
+				    y=m2p((float)double.Parse(r.GetAttribute("Height"), System.Globalization.CultureInfo.InvariantCulture));
 			    }
 		    }
 		    PdfTemplate template = cb.CreateTemplate(x, y);
