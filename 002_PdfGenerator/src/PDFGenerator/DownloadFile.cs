@@ -99,7 +99,13 @@ namespace PDFGenerator
                 client.DownloadFileAsync(new Uri(url + file), file);
                 // Progress and completion reach the caller only through these events.
                 client.DownloadProgressChanged += (s, e) => { downloadFileCallback.Downloading(e.ProgressPercentage); };
-                client.DownloadFileCompleted += (s, e) => { downloadFileCallback.DownloadFinish(); };
+                client.DownloadFileCompleted += (s, e) =>
+                {
+                    if (e.Error != null || e.Cancelled)
+                        downloadFileCallback.DownloadFail(e.Error != null ? e.Error.Message : "Download cancelled.");
+                    else
+                        downloadFileCallback.DownloadFinish();
+                };
             }
         }
 
