@@ -58,6 +58,19 @@ public class ConversionTests : WorkFolderTest
     }
 
     [Fact]
+    public void Generate_ValueHoldingTheSpanId_IsPrintedAsGiven()
+    {
+        File.CreateSymbolicLink(Path.Combine(Work, "wkhtmltopdf.exe"), "/usr/bin/wkhtmltopdf");
+        string data = Directory.CreateDirectory(Path.Combine(Work, "cert_1", "data")).FullName;
+        File.WriteAllText(Path.Combine(data, "t.html"), "<html><body><table id=\"tbl_cert\"><tr><td><span id=\"name\"></span></td></tr></table></body></html>");
+        File.WriteAllText(Path.Combine(data, "r.json"), "[{ \"name\": \"Surname Smith\" }]");
+
+        HTML_Generator.Generate(new List<JSONFile> { new JSONFile { FileName = Path.Combine(data, "r.json") } }, Path.Combine(data, "t.html"));
+
+        Assert.Contains("<span id=\"name0\">Surname Smith</span>", File.ReadAllText(data + "\\result\\r.html"));
+    }
+
+    [Fact]
     public void Start_PackageWithoutJson_EmptiesOldWorkingFolderThenStopsBeforeFinish()
     {
         // A left-over file from an earlier run would make the unzip throw if the folder were not emptied.

@@ -196,40 +196,21 @@ namespace PDFGenerator
                     string replaceStr = s.Id;
                     if (replaceStr.Length > 0)
                     {
-                        if (GEN_ONE_TRANSACTION_ONE_PDF)
+                        // Only quoted occurrences are renamed here, so an id that also appears
+                        // as plain text inside another word or value is left alone. For index
+                        // 2, "temp" becomes "temp2".
+                        newTable = newTable.Replace("\"" + replaceStr + "\"", "\"" + replaceStr + index + "\"");
+                        newTable = newTable.Replace("'" + replaceStr + "'", "'" + replaceStr + index + "'");
+                        if (replaceStr == "now")
                         {
-                            // Only quoted occurrences are renamed here, so an id that also appears
-                            // as plain text inside another word or value is left alone. For index
-                            // 2, "temp" becomes "temp2".
-                            newTable = newTable.Replace("\"" + replaceStr + "\"", "\"" + replaceStr + index + "\"");
-                            newTable = newTable.Replace("'" + replaceStr + "'", "'" + replaceStr + index + "'");
-                            if (replaceStr == "now")
-                            {
-                                // Renaming "now" above also turns "Date.now" in inline script into
-                                // "Date.now" plus the index, so this puts the script call back.
-                                newTable = newTable.Replace("Date.now" + index, "Date.now");
-                            }
-                            // Undoes the rename where the quoted id is used as an object key, such
-                            // as "temp": in a script, so key lookups keep the original name.
-                            newTable = newTable.Replace("\"" + replaceStr + index + "\":", "\"" + replaceStr + "\":");
-                            newTable = newTable.Replace("'" + replaceStr + index + "':", "'" + replaceStr + "':");
+                            // Renaming "now" above also turns "Date.now" in inline script into
+                            // "Date.now" plus the index, so this puts the script call back.
+                            newTable = newTable.Replace("Date.now" + index, "Date.now");
                         }
-                        else
-                        {
-                            // Plain substring replace renames every occurrence of the id,
-                            // including ones inside longer words and rendered values. The two
-                            // lines below undo the cases of an object key and of text right after
-                            // a tag.
-                            newTable = newTable.Replace(replaceStr, replaceStr + index);
-                            if (replaceStr == "now")
-                            {
-                                newTable = newTable.Replace("Date.now" + index, "Date.now");
-                            }
-                            newTable = newTable.Replace(replaceStr + index + ":", replaceStr + ":");
-                            // Restores the id where it starts an element's text content, so a
-                            // rendered value equal to the id keeps its original form.
-                            newTable = newTable.Replace(">" + replaceStr + index, ">" + replaceStr);
-                        }
+                        // Undoes the rename where the quoted id is used as an object key, such
+                        // as "temp": in a script, so key lookups keep the original name.
+                        newTable = newTable.Replace("\"" + replaceStr + index + "\":", "\"" + replaceStr + "\":");
+                        newTable = newTable.Replace("'" + replaceStr + index + "':", "'" + replaceStr + "':");
                     }
                 }
                 spanList = tempTableNode.SelectNodes("//li");
@@ -240,19 +221,10 @@ namespace PDFGenerator
                         string replaceStr = s.Id;
                         if (replaceStr.Length > 0)
                         {
-                            if (GEN_ONE_TRANSACTION_ONE_PDF)
-                            {
-                                newTable = newTable.Replace("\"" + replaceStr + "\"", "\"" + replaceStr + index + "\"");
-                                newTable = newTable.Replace("'" + replaceStr + "'", "'" + replaceStr + index + "'");
-                                newTable = newTable.Replace("\"" + replaceStr + index + "\":", "\"" + replaceStr + "\":");
-                                newTable = newTable.Replace("'" + replaceStr + index + "':", "'" + replaceStr + "':");
-                            }
-                            else
-                            {
-                                newTable = newTable.Replace(replaceStr, replaceStr + index);
-                                newTable = newTable.Replace(replaceStr + index + ":", replaceStr + ":");
-                                newTable = newTable.Replace(">" + replaceStr + index, ">" + replaceStr);
-                            }
+                            newTable = newTable.Replace("\"" + replaceStr + "\"", "\"" + replaceStr + index + "\"");
+                            newTable = newTable.Replace("'" + replaceStr + "'", "'" + replaceStr + index + "'");
+                            newTable = newTable.Replace("\"" + replaceStr + index + "\":", "\"" + replaceStr + "\":");
+                            newTable = newTable.Replace("'" + replaceStr + index + "':", "'" + replaceStr + "':");
                         }
                     }
                 }
