@@ -80,12 +80,12 @@ namespace PdfGenerator {
             }
 
             var selectedMenuIndex = 1;
-            // Each entry of menuCounts fills one row of counts, starting at index 1, past the
+            // Each entry of menuCounts fills one column of counts, starting at index 1, past the
             // header row and label column.
             foreach (var menu in menuCounts) {
                 var dayIndex = 1;
                 foreach (var count in menu) {
-                    tableData[selectedMenuIndex, dayIndex] = count;
+                    tableData[dayIndex, selectedMenuIndex] = count;
                     dayIndex++;
                 }
                 selectedMenuIndex++;

@@ -62,7 +62,7 @@ path = Path.Combine(folder, "weekly-orders.pdf");
 reports.PrintWeeklyOrders(path, new WeeklyOrdersFormData
 {
     Week = "2", FromDate = "05.01.2026", ToDate = "09.01.2026", Menus = menus, Days = days,
-    MenuCounts = days.Select((_, i) => menus.Select((_, j) => (i + j).ToString())),
+    MenuCounts = menus.Select((_, i) => days.Select((_, j) => (i + j).ToString())),
 });
 Console.WriteLine(path);
 

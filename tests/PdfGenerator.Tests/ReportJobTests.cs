@@ -58,7 +58,7 @@ public sealed class ReportJobTests : IDisposable
         {
             Week = "2", FromDate = "05.01.2026", ToDate = "09.01.2026",
             Menus = new[] { "Menu A", "Vegi" }, Days = new[] { "Montag", "Dienstag" },
-            MenuCounts = new[] { new[] { "11", "12" }, new[] { "21", "22" } },
+            MenuCounts = new[] { new[] { "11", "21" }, new[] { "12", "22" } },
         });
 
         var page = Assert.Single(ReportHost.PageTexts(path));

@@ -13,8 +13,8 @@ namespace BusinessEntities.FormDataEntities
         public IEnumerable<string> Menus { get; set; }
         public IEnumerable<string> Days { get; set; }
         /// <summary>
-        /// One entry per day, in the order of Days, each holding the count of every menu in the
-        /// order of Menus.
+        /// One entry per menu, in the order of Menus, each holding the menu's count of every day in
+        /// the order of Days.
         /// </summary>
         public IEnumerable<IEnumerable<string>> MenuCounts { get; set; }
     }
