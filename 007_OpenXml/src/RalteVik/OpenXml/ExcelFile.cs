@@ -210,7 +210,7 @@ public class ExcelFile
                     if (cell.Colspan > 1)
                     {
                         var column = cell.Column;
-                        var lastColumn = ((char)((cell.Column.First()) + cell.Colspan - 1)).ToString();
+                        var lastColumn = ShiftColumn(cell.Column, cell.Colspan.Value - 1);
                         mergeCells.Append(new MergeCell
                         {
                             Reference = new StringValue($"{column}{row.RowNumber}:{lastColumn}{row.RowNumber}")
@@ -225,6 +225,25 @@ public class ExcelFile
         {
             worksheet.Append(mergeCells);
         }
+    }
+
+    private static string ShiftColumn(string column, int offset)
+    {
+        var number = 0;
+        foreach (var c in column.ToUpperInvariant())
+        {
+            number = number * 26 + (c - 'A' + 1);
+        }
+
+        number += offset;
+        var result = string.Empty;
+        while (number > 0)
+        {
+            result = (char)('A' + (number - 1) % 26) + result;
+            number = (number - 1) / 26;
+        }
+
+        return result;
     }
 
     private void FillSheet(SheetData sheetData, Table table, List<CellStyle> styles)
