@@ -439,7 +439,6 @@ namespace DataModel.Configuration
 		{
 			var eventPointsSetting = EventPoints.Create(eventPoints);
 			// Every element gets a new unique Id, so each Add keeps the previous entries.
-			BaseRemove(eventPointsSetting.Id);
 			base.BaseAdd(eventPointsSetting);
 		}
 
