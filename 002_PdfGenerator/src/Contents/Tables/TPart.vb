@@ -448,8 +448,8 @@ Namespace PdfGenerator.Contents.Tables
 
         Private Sub addTRow(ByVal TR As TRow)
             TRows.Add(TR)
-            ' _rowIndex starts at -1, so the first row gets index 0. While rows are only added,
-            ' the index stays at TRows.Count - 1 and cells go to the newest row.
+            ' _rowIndex starts at -1, so the first row gets index 0. Here and in removeTRows the
+            ' index stays at TRows.Count - 1, so cells go to the newest row.
             _rowIndex += 1
             ' Each new row restarts column placement at 0, not -1. The -1 start value only stands
             ' until the first row, and a moveToTColumn call made before addTRow is overwritten
@@ -471,6 +471,7 @@ Namespace PdfGenerator.Contents.Tables
             ' count from there. A count below zero or above TRows.Count makes List.RemoveRange
             ' throw.
             __TRows.RemoveRange(0, rowIndex)
+            _rowIndex -= rowIndex
         End Sub
 
 #Region "Cells with simple inputs"
