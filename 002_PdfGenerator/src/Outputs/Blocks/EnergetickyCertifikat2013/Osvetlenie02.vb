@@ -54,7 +54,7 @@ Namespace PdfGenerator.Outputs.Blocks.EnergetickyCertifikat2013
       TBody.addTCell(New TextBox(D.Value(4, 1), 10))
 
       TBody.addTRow(New Properties.TextSize(8), New Properties.AlignHorizontal("left"), "NARROW")
-      TBody.addTCell(New Paragraph("<b>" + "Obnoviteľný zdroj energie:"))
+      TBody.addTCell(New Paragraph("<b>" + "Obnoviteľný zdroj energie:" + "</b>"))
       TBody.addTCell(New TextBox(D.Value(5, 1), 10))
 
       ' Only the outer border is drawn, with no lines between rows.
