@@ -51,7 +51,7 @@ Namespace PdfGenerator.Outputs.Blocks.EnergetickyCertifikat2013
       TBody.addTCell(New Paragraph("<b>" + "Plocha (panela, turbíny):" + "</b>"))
       TBody.addTCell(New TextBox(D.Value(2, 1), 10))
       ' Units sit in column 3, beside the value in column 2.
-      TBody.addTCell(New Paragraph("m<sub>2</sub>"))
+      TBody.addTCell(New Paragraph("m<sup>2</sup>"))
       TBody.addTCell(New Paragraph("<b>" + "Celkový inštalovaný výkon vo W:" + "</b>"))
       TBody.addTCell(New TextBox(D.Value(2, 2), 10))
 
