@@ -130,7 +130,7 @@ Public Class Strana01ZelenyObdelnikVpravo
                 .addTCell(New Contents.Paragraph(""))
             End If
 
-            .addTRow(New Properties.TextSize(10), New Properties.AlignHorizontal("center"))
+            .addTRow(New Properties.TextSize(10), New Properties.AlignHorizontal("center"), "NARROW")
             .addTCell(New Contents.Paragraph(""))
             .addTCell(New Contents.Paragraph(""))
             .addTCell(New Contents.Paragraph(""))
