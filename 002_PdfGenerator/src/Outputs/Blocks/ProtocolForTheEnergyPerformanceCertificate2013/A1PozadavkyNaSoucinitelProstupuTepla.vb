@@ -117,7 +117,7 @@ Public Class A1PozadavkyNaSoucinitelProstupuTepla : Inherits Block
             For r As Integer = 1 To D.Count Step 1
                 ' A leading "&&" marks a section row whose text fills all seven columns. Replace
                 ' drops every "&&" in the value, not only the prefix.
-                If D.Value(r, 1).substring(0, 2) = "&&" Then
+                If D.Value(r, 1).StartsWith("&&") Then
                     .addTRow(New Properties.TextSize(9), New Properties.AlignHorizontal("left"))
                     .addTCell(
                         New Contents.Paragraph(
