@@ -236,7 +236,7 @@ Namespace PdfGenerator.Outputs.Blocks.ProtokolKEnergetickemuStitkuObalkyBudovy20
                     ' Rows whose first column starts with "&&" become section captions spanning
                     ' all nine columns. Replace removes every "&&" in the text, not only the
                     ' leading marker.
-                    If D.Value(i, 1).substring(0, 2) = "&&" Then
+                    If D.Value(i, 1).StartsWith("&&", StringComparison.Ordinal) Then
                         .addTRow(New Properties.TextSize(9), New Properties.AlignHorizontal("left"))
                         .addTCell(New Contents.Paragraph(D.Value(i, 1).replace("&&", "")), New Properties.TextPadding(3), New Properties.MergeColumns(9))
                     ElseIf D.Value(i, 1) <> "@@Celkem" Then
