@@ -328,6 +328,7 @@ Public Class ProtocolForTheEnergyPerformanceCertificate2013
 
         Dim block As New Blocks.ProtocolForTheEnergyPerformanceCertificate2013.BTechnickeSystemy
         block.init(D)
+        _withBTechnickeSystemy = True
 
         addPage()
 
