@@ -702,7 +702,7 @@ Public Class QPInterface
                         ' Closes the grid over the rows already drawn on this page. rowIndex - 1
                         ' is the last of those rows, and y0 is where this part started on the
                         ' page.
-                        drawTableGrid(TPart, Table.marginLeft, y0, rowIndex - 1)
+                        If rowIndex > 0 Then drawTableGrid(TPart, Table.marginLeft, y0, rowIndex - 1)
                         If rowIndex > 0 Then
                             ' Leaves a 2 pt gap under the last row before the right-aligned label.
                             ' The left-aligned label opens the next page, followed by 3 pt. Any
@@ -1059,7 +1059,7 @@ Public Class QPInterface
                                     Next
                                     index += 1
                                 Next
-                                drawLineHorizontal(TPart.getX(0), TPart.getX(999999), TPart.getY(maxRowIndex))
+                                drawLineHorizontal(__xLeft + marginLeft + TPart.getX(0), __xLeft + marginLeft + TPart.getX(999999), yStart + TPart.getY(maxRowIndex))
                                 Continue For
                             End If
                             If TGrid.index = 0 Then
@@ -1120,7 +1120,7 @@ Public Class QPInterface
                                     Next
                                     index += 1
                                 Next
-                                drawLineVertical(TPart.getX(999999), TPart.getY(0), TPart.getY(maxRowIndex))
+                                drawLineVertical(__xLeft + marginLeft + TPart.getX(999999), yStart + TPart.getY(0), yStart + TPart.getY(maxRowIndex))
                                 Continue For
                             End If
                             If TGrid.index = 0 Then
@@ -1208,7 +1208,9 @@ Public Class QPInterface
     ''' deletes the file. ww and hh in points double as the bitmap's pixel size.
     ''' </summary>
     Public Sub drawPie(ByVal filePath As String, ByVal pieItems As List(Of Dataa.PieItem), ByVal xx As Single, ByVal yy As Single, ByVal ww As Single, ByVal hh As Single)
-        createPie(pieItems, ww, hh).Save(filePath, System.Drawing.Imaging.ImageFormat.Png)
+        Using pieBitmap As System.Drawing.Bitmap = createPie(pieItems, ww, hh)
+            pieBitmap.Save(filePath, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
 
         If New FileInfo(filePath).Exists Then
             QP.AddImageFromFile(filePath, 0)
@@ -1223,7 +1225,9 @@ Public Class QPInterface
     ''' 200 px when drawn.
     ''' </summary>
     Public Sub drawPiePx(ByVal filePath As String, ByVal pieItems As List(Of Dataa.PieItem), ByVal xx As Integer, ByVal yy As Integer, ByVal ww As Integer, ByVal hh As Integer)
-        createPie(pieItems, px2pt(ww), px2pt(hh)).Save(filePath, System.Drawing.Imaging.ImageFormat.Png)
+        Using pieBitmap As System.Drawing.Bitmap = createPie(pieItems, px2pt(ww), px2pt(hh))
+            pieBitmap.Save(filePath, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
 
         If New FileInfo(filePath).Exists Then
             QP.AddImageFromFile(filePath, 0)
@@ -1336,6 +1340,7 @@ Public Class QPInterface
         ' The device context is released before any drawing into the metafile, because it has no
         ' further use after the constructor.
         g.ReleaseHdc(ptrHdc)
+        g.Dispose()
 
         Dim pieGROB As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(metafile)
         pieGROB.PageUnit = System.Drawing.GraphicsUnit.Pixel
