@@ -57,6 +57,41 @@ Public Class RuleTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ConstructionNamesShorterThanTheSectionMarkerAreOrdinaryRows()
+        Using H As New Host
+            Dim file = Path.Combine(H.Folder, "a.pdf")
+            Dim QP = H.Unlocked()
+            Dim O As New Outputs.ProtocolForTheEnergyPerformanceCertificate2013
+            O.begin(QP, file, False, False)
+            O.addBlock_UcelZpracovaniPrukazu(Host.Rows("x"))
+            O.addBlock_A1PozadavkyNaSoucinitelProstupuTepla(Host.Rows("S|310,0|0,25|0,30|yes|1,00|77,5"))
+            QP.save(file)
+            Assert.Contains("S 310,0 0,25 0,30 yes 1,00 77,5", String.Join(" ", Host.PageTexts(file)))
+
+            Dim QP2 = H.Unlocked()
+            Dim O2 As New Outputs.ProtokolKEnergetickeStitkuObalkyBudovy2013
+            O2.begin(QP2, file, False, False)
+            O2.addBlock_IdentifikacniUdaje(Host.Rows("Lipová 1520/3, Brno"))
+            O2.addBlock_CharakteristikaEnergetickyVyznamnychUdajuOchlazovanychKontrukci(Host.Rows("S|12,0|0,30|0,30", "nesplňují"))
+            QP2.save(file)
+            Assert.Contains("S 12,0 0,30 0,30", Host.PageTexts(file)(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TechnicalSystemSectionsShareOneHeadingPage()
+        Using H As New Host
+            Dim QP = H.Unlocked()
+            Dim O As New Outputs.ProtocolForTheEnergyPerformanceCertificate2013
+            O.begin(QP, Path.Combine(H.Folder, "b.pdf"), False, False)
+            O.addBlock_UcelZpracovaniPrukazu(Host.Rows("x"))
+            O.addBlock_B1AVytapeni(Host.Rows("Boiler|5"))
+            O.addBlock_B2AChlazeni(Host.Rows("Chiller|5"))
+            Assert.Equal(2, QP.countPages)
+        End Using
+    End Sub
+
     Private Shared Function NewTable(rows As Integer) As Table
         Dim T As New Table
         T.rowsMin = 2
