@@ -7,7 +7,7 @@ Imports PdfGenerator.Outputs
 ''' finish, save. The saved PDF's text is read back.
 ''' </summary>
 Public Class OutputTests
-    Private Shared Function Run(H As Host, font As String, O As IOutput, blocks As Action) As List(Of String)
+    Friend Shared Function Run(H As Host, font As String, O As IOutput, blocks As Action) As List(Of String)
         Dim QP As QPInterface = H.Unlocked(font)
         Dim file As String = Path.Combine(H.Folder, "out.pdf")
         O.begin(QP, file, False, False)

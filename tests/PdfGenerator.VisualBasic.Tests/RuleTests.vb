@@ -60,22 +60,21 @@ Public Class RuleTests
     <Fact>
     Public Sub ConstructionNamesShorterThanTheSectionMarkerAreOrdinaryRows()
         Using H As New Host
-            Dim file = Path.Combine(H.Folder, "a.pdf")
-            Dim QP = H.Unlocked()
             Dim O As New Outputs.ProtocolForTheEnergyPerformanceCertificate2013
-            O.begin(QP, file, False, False)
-            O.addBlock_UcelZpracovaniPrukazu(Host.Rows("x"))
-            O.addBlock_A1PozadavkyNaSoucinitelProstupuTepla(Host.Rows("S|310,0|0,25|0,30|yes|1,00|77,5"))
-            QP.save(file)
-            Assert.Contains("S 310,0 0,25 0,30 yes 1,00 77,5", String.Join(" ", Host.PageTexts(file)))
+            Dim pages = OutputTests.Run(H, "CALIBRI", O,
+                Sub()
+                    O.addBlock_UcelZpracovaniPrukazu(Host.Rows("x"))
+                    O.addBlock_A1PozadavkyNaSoucinitelProstupuTepla(Host.Rows("S|310,0|0,25|0,30|yes|1,00|77,5"))
+                End Sub)
+            Assert.Contains("S 310,0 0,25 0,30 yes 1,00 77,5", String.Join(" ", pages))
 
-            Dim QP2 = H.Unlocked()
             Dim O2 As New Outputs.ProtokolKEnergetickeStitkuObalkyBudovy2013
-            O2.begin(QP2, file, False, False)
-            O2.addBlock_IdentifikacniUdaje(Host.Rows("Lipová 1520/3, Brno"))
-            O2.addBlock_CharakteristikaEnergetickyVyznamnychUdajuOchlazovanychKontrukci(Host.Rows("S|12,0|0,30|0,30", "nesplňují"))
-            QP2.save(file)
-            Assert.Contains("S 12,0 0,30 0,30", Host.PageTexts(file)(0))
+            pages = OutputTests.Run(H, "CALIBRI", O2,
+                Sub()
+                    O2.addBlock_IdentifikacniUdaje(Host.Rows("Lipová 1520/3, Brno"))
+                    O2.addBlock_CharakteristikaEnergetickyVyznamnychUdajuOchlazovanychKontrukci(Host.Rows("S|12,0|0,30|0,30", "nesplňují"))
+                End Sub)
+            Assert.Contains("S 12,0 0,30 0,30", pages(0))
         End Using
     End Sub
 
