@@ -34,6 +34,7 @@ public class RefereeSerializer
                     isFirstLine = false;
                     continue;
                 }
+                isFirstLine = false;
 
                 string name = cells[0].Trim('"');
                 string club = cells[1].Trim('"');

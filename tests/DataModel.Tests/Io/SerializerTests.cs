@@ -52,5 +52,8 @@ public class SerializerTests
         // What is saved reads back the same.
         Assert.Equal(referees.Select(r => (r.Name, r.Club, r.Function, r.Qualification)),
             serializer.LoadFromFile(path).Select(r => (r.Name, r.Club, r.Function, r.Qualification)));
+        // Only a first line may be the header: a four-column row after a shorter first row is a referee.
+        path = Io.WriteFile("referees-no-header.csv", "Petr Dvořák;SKB", "Jan Novák;KPS;I.;Vrchní rozhodčí");
+        Assert.Equal(["Petr Dvořák", "Jan Novák"], serializer.LoadFromFile(path).Select(r => r.Name));
     }
 }
